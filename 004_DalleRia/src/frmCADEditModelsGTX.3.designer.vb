@@ -1,0 +1,55 @@
+Partial Class frmCadEditModelsGTX
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineEXTPressureAngleRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTPressureAngle As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents cboSplineEXTTolFitOrDeviation As System.Windows.Forms.TextBox
+    Friend WithEvents cboSplineEXTStandardRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents nudSplineEXTNumberofTeethRevised As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cboSplineEXTTolClassOrGrade As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTStandard As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTToothThickness As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTModuleRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTModule As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTLengthRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTLength As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTNumberofTeeth As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTDiametralPitchRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineEXTDiametralPitch As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineEXTActivePart As System.Windows.Forms.TextBox
+    Friend WithEvents cboSplineEXTTolClassOrGradeRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents cboSplineEXTTolFitOrDeviationRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents cboSplineEXTManufacturingMethodDINRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents txtSplineEXTManufacturingMethodDIN As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents cboSplineINTManufacturingMethodDINRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents txtSplineINTManufacturingMethodDIN As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents cboSplineINTTolClassOrGradeRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents lblINTFitClass_Deviation As System.Windows.Forms.Label
+    Friend WithEvents lblINTTolClass_TolGrade As System.Windows.Forms.Label
+    Friend WithEvents cboSplineINTRootAndFitRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents txtSplineINTRootAndFit As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineINTToothThicknessRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineINTPressureAngleRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTPressureAngle As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineINTTolFitOrDeviation As System.Windows.Forms.TextBox
+    Friend WithEvents cboSplineINTStandardRevised As System.Windows.Forms.ComboBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmCadEditModelsGTX
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents nudSplineINTNumberofTeethRevised As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtSplineINTTolClassOrGrade As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTStandard As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTToothThickness As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTModuleRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTModule As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTLengthRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTLength As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTNumberofTeeth As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTDiametralPitchRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTDiametralPitch As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineINTActivePart As System.Windows.Forms.TextBox
+    Friend WithEvents cboSplineINTTolFitOrDeviationRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txtSplineINTBlankDiameterRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSplineINTBlankDiameter As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelSpiralAngleRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtBevelSpiralAngle As System.Windows.Forms.TextBox
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelSumOfPitchAnglesRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtBevelSumOfPitchAngles As System.Windows.Forms.TextBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelCrowntoBackRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtBevelCrowntoBack As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents nudBevelTeethMateRevised As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtBevelTeethMate As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelBacklashRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtBevelBacklash As System.Windows.Forms.TextBox
+    Friend WithEvents cboBevelHandofSpiralRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents txtBevelHandofSpiral As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents cboBevelAGMAClassRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents cboBevelManufacturingMethodRevised As System.Windows.Forms.ComboBox
+    Friend WithEvents txtBevelManufacturingMethod As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelToothThicknessRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents txtBevelPressureAngleRevised As System.Windows.Forms.TextBox
+End Class

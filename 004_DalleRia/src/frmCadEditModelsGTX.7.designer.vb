@@ -1,0 +1,53 @@
+Partial Class frmCadEditModelsGTX
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtToppingAdjustmentRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label65 As System.Windows.Forms.Label
+    Friend WithEvents Label66 As System.Windows.Forms.Label
+    Friend WithEvents Label67 As System.Windows.Forms.Label
+    Friend WithEvents Label68 As System.Windows.Forms.Label
+    Friend WithEvents Label69 As System.Windows.Forms.Label
+    Friend WithEvents txtToppingAdjustment As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothTipRadiusRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothTipRadius As System.Windows.Forms.TextBox
+    Friend WithEvents txtTopLandRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtTopLand As System.Windows.Forms.TextBox
+    Friend WithEvents Page3 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label81 As System.Windows.Forms.Label
+    Friend WithEvents txtSpaceWidthMaximumRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSpaceWidthMaximum As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothThicknessMinimumRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label82 As System.Windows.Forms.Label
+    Friend WithEvents Label83 As System.Windows.Forms.Label
+    Friend WithEvents Label84 As System.Windows.Forms.Label
+    Friend WithEvents txtToothThicknessMinimum As System.Windows.Forms.TextBox
+    Friend WithEvents txtSpaceWidthNormalRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSpaceWidthNormal As System.Windows.Forms.TextBox
+    Friend WithEvents txtSpaceWidthTransverseRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtSpaceWidthTransverse As System.Windows.Forms.TextBox
+    Friend WithEvents Label77 As System.Windows.Forms.Label
+    Friend WithEvents txtToothThicknessNormalRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothThicknessNormal As System.Windows.Forms.TextBox
+    Friend WithEvents txtDedendumRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label78 As System.Windows.Forms.Label
+    Friend WithEvents Label79 As System.Windows.Forms.Label
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents txtDedendum As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothThicknessTransverseRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtToothThicknessTransverse As System.Windows.Forms.TextBox
+    Friend WithEvents txtFilletRadiusRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtFilletRadius As System.Windows.Forms.TextBox
+    Friend WithEvents Label71 As System.Windows.Forms.Label
+    Friend WithEvents txtAddendumRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtAddendum As System.Windows.Forms.TextBox
+    Friend WithEvents txtPitchDiameterRevised As System.Windows.Forms.TextBox
+    Friend WithEvents Label72 As System.Windows.Forms.Label
+    Friend WithEvents Label73 As System.Windows.Forms.Label
+    Friend WithEvents Label74 As System.Windows.Forms.Label
+    Friend WithEvents Label75 As System.Windows.Forms.Label
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents txtPitchDiameter As System.Windows.Forms.TextBox
+    Friend WithEvents txtMinorDiameterRevised As System.Windows.Forms.TextBox
+    Friend WithEvents txtMinorDiameter As System.Windows.Forms.TextBox
+End Class
