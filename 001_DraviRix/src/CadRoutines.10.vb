@@ -1,3 +1,4 @@
+Namespace Global.DraviRix
 Partial Module CadRoutines
 
     ''' <summary>
@@ -287,3 +288,4 @@ Partial Module CadRoutines
         myAssemblyDoc.ClearSelection2(True)
     End Sub
 End Module
+End Namespace

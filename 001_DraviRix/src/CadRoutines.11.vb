@@ -22,6 +22,7 @@ Imports System.Net.Mail
 Imports System.Windows.Forms
 
 #End Region ' Imports
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -528,3 +529,4 @@ Partial Module CadRoutines
 
 
 End Module
+End Namespace

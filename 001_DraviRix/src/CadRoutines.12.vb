@@ -8,6 +8,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
 
 Imports hpps3dn.files
 Imports INVENTOR_CREATIVE_LIC.files
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -515,3 +516,4 @@ Partial Module CadRoutines
     End Sub
 
 End Module
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRix
 Partial Module CadRoutines
 
     ''' <summary>
@@ -779,3 +780,4 @@ Partial Module CadRoutines
     End Sub
 
 End Module
+End Namespace

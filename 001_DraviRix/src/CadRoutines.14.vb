@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Runtime.InteropServices
+Namespace Global.DraviRix
 Partial Module CadRoutines
 
     Public Enum swCustomInfoType_e
@@ -213,3 +214,4 @@ Partial Module CadRoutines
     End Function
 
 End Module
+End Namespace

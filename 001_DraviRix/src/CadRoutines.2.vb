@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports SldWorks
 Imports SwConst
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -636,3 +637,4 @@ SkipBushing:
 #End Region
 
 End Module
+End Namespace

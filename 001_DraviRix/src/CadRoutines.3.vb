@@ -2,6 +2,7 @@ Imports DraviRix.DrawRoutines
 
 Imports SldWorks
 Imports SwConst
+Namespace Global.DraviRix
 
 
 Partial Module CadRoutines
@@ -575,3 +576,4 @@ Out:
     End Sub
 
 End Module
+End Namespace

@@ -3,6 +3,7 @@ Imports SldWorks
 Imports SwConst
 Imports System.Runtime.InteropServices
 Imports VB = Microsoft.VisualBasic
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 #Region "Drawing Entities"
@@ -384,3 +385,4 @@ Partial Module CadRoutines
     End Function
 #End Region
 End Module
+End Namespace

@@ -1,5 +1,6 @@
 Imports System.Math
 Imports DraviRix.Formulas
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
     Private bj As SldWorks.SldWorks
@@ -479,3 +480,4 @@ Partial Module CadRoutines
 
 
 End Module
+End Namespace

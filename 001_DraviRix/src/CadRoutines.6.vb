@@ -1,4 +1,5 @@
 Imports System.Math
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -286,3 +287,4 @@ L0:
     End Sub
 
 End Module
+End Namespace

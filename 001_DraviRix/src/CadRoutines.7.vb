@@ -1,5 +1,6 @@
 Imports SldWorks
 Imports SwConst
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -308,3 +309,4 @@ Partial Module CadRoutines
 
 
 End Module
+End Namespace

@@ -2,6 +2,7 @@ Imports DraviRix.WormGearSet
 Imports SldWorks
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports System.Math
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -383,3 +384,4 @@ Partial Module CadRoutines
 
 
 End Module
+End Namespace

@@ -6,6 +6,7 @@ Imports VB = Microsoft.VisualBasic
 
 Imports SldWorks = SolidWorks.Interop.sldworks
 Imports SwConst = SolidWorks.Interop.swconst
+Namespace Global.DraviRix
 
 Partial Module CadRoutines
 
@@ -350,3 +351,4 @@ Partial Module CadRoutines
     End Sub
 
 End Module
+End Namespace

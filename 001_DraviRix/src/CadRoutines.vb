@@ -1,5 +1,6 @@
 #Region "CAD ROUTINES"
 Imports System.Environment
+Namespace Global.DraviRix
 
 <Serializable>
 Partial Module CadRoutines
@@ -30,3 +31,4 @@ Partial Module CadRoutines
 
 End Module
 #End Region
+End Namespace

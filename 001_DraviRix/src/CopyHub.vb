@@ -1,5 +1,6 @@
 Option Strict Off
 Option Explicit On
+Namespace Global.DraviRix
 Public Class CopyHub
     Private m_dblProjection As Double
     Private m_dblHubDiameter As Double
@@ -60,3 +61,4 @@ Public Class CopyHub
         End Set
     End Property
 End Class
+End Namespace

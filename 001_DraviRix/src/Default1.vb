@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Globalization
+Namespace Global.DraviRix
 
 Module Default1
     Public myYGI As New YourGearInterface()
@@ -692,3 +693,4 @@ L31:
         End If
     End Function
 End Module
+End Namespace

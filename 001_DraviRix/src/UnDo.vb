@@ -1,4 +1,5 @@
 Option Explicit On
+Namespace Global.DraviRix
 
 Public Class UnDo
     Private redoStack As New Microsoft.VisualBasic.Collection
@@ -24,3 +25,4 @@ Public Class UnDo
     Public Sub Undo()
     End Sub
 End Class
+End Namespace

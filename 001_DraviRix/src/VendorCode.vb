@@ -1,3 +1,4 @@
+Namespace Global.DraviRix
 Public Class VendorCode
     'This is the code to the vendor code.
     Protected Const vendorCodeString = "YOUR_HASP_VENDOR_CODE"
@@ -12,3 +13,4 @@ Public Class VendorCode
     End Property
     
 End Class
+End Namespace

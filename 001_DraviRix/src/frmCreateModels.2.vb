@@ -1,3 +1,4 @@
+Namespace Global.DraviRix
 Partial Public Class frmCreateModels
     Inherits System.Windows.Forms.Form
 
@@ -374,3 +375,4 @@ Partial Public Class frmCreateModels
     End Sub
 
 End Class
+End Namespace

@@ -1,4 +1,5 @@
 Imports DraviRix.Formulas
+Namespace Global.DraviRix
 
 Partial Public Class frmCreateModels
     Inherits System.Windows.Forms.Form
@@ -1490,3 +1491,4 @@ Partial Public Class frmCreateModels
     End Sub
 
 End Class
+End Namespace

@@ -5,6 +5,7 @@ Imports System.Math
 Imports System.IO
 Imports System.Xml.Serialization
 #End Region
+Namespace Global.DraviRix
 
 Partial Public Class frmCreateModels
     Inherits System.Windows.Forms.Form
@@ -269,3 +270,4 @@ Partial Public Class frmCreateModels
     End Sub
 
 End Class
+End Namespace

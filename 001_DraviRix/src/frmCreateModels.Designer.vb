@@ -1,3 +1,4 @@
+Namespace Global.DraviRix
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmCreateModels
     Inherits System.Windows.Forms.Form
@@ -169,3 +170,4 @@ Partial Class frmCreateModels
     Friend WithEvents btnBrowseCadFolder As Button
     Friend WithEvents FolderBrowserDialog1 As FolderBrowserDialog
 End Class
+End Namespace

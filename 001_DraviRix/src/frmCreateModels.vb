@@ -1,4 +1,5 @@
 Imports System.IO
+Namespace Global.DraviRix
 
 Partial Public Class frmCreateModels
     Private myBevelAngleSE As Double
@@ -131,3 +132,4 @@ Partial Public Class frmCreateModels
     End Function
 
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 ''' <summary>
 ''' Serializable stores the private fields, so renaming or removing them changes the stored form of
 ''' saved settings.
@@ -168,3 +169,4 @@ Public Class AnnotationCycloidal
     End Function
 
 End Class
+End Namespace

@@ -9,6 +9,7 @@ Imports SolidEdgeFramework
 Imports SolidEdgeDraft
 Imports System.ComponentModel
 Imports System.Math
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -501,3 +502,4 @@ Partial Public Class AssyPosition
     End Property
 
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports SolidEdgePart, SolidEdgeFrameworkSupport, SolidEdgeFramework, SolidEdgeA
 Imports System.Runtime.InteropServices
 Imports Microsoft.VisualBasic.FileIO
 Imports System.ComponentModel
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -769,3 +770,4 @@ Partial Public Class AssyPosition
         objBevel2.blnBevelRecalculate = True
     End Sub
 End Class
+End Namespace

@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -1022,3 +1023,4 @@ Partial Public Class AssyPosition
 
 
 End Class
+End Namespace

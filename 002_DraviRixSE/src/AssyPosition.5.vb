@@ -6,6 +6,7 @@ Imports System.Math
 Imports System.Runtime.InteropServices
 Imports System.Collections.ObjectModel
 Imports DraviRixSE.OrderedPropertyGrid
+Namespace Global.DraviRixSE
 
 
 Partial Public Class AssyPosition
@@ -315,3 +316,4 @@ Partial Public Class AssyPosition
     End Property
 
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 #If Not IsPostCompile Then
 Imports SolidEdgeAssembly
 Imports SolidEdgeFramework
@@ -336,3 +337,4 @@ Partial Public Class AssyPosition
 #End Region
 #End If
 End Class
+End Namespace

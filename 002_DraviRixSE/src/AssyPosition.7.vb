@@ -5,6 +5,7 @@ Imports SolidEdgeGeometry
 Imports System
 Imports System.Runtime.InteropServices
 Imports SolidEdgeConstants
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -966,3 +967,4 @@ Partial Public Class AssyPosition
         End Set
     End Property
 End Class
+End Namespace

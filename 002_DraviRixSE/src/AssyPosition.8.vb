@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.ComponentModel
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -136,3 +137,4 @@ Partial Public Class AssyPosition
 #End Region
 
 End Class
+End Namespace

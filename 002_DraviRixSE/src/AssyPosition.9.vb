@@ -1,5 +1,6 @@
 Option Strict Off
 Option Explicit On
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 
@@ -430,3 +431,4 @@ Partial Public Class AssyPosition
 	End Function
 
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Imports System.ComponentModel
 Imports SolidEdgeAssembly
 Imports SolidEdgeFramework
 Imports DraviRixSE.OrderedPropertyGrid
+Namespace Global.DraviRixSE
 
 <Serializable>
 <TypeConverter(GetType(PropertySorter))>
@@ -797,3 +798,4 @@ Partial Public Class AssyPosition
 
 
 End Class
+End Namespace

@@ -2,6 +2,7 @@ Option Explicit On
 
 Imports System.Math
 Imports pp = SolidEdgePart
+Namespace Global.DraviRixSE
 
 ''' <summary>
 ''' Sizing results for the gear in myS. Most properties also read the pinion, the gear and the pair
@@ -1186,3 +1187,4 @@ Public Class SpurSizing
         End Get
     End Property
 End Class
+End Namespace

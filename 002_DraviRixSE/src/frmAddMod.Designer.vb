@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmAddMod
     Inherits System.Windows.Forms.Form
@@ -184,3 +185,4 @@ Partial Class frmAddMod
     Friend WithEvents lblGear As System.Windows.Forms.Label
     Friend WithEvents cboAutoAdjust As System.Windows.Forms.ComboBox
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 Public Class frmAddMod
     Dim sngSum As Single
     Dim u As Single
@@ -258,3 +259,4 @@ Public Class frmAddMod
 
     End Sub
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 Partial Class frmSizing
     Inherits System.Windows.Forms.Form
 
@@ -68,3 +69,4 @@ Partial Class frmSizing
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents btnClipboard As System.Windows.Forms.Button
 End Class
+End Namespace

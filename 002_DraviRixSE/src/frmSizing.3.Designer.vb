@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 Partial Class frmSizing
     Inherits System.Windows.Forms.Form
 
@@ -66,3 +67,4 @@ Partial Class frmSizing
     Friend WithEvents AssyPosition As TabPage
     Friend WithEvents Label54 As Label
 End Class
+End Namespace

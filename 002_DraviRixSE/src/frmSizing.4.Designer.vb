@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 Partial Class frmSizing
     Inherits System.Windows.Forms.Form
 
@@ -53,3 +54,4 @@ Partial Class frmSizing
     Friend WithEvents Label64 As System.Windows.Forms.Label
     Friend WithEvents txtTorqueMaxg As System.Windows.Forms.TextBox
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Global.DraviRixSE
 Partial Class frmSizing
     Inherits System.Windows.Forms.Form
 
@@ -1781,3 +1782,4 @@ Partial Class frmSizing
 
     End Sub
 End Class
+End Namespace

@@ -1,5 +1,6 @@
 Option Strict Off
 Option Explicit On
+Namespace Global.DraviRixSE
 Partial Public Class frmSizing
 	Inherits System.Windows.Forms.Form
 
@@ -812,3 +813,4 @@ Partial Public Class frmSizing
         End If 'End Data File Creation
     End Sub 'END SUB CreateDataFile
 End Class
+End Namespace

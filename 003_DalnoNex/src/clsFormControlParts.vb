@@ -1,4 +1,5 @@
 Imports System.Drawing.Drawing2D
+Namespace Global.DalnoNex
 
 ''' <summary>
 ''' Paints only inside its own Left/Top/Width/Height rectangle on the parent's Graphics. It is not a
@@ -706,3 +707,4 @@ Public Class PictureIndexerKC
     End Property
 
 End Class
+End Namespace

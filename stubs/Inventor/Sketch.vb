@@ -1,0 +1,733 @@
+' Stand-in for the Autodesk Inventor API: only the types and members this program calls. Not the real product.
+' Sketches with their entities (real coordinates), profiles, dimensions and constraints.
+Imports System.Collections.Generic
+Imports System.Text
+
+Namespace Inventor
+
+    Public Enum SplineFitMethodEnum
+        kSmoothSplineFit = 84737
+        kSweetSplineFit = 84738
+        kACADSplineFit = 84739
+    End Enum
+
+    Public Enum LineTypeEnum
+        kDefaultLineType = 37633
+        kContinuousLineType = 37634
+        kDashDottedLineType = 37638
+    End Enum
+
+    Public Enum ObjectTypeEnum
+        kGroundConstraintObject = 83972
+    End Enum
+
+    ''' Declared by the program but never given a value here.
+    Public Class Geometry
+    End Class
+
+    ''' Declared by the program but never given a value here.
+    Public Class SketchPoint2D
+    End Class
+
+    ''' What every sketch has: its entities, dimensions and constraints.
+    Public Class Sketch
+        Public Property Name As String
+        Public Property Visible As Boolean = True
+        Public Property DeferUpdates As Boolean
+        Friend ReadOnly Owner As PartComponentDefinition
+        Public ReadOnly Property SketchPoints As New SketchPoints(Me)
+        Public ReadOnly Property SketchLines As New SketchLines(Me)
+        Public ReadOnly Property SketchArcs As New SketchArcs(Me)
+        Public ReadOnly Property SketchCircles As New SketchCircles(Me)
+        Public ReadOnly Property SketchSplines As New SketchSplines(Me)
+        Public ReadOnly Property DimensionConstraints As New DimensionConstraints(Me)
+        Public ReadOnly Property GeometricConstraints As New GeometricConstraints(Me)
+
+        Friend Sub New(ByVal objOwner As PartComponentDefinition)
+            Owner = objOwner
+        End Sub
+
+        ''' A point given as coordinates becomes a new sketch point; a sketch point is shared.
+        Friend Function PointFrom(ByVal obj As Object) As SketchPoint
+            If TypeOf obj Is SketchPoint Then Return obj
+            Dim p As Point2d = obj
+            Return SketchPoints.Make(p.X, p.Y)
+        End Function
+
+        Friend Sub WriteEntities(ByVal sb As StringBuilder)
+            For Each objLine As SketchLine In SketchLines.Items
+                sb.Append("  line ").Append(objLine.StartSketchPoint.Text()).Append("-").Append(objLine.EndSketchPoint.Text()).Append(objLine.Flags()).Append(vbCrLf)
+            Next
+            For Each objArc As SketchArc In SketchArcs.Items
+                sb.Append("  arc center ").Append(objArc.CenterSketchPoint.Text()).Append(" start ").Append(objArc.StartSketchPoint.Text())
+                sb.Append(" end ").Append(objArc.EndSketchPoint.Text()).Append(objArc.Flags()).Append(vbCrLf)
+            Next
+            For Each objCircle As SketchCircle In SketchCircles.Items
+                sb.Append("  circle center ").Append(objCircle.CenterSketchPoint.Text()).Append(" radius ").Append(Fmt.N(objCircle.Radius)).Append(objCircle.Flags()).Append(vbCrLf)
+            Next
+            For Each objSpline As SketchSpline In SketchSplines.Items
+                sb.Append("  spline ").Append(objSpline.FitMethod.ToString()).Append(" fit")
+                For Each objPoint As SketchPoint In objSpline.FitPoints.Items
+                    sb.Append(" ").Append(objPoint.Text())
+                Next
+                sb.Append(objSpline.Flags()).Append(vbCrLf)
+            Next
+            For Each objPoint As SketchPoint In SketchPoints.Items
+                If objPoint.Standalone Then sb.Append("  point ").Append(objPoint.Text()).Append(vbCrLf)
+            Next
+            For Each objDim As DimensionConstraint In DimensionConstraints.Items
+                sb.Append("  dimension ").Append(objDim.Parameter.Name).Append("=").Append(Fmt.V(objDim.Parameter.Value)).Append(vbCrLf)
+            Next
+            For Each objCon As GeometricConstraint In GeometricConstraints.Items
+                sb.Append("  constraint ").Append(objCon.Kind).Append(vbCrLf)
+            Next
+        End Sub
+
+        ''' Reads one entity line written by WriteEntities.
+        Friend Sub ReadLine(ByVal strLine As String)
+            Dim strWords() As String = strLine.Split(" "c)
+            Dim blnConstruction As Boolean = strLine.EndsWith(" construction")
+            Dim objEntity As SketchEntity = Nothing
+            Select Case strWords(0)
+                Case "line"
+                    Dim strEnds() As String = strWords(1).Split(New String() {")-("}, StringSplitOptions.None)
+                    Dim a() As Double = Fmt.Coords(strEnds(0)), b() As Double = Fmt.Coords(strEnds(1))
+                    objEntity = SketchLines.AddByTwoPoints(New Point2d(a(0), a(1)), New Point2d(b(0), b(1)))
+                Case "arc"
+                    Dim c() As Double = Fmt.Coords(strWords(2)), s() As Double = Fmt.Coords(strWords(4)), e() As Double = Fmt.Coords(strWords(6))
+                    objEntity = SketchArcs.AddByCenterStartEndPoint(New Point2d(c(0), c(1)), New Point2d(s(0), s(1)), New Point2d(e(0), e(1)), True)
+                Case "circle"
+                    Dim c() As Double = Fmt.Coords(strWords(2))
+                    objEntity = SketchCircles.AddByCenterRadius(New Point2d(c(0), c(1)), Fmt.D(strWords(4)))
+                Case "spline"
+                    Dim colPoints As New ObjectCollection()
+                    For i As Integer = 3 To strWords.Length - 1
+                        If strWords(i).StartsWith("(") Then
+                            Dim p() As Double = Fmt.Coords(strWords(i))
+                            colPoints.Add(New Point2d(p(0), p(1)))
+                        End If
+                    Next
+                    objEntity = SketchSplines.Add(colPoints, [Enum].Parse(GetType(SplineFitMethodEnum), strWords(1)))
+                Case "point"
+                    Dim p() As Double = Fmt.Coords(strWords(1))
+                    SketchPoints.Make(p(0), p(1)).Standalone = True
+                Case "dimension"
+                    Dim strRest As String = strLine.Substring("dimension ".Length)
+                    Dim intEq As Integer = strRest.IndexOf("="c)
+                    DimensionConstraints.Make(Fmt.D(strRest.Substring(intEq + 1)), strRest.Substring(0, intEq))
+            End Select
+            If objEntity IsNot Nothing Then objEntity.Construction = blnConstruction
+        End Sub
+    End Class
+
+    ''' A 2D sketch on a work plane.
+    Public Class PlanarSketch
+        Inherits Sketch
+        Friend ReadOnly Plane As WorkPlane
+        Public ReadOnly Property Profiles As New Profiles(Me)
+
+        Friend Sub New(ByVal objOwner As PartComponentDefinition, ByVal objPlane As WorkPlane)
+            MyBase.New(objOwner)
+            Plane = objPlane
+        End Sub
+
+        ''' The model point's coordinates in the sketch plane.
+        Public Function ModelToSketchSpace(ByVal ModelPoint As Point) As Point2d
+            Dim d() As Double = {ModelPoint.X - Plane.Origin(0), ModelPoint.Y - Plane.Origin(1), ModelPoint.Z - Plane.Origin(2)}
+            Return New Point2d(Geo.Dot(d, Plane.XAxis), Geo.Dot(d, Plane.YAxis))
+        End Function
+
+        Friend Sub WriteText(ByVal sb As StringBuilder)
+            sb.Append("sketch ").Append(Name).Append(" on ").Append(Plane.Name).Append(If(Visible, "", " hidden")).Append(vbCrLf)
+            WriteEntities(sb)
+        End Sub
+    End Class
+
+    Public Class Sketches
+        Inherits ItemList(Of PlanarSketch)
+        Private ReadOnly m_objDef As PartComponentDefinition
+        Private m_intMade As Integer
+
+        Friend Sub New(ByVal objDef As PartComponentDefinition)
+            m_objDef = objDef
+        End Sub
+
+        Public Function Add(ByVal PlanarEntity As Object, Optional ByVal UseFaceEdges As Boolean = False) As PlanarSketch
+            m_intMade += 1
+            Dim objSketch As New PlanarSketch(m_objDef, PlanarEntity) With {.Name = "Sketch" & m_intMade}
+            Items.Add(objSketch)
+            Return objSketch
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Object) As PlanarSketch
+            Get
+                Return ByIndexOrName(Index, Function(s) s.Name)
+            End Get
+        End Property
+    End Class
+
+    ''' The curves found closed or open in a sketch, made by AddForSolid.
+    Public Class Profile
+        Friend ReadOnly Sketch As PlanarSketch
+        Private ReadOnly m_colPaths As New List(Of ProfilePath)
+        Friend Deleted As Boolean
+
+        Friend Sub New(ByVal objSketch As PlanarSketch)
+            Sketch = objSketch
+            m_colPaths.Add(New ProfilePath With {.Closed = IsClosed(objSketch)})
+        End Sub
+
+        ''' Closed when every end point of the non-construction curves is shared by an even number of curve ends.
+        Private Shared Function IsClosed(ByVal objSketch As PlanarSketch) As Boolean
+            Dim colEnds As New Dictionary(Of String, Integer)
+            Dim intCurves As Integer = 0
+            Dim add As Action(Of SketchPoint) = Sub(p)
+                                                     Dim strKey As String = Fmt.P(Math.Round(p.Geometry.X, 6), Math.Round(p.Geometry.Y, 6))
+                                                     colEnds(strKey) = If(colEnds.ContainsKey(strKey), colEnds(strKey), 0) + 1
+                                                 End Sub
+            For Each objLine As SketchLine In objSketch.SketchLines.Items
+                If objLine.Construction Then Continue For
+                intCurves += 1 : add(objLine.StartSketchPoint) : add(objLine.EndSketchPoint)
+            Next
+            For Each objArc As SketchArc In objSketch.SketchArcs.Items
+                If objArc.Construction Then Continue For
+                intCurves += 1 : add(objArc.StartSketchPoint) : add(objArc.EndSketchPoint)
+            Next
+            For Each objSpline As SketchSpline In objSketch.SketchSplines.Items
+                If objSpline.Construction Then Continue For
+                intCurves += 1 : add(objSpline.StartSketchPoint) : add(objSpline.EndSketchPoint)
+            Next
+            For Each objCircle As SketchCircle In objSketch.SketchCircles.Items
+                If Not objCircle.Construction Then intCurves += 1
+            Next
+            If intCurves = 0 Then Return False
+            For Each intCount As Integer In colEnds.Values
+                If intCount Mod 2 <> 0 Then Return False
+            Next
+            Return True
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As ProfilePath
+            Get
+                Return m_colPaths(Index - 1)
+            End Get
+        End Property
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return m_colPaths.Count
+            End Get
+        End Property
+
+        Public Sub Delete()
+            Deleted = True
+        End Sub
+    End Class
+
+    Public Class ProfilePath
+        Public Property Closed As Boolean
+    End Class
+
+    Public Class Profiles
+        Private ReadOnly m_objSketch As PlanarSketch
+
+        Friend Sub New(ByVal objSketch As PlanarSketch)
+            m_objSketch = objSketch
+        End Sub
+
+        Public Function AddForSolid(Optional ByVal Combine As Boolean = True, Optional ByVal Curves As Object = Nothing, Optional ByVal Faces As Object = Nothing) As Profile
+            Return New Profile(m_objSketch)
+        End Function
+    End Class
+
+    ''' What every sketch entity has.
+    Public MustInherit Class SketchEntity
+        Friend ReadOnly Sketch As Sketch
+        Public Property Construction As Boolean
+        Friend Deleted As Boolean
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            Sketch = objSketch
+        End Sub
+
+        ''' The geometric constraints that use this entity.
+        Public ReadOnly Property Constraints As GeometricConstraintsEnumerator
+            Get
+                Return New GeometricConstraintsEnumerator(Sketch.GeometricConstraints.Items.FindAll(Function(c) c.Entity Is Me))
+            End Get
+        End Property
+
+        Friend Function Flags() As String
+            Return If(Construction, " construction", "")
+        End Function
+
+        Public MustOverride Sub Delete()
+    End Class
+
+    Public Class SketchPoint
+        Inherits SketchEntity
+        Friend Standalone As Boolean
+        Private m_objGeometry As Point2d
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal x As Double, ByVal y As Double)
+            MyBase.New(objSketch)
+            m_objGeometry = New Point2d(x, y)
+        End Sub
+
+        Public ReadOnly Property Geometry As Point2d
+            Get
+                Return New Point2d(m_objGeometry.X, m_objGeometry.Y)
+            End Get
+        End Property
+
+        Public Sub MoveTo(ByVal Position As Point2d)
+            m_objGeometry = New Point2d(Position.X, Position.Y)
+        End Sub
+
+        ''' Removes the point; a spline loses it as a fit point.
+        Public Overrides Sub Delete()
+            Deleted = True
+            Sketch.SketchPoints.Items.Remove(Me)
+            For Each objSpline As SketchSpline In Sketch.SketchSplines.Items
+                objSpline.FitPoints.Items.Remove(Me)
+            Next
+            Sketch.GeometricConstraints.Items.RemoveAll(Function(c) c.Entity Is Me)
+        End Sub
+
+        Friend Function Text() As String
+            Return Fmt.P(m_objGeometry.X, m_objGeometry.Y)
+        End Function
+    End Class
+
+    Public Class SketchPoints
+        Inherits ItemList(Of SketchPoint)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        Friend Function Make(ByVal x As Double, ByVal y As Double) As SketchPoint
+            Dim objPoint As New SketchPoint(m_objSketch, x, y)
+            Items.Add(objPoint)
+            Return objPoint
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchPoint
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchLine
+        Inherits SketchEntity
+        Public ReadOnly Property StartSketchPoint As SketchPoint
+        Public ReadOnly Property EndSketchPoint As SketchPoint
+        Public Property LineType As LineTypeEnum = LineTypeEnum.kDefaultLineType
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal objStart As SketchPoint, ByVal objEnd As SketchPoint)
+            MyBase.New(objSketch)
+            StartSketchPoint = objStart
+            EndSketchPoint = objEnd
+        End Sub
+
+        Public Overrides Sub Delete()
+            Deleted = True
+            Sketch.SketchLines.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class SketchLines
+        Inherits ItemList(Of SketchLine)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        ''' Each end is a Point2d (a new point) or an existing SketchPoint (shared).
+        Public Function AddByTwoPoints(ByVal StartPoint As Object, ByVal EndPoint As Object) As SketchLine
+            Dim objLine As New SketchLine(m_objSketch, m_objSketch.PointFrom(StartPoint), m_objSketch.PointFrom(EndPoint))
+            Items.Add(objLine)
+            Return objLine
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchLine
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchArc
+        Inherits SketchEntity
+        Public ReadOnly Property CenterSketchPoint As SketchPoint
+        Public ReadOnly Property StartSketchPoint As SketchPoint
+        Public ReadOnly Property EndSketchPoint As SketchPoint
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal objCenter As SketchPoint, ByVal objStart As SketchPoint, ByVal objEnd As SketchPoint)
+            MyBase.New(objSketch)
+            CenterSketchPoint = objCenter
+            StartSketchPoint = objStart
+            EndSketchPoint = objEnd
+        End Sub
+
+        Public Overrides Sub Delete()
+            Deleted = True
+            Sketch.SketchArcs.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class SketchArcs
+        Inherits ItemList(Of SketchArc)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        ''' As in Inventor, the arc always runs counter-clockwise from its start point to its end point: a clockwise arc
+        ''' (CounterClockwise False) is kept with its ends swapped.
+        Public Function AddByCenterStartEndPoint(ByVal CenterPoint As Object, ByVal StartPoint As Object, ByVal EndPoint As Object, Optional ByVal CounterClockwise As Boolean = True) As SketchArc
+            Dim objStart As SketchPoint = m_objSketch.PointFrom(StartPoint), objEnd As SketchPoint = m_objSketch.PointFrom(EndPoint)
+            Dim objArc As SketchArc
+            If CounterClockwise Then
+                objArc = New SketchArc(m_objSketch, m_objSketch.PointFrom(CenterPoint), objStart, objEnd)
+            Else
+                objArc = New SketchArc(m_objSketch, m_objSketch.PointFrom(CenterPoint), objEnd, objStart)
+            End If
+            Items.Add(objArc)
+            Return objArc
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchArc
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchCircle
+        Inherits SketchEntity
+        Public ReadOnly Property CenterSketchPoint As SketchPoint
+        Public Property Radius As Double
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal objCenter As SketchPoint, ByVal dblRadius As Double)
+            MyBase.New(objSketch)
+            CenterSketchPoint = objCenter
+            Radius = dblRadius
+        End Sub
+
+        Public Overrides Sub Delete()
+            Deleted = True
+            Sketch.SketchCircles.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class SketchCircles
+        Inherits ItemList(Of SketchCircle)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        Public Function AddByCenterRadius(ByVal CenterPoint As Object, ByVal Radius As Double) As SketchCircle
+            Dim objCircle As New SketchCircle(m_objSketch, m_objSketch.PointFrom(CenterPoint), Radius)
+            Items.Add(objCircle)
+            Return objCircle
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchCircle
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchSpline
+        Inherits SketchEntity
+        Public ReadOnly Property FitPoints As SketchPointsEnumerator
+        Public Property FitMethod As SplineFitMethodEnum
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal colPoints As List(Of SketchPoint), ByVal enmFit As SplineFitMethodEnum)
+            MyBase.New(objSketch)
+            FitPoints = New SketchPointsEnumerator(colPoints)
+            FitMethod = enmFit
+        End Sub
+
+        Public ReadOnly Property FitPointCount As Integer
+            Get
+                Return FitPoints.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property StartSketchPoint As SketchPoint
+            Get
+                Return FitPoints.Items(0)
+            End Get
+        End Property
+
+        Public ReadOnly Property EndSketchPoint As SketchPoint
+            Get
+                Return FitPoints.Items(FitPoints.Items.Count - 1)
+            End Get
+        End Property
+
+        ''' Inserts a new fit point after (or before) the fit point at Index.
+        Public Function InsertFitPoint(ByVal Point As Point2d, ByVal Index As Integer, Optional ByVal InsertAfter As Boolean = True) As SketchPoint
+            Dim objPoint As SketchPoint = Sketch.SketchPoints.Make(Point.X, Point.Y)
+            FitPoints.Items.Insert(If(InsertAfter, Index, Index - 1), objPoint)
+            Return objPoint
+        End Function
+
+        Public Overrides Sub Delete()
+            Deleted = True
+            Sketch.SketchSplines.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class SketchSplines
+        Inherits ItemList(Of SketchSpline)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        ''' A spline through the points (Point2d or SketchPoint items of the collection).
+        Public Function Add(ByVal FitPoints As ObjectCollection, Optional ByVal FitMethod As SplineFitMethodEnum = SplineFitMethodEnum.kSweetSplineFit) As SketchSpline
+            If FitPoints.Count < 2 Then Throw New ArgumentException("A spline needs at least two points.")
+            Dim colPoints As New List(Of SketchPoint)
+            For Each obj As Object In FitPoints.Items
+                colPoints.Add(m_objSketch.PointFrom(obj))
+            Next
+            Dim objSpline As New SketchSpline(m_objSketch, colPoints, FitMethod)
+            Items.Add(objSpline)
+            Return objSpline
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchSpline
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchPointsEnumerator
+        Inherits ItemList(Of SketchPoint)
+
+        Friend Sub New(ByVal colPoints As List(Of SketchPoint))
+            Items.AddRange(colPoints)
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchPoint
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    ''' A sketch dimension; its value is a parameter of the part.
+    Public Class DimensionConstraint
+        Public ReadOnly Property Parameter As Parameter
+
+        Friend Sub New(ByVal objParam As Parameter)
+            Parameter = objParam
+        End Sub
+    End Class
+
+    Public Class DimensionConstraints
+        Inherits ItemList(Of DimensionConstraint)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        Friend Function Make(ByVal dblValue As Double, ByVal strName As String) As DimensionConstraint
+            Dim objParam As Parameter
+            If m_objSketch.Owner IsNot Nothing Then
+                objParam = m_objSketch.Owner.Parameters.Items.Find(Function(p) p.Name = strName)
+                If objParam Is Nothing Then objParam = m_objSketch.Owner.Parameters.Make(dblValue, strName)
+            Else
+                objParam = New Parameter With {.Name = strName, .Value = dblValue}
+            End If
+            Dim objDim As New DimensionConstraint(objParam)
+            Items.Add(objDim)
+            Return objDim
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As DimensionConstraint
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class GeometricConstraint
+        Friend ReadOnly Sketch As Sketch
+        Friend ReadOnly Entity As Object
+        Friend ReadOnly Kind As String
+        Public ReadOnly Property Type As ObjectTypeEnum
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal objEntity As Object, ByVal enmType As ObjectTypeEnum, ByVal strKind As String)
+            Sketch = objSketch
+            Entity = objEntity
+            Type = enmType
+            Kind = strKind
+        End Sub
+
+        Public Sub Delete()
+            Sketch.GeometricConstraints.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class GeometricConstraints
+        Inherits ItemList(Of GeometricConstraint)
+        Private ReadOnly m_objSketch As Sketch
+
+        Friend Sub New(ByVal objSketch As Sketch)
+            m_objSketch = objSketch
+        End Sub
+
+        ''' Fixes the entity where it is.
+        Public Function AddGround(ByVal Entity As Object) As GeometricConstraint
+            Dim strWhat As String = Entity.GetType().Name
+            If TypeOf Entity Is SketchPoint Then strWhat &= " " & CType(Entity, SketchPoint).Text()
+            Dim objCon As New GeometricConstraint(m_objSketch, Entity, ObjectTypeEnum.kGroundConstraintObject, "ground " & strWhat)
+            Items.Add(objCon)
+            Return objCon
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As GeometricConstraint
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class GeometricConstraintsEnumerator
+        Inherits ItemList(Of GeometricConstraint)
+
+        Friend Sub New(ByVal colItems As List(Of GeometricConstraint))
+            Items.AddRange(colItems)
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As GeometricConstraint
+            Get
+                Return Items(Index - 1)
+            End Get
+        End Property
+    End Class
+
+    ''' A 3D sketch.
+    Public Class Sketch3D
+        Public Property Name As String
+        Public Property Visible As Boolean = True
+        Public ReadOnly Property SketchSplines3D As New SketchSplines3D()
+        Public ReadOnly Property Profiles3D As Profiles3D
+
+        Friend Sub New()
+            Profiles3D = New Profiles3D(Me)
+        End Sub
+
+        Friend Sub WriteText(ByVal sb As StringBuilder)
+            sb.Append("sketch3d ").Append(Name).Append(If(Visible, "", " hidden")).Append(vbCrLf)
+            For Each objSpline As SketchSpline3D In SketchSplines3D.Items
+                sb.Append("  spline3d ").Append(objSpline.FitMethod.ToString()).Append(" fit")
+                For Each objPoint As SketchPoint3D In objSpline.Points
+                    sb.Append(" ").Append(Fmt.P3(objPoint.Geometry.X, objPoint.Geometry.Y, objPoint.Geometry.Z))
+                Next
+                sb.Append(vbCrLf)
+            Next
+        End Sub
+    End Class
+
+    Public Class Sketches3D
+        Inherits ItemList(Of Sketch3D)
+
+        Friend Sub New(ByVal objDef As PartComponentDefinition)
+        End Sub
+
+        Public Function Add() As Sketch3D
+            Dim objSketch As New Sketch3D() With {.Name = "3D Sketch" & (Items.Count + 1)}
+            Items.Add(objSketch)
+            Return objSketch
+        End Function
+
+        Default Public ReadOnly Property Item(ByVal Index As Object) As Sketch3D
+            Get
+                Return ByIndexOrName(Index, Function(s) s.Name)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchPoint3D
+        Public ReadOnly Property Geometry As Point
+
+        Friend Sub New(ByVal objPoint As Point)
+            Geometry = New Point(objPoint.X, objPoint.Y, objPoint.Z)
+        End Sub
+    End Class
+
+    ''' A 3D spline; indexing it gives its fit points (1-based).
+    Public Class SketchSpline3D
+        Friend ReadOnly Points As New List(Of SketchPoint3D)
+        Public Property FitMethod As SplineFitMethodEnum
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchPoint3D
+            Get
+                Return Points(Index - 1)
+            End Get
+        End Property
+
+        Public ReadOnly Property StartSketchPoint As SketchPoint3D
+            Get
+                Return Points(0)
+            End Get
+        End Property
+
+        Public ReadOnly Property EndSketchPoint As SketchPoint3D
+            Get
+                Return Points(Points.Count - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchSplines3D
+        Inherits ItemList(Of SketchSpline3D)
+
+        Public Function Add(ByVal FitPoints As ObjectCollection, Optional ByVal FitMethod As SplineFitMethodEnum = SplineFitMethodEnum.kSweetSplineFit) As SketchSpline3D
+            If FitPoints.Count < 2 Then Throw New ArgumentException("A spline needs at least two points.")
+            Dim objSpline As New SketchSpline3D() With {.FitMethod = FitMethod}
+            For Each obj As Object In FitPoints.Items
+                objSpline.Points.Add(New SketchPoint3D(obj))
+            Next
+            Items.Add(objSpline)
+            Return objSpline
+        End Function
+    End Class
+
+    Public Class Profile3D
+        Friend ReadOnly Sketch As Sketch3D
+
+        Friend Sub New(ByVal objSketch As Sketch3D)
+            Sketch = objSketch
+        End Sub
+    End Class
+
+    Public Class Profiles3D
+        Private ReadOnly m_objSketch As Sketch3D
+
+        Friend Sub New(ByVal objSketch As Sketch3D)
+            m_objSketch = objSketch
+        End Sub
+
+        Public Function AddOpen(Optional ByVal Curves As Object = Nothing) As Profile3D
+            Return New Profile3D(m_objSketch)
+        End Function
+    End Class
+
+End Namespace
