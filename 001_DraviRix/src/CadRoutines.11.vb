@@ -71,7 +71,7 @@ Partial Module CadRoutines
             ' The trailing True is AddMate3's positioning-only flag, so this distance moves
             ' the part without leaving a distance mate. The FixComponent below is what holds
             ' part1 where it lands.
-            Assy.AddMate3(SldWorks.swMateType_e.swMateDISTANCE, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, False, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters,
+            Assy.AddMate3(swMateType_e.swMateDISTANCE, swMateAlign_e.swMateAlignALIGNED, False, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters,
                 1, 1, 0, 0,
                 0, True, longstatus)
         End If
@@ -90,7 +90,7 @@ Partial Module CadRoutines
             ' counts by 1000 keeps the ratio. For example, 20 and 60 teeth give 0.02 and 0.06,
             ' still 1:3. 0.5235987755983 is π/6, i.e. 30 degrees in radians, passed as both
             ' angle limits.
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateGEAR, -1,
+            objMate = Assy.AddMate2(swMateType_e.swMateGEAR, -1,
             False, 0.001,
                     0, 0,
                     dblTeeth1 / 1000, dblTeeth2 / 1000,
@@ -101,7 +101,7 @@ Partial Module CadRoutines
             Assy.ClearSelection2(True)
             blnretval = Doc.Extension.SelectByID2(strTopPlanePart & "@" & strPart1, "PLANE", 0, 0, 0, False, 0, Nothing, 0)
             blnretval = Doc.Extension.SelectByID2(strTopPlaneAssy, "PLANE", 0, 0, 0, True, 0, Nothing, 0)
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+            objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
             False, 0, 0, 0,
                 1, 1, 0, 0, 0, longstatus)
         End If
@@ -149,7 +149,7 @@ Partial Module CadRoutines
         If strPart2 <> "" Then
             blnretval = Doc.Extension.SelectByID2("Axis1@" & strPart1, "AXIS", 0, 0, 0, False, 0, Nothing, 0)
             blnretval = Doc.Extension.SelectByID2("Axis1@" & strPart2, "AXIS", 0, 0, 0, True, 0, Nothing, 0)
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateGEAR, -1,
+            objMate = Assy.AddMate2(swMateType_e.swMateGEAR, -1,
             False, 0.001,
                     0, 0,
                     dblTeeth1 / 1000, dblTeeth2 / 1000,
@@ -193,7 +193,7 @@ Partial Module CadRoutines
         ' Puts the ring's axis through the assembly origin. Without this, the ring is only
         ' tied to part2 and can drift off centre.
         blnretval = Doc.Extension.SelectByID2("Point1@Origin", "EXTSKETCHPOINT", 0, 0, 0, True, 0, Nothing, 0)
-        objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+        objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
         True, 0,
                 0, 0,
                 1, 1,
@@ -204,15 +204,15 @@ Partial Module CadRoutines
         ' The sign of the plane distance picks the side. Zero gives a coincident mate,
         ' positive gives a flipped distance mate, and negative gives an unflipped one.
         If PlaneDistanceMeters = 0 Then
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+            objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
             False, 0,
                 0, 0,
                 1, 1,
                 0, 0, 0, longstatus)
         ElseIf PlaneDistanceMeters > 0 Then
-            Assy.AddMate2(SldWorks.swMateType_e.swMateDISTANCE, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, True, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters, 1, 1, 0, 0, 0, longstatus)
+            Assy.AddMate2(swMateType_e.swMateDISTANCE, swMateAlign_e.swMateAlignALIGNED, True, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters, 1, 1, 0, 0, 0, longstatus)
         Else
-            Assy.AddMate2(SldWorks.swMateType_e.swMateDISTANCE, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, False, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters, 1, 1, 0, 0, 0, longstatus)
+            Assy.AddMate2(swMateType_e.swMateDISTANCE, swMateAlign_e.swMateAlignALIGNED, False, PlaneDistanceMeters, PlaneDistanceMeters, PlaneDistanceMeters, 1, 1, 0, 0, 0, longstatus)
         End If
         Assy.ClearSelection2(True)
 
@@ -221,7 +221,7 @@ Partial Module CadRoutines
 
         ' Positioning flag False, so this gear mate stays in the assembly and couples the two
         ' axes at the teeth ratio.
-        objMate = Assy.AddMate3(SldWorks.swMateType_e.swMateGEAR, SldWorks.swMateAlign_e.swMateALIGN_ANTI_ALIGNED,
+        objMate = Assy.AddMate3(swMateType_e.swMateGEAR, swMateAlign_e.swMateAlignANTI_ALIGNED,
         True, 0.001,
                 0, 0,
                 dblTeeth1 / 1000, dblTeeth2 / 1000,
@@ -274,8 +274,8 @@ Partial Module CadRoutines
         ' make coincident connection between the two
         '===================================================
         objMate = _
-     Assy.AddMate3(SldWorks.swMateType_e.swMateCOINCIDENT, _
-      SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, _
+     Assy.AddMate3(swMateType_e.swMateCOINCIDENT, _
+      swMateAlign_e.swMateAlignALIGNED, _
       True, _
       CenterDistanceMeters, _
       CenterDistanceMeters, _
@@ -304,15 +304,15 @@ Partial Module CadRoutines
         If PlaneDistanceMeters = 0 Then
             ' Zero distance means the front planes coincide.
             objMate = _
-          Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, _
-             SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, _
+          Assy.AddMate2(swMateType_e.swMateCOINCIDENT, _
+             swMateAlign_e.swMateAlignALIGNED, _
              False, _
              0, 0, 0, _
              1, 1, 0, 0, _
              0, longstatus)
         ElseIf PlaneDistanceMeters > 0 Then
-            Assy.AddMate2(SldWorks.swMateType_e.swMateDISTANCE, _
-              SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, _
+            Assy.AddMate2(swMateType_e.swMateDISTANCE, _
+              swMateAlign_e.swMateAlignALIGNED, _
               True, _
               PlaneDistanceMeters, _
               PlaneDistanceMeters, _
@@ -322,8 +322,8 @@ Partial Module CadRoutines
         Else
             ' The magnitude is passed because the unflipped mate alone sets the side. For
             ' example, -0.005 becomes a 0.005 m distance on the unflipped side.
-            Assy.AddMate2(SldWorks.swMateType_e.swMateDISTANCE, _
-              SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, _
+            Assy.AddMate2(swMateType_e.swMateDISTANCE, _
+              swMateAlign_e.swMateAlignALIGNED, _
               False, _
               Abs(PlaneDistanceMeters), _
               Abs(PlaneDistanceMeters), _
@@ -353,7 +353,7 @@ Partial Module CadRoutines
             ' Positioning only, like the distance above. It turns part2 by half a pitch
             ' between the assembly right plane and its own right plane, but no angle mate
             ' remains. The gear mate added next then keeps that offset.
-            objMate = Assy.AddMate3(SldWorks.swMateType_e.swMateANGLE, SldWorks.swMateAlign_e.swMateALIGN_ANTI_ALIGNED, False,
+            objMate = Assy.AddMate3(swMateType_e.swMateANGLE, swMateAlign_e.swMateAlignANTI_ALIGNED, False,
                                                 0, 0, 0,
                                                 0.001, 0.001,
                                                 dblAngle,
@@ -375,7 +375,7 @@ Partial Module CadRoutines
 
             ' The ratio here is the raw tooth counts, which gives the same quotient as the
             ' scaled values used in the other gear mates. For example, 18:18 is 1.
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateGEAR, -1,
+            objMate = Assy.AddMate2(swMateType_e.swMateGEAR, -1,
             False, 0.001,
                     0, 0,
                     dblTeeth1, dblTeeth2,
@@ -390,7 +390,7 @@ Partial Module CadRoutines
             '========================================
             blnretval = Doc.Extension.SelectByID2(strRightPlanePart & "@" & strPart2, "PLANE", 0, 0, 0, True, 0, Nothing, 0)
 
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+            objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
                 False, 0, 0, 0,
                     1, 1, 0, 0, 0, longstatus)
         End If
@@ -438,7 +438,7 @@ Partial Module CadRoutines
         blnretval = Doc.Extension.SelectByID2(strFrontPlanePart & "@" & strPart, "PLANE", 0, 0, 0, False, 0, Nothing, 0)
         blnretval = Doc.Extension.SelectByID2(strFrontPlaneAssy, "PLANE", 0, 0, 0, True, 0, Nothing, 0)
         If PlaneDistanceMeters = 0 Then
-            objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+            objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
             False, 0,
                     0, 0,
                     1, 1,
@@ -446,7 +446,7 @@ Partial Module CadRoutines
         Else
             ' A nonzero distance uses the older AddMate call, which takes only the distance
             ' and no flip or limit values.
-            Assy.AddMate(SldWorks.swMateType_e.swMateDISTANCE, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, False,
+            Assy.AddMate(swMateType_e.swMateDISTANCE, swMateAlign_e.swMateAlignALIGNED, False,
                 PlaneDistanceMeters, 0)
         End If
 
@@ -456,12 +456,12 @@ Partial Module CadRoutines
         ' currently selected.
         blnretval = Doc.Extension.SelectByID2("Axis1@" & strPart, "AXIS", 0, 0, 0, False, 0, Nothing, 0)
         blnretval = Doc.Extension.SelectByID2(strTopPlaneAssy, "PLANE", 0, 0, 0, True, 0, Nothing, 0)
-        objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED, False, 0, 0, 0, 1, 1, 0, 0, 0, longstatus)
+        objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED, False, 0, 0, 0, 1, 1, 0, 0, 0, longstatus)
 
         Assy.ClearSelection2(True)
         blnretval = Doc.Extension.SelectByID2("Axis1@" & strPart, "AXIS", 0, 0, 0, False, 0, Nothing, 0)
         blnretval = Doc.Extension.SelectByID2(strRightPlaneAssy, "PLANE", 0, 0, 0, True, 0, Nothing, 0)
-        objMate = Assy.AddMate2(SldWorks.swMateType_e.swMateCOINCIDENT, SldWorks.swMateAlign_e.swMateALIGN_ALIGNED,
+        objMate = Assy.AddMate2(swMateType_e.swMateCOINCIDENT, swMateAlign_e.swMateAlignALIGNED,
         False, 0,
             0, 0,
             1, 1,

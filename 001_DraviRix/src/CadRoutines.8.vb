@@ -1,4 +1,4 @@
-Imports DraviRix.WormGearSet
+Imports DalleRia.WormGearSet
 Imports SldWorks
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 Imports System.Math

@@ -4,8 +4,6 @@ Option Strict Off
 Imports Microsoft.VisualBasic.FileIO
 Imports VB = Microsoft.VisualBasic
 
-Imports SldWorks = SolidWorks.Interop.sldworks
-Imports SwConst = SolidWorks.Interop.swconst
 Namespace Global.DraviRix
 
 Partial Module CadRoutines

@@ -117,7 +117,7 @@ Partial Public Class frmCreateModels
             ' example, planets at 0, 120 and 240 give two angles of 120 degrees.
             For i = 1 To intPlanets - 1
                 'Angle between neighbouring planets, based on their carrier positions
-                dblPlanetAngles = objAssemblyDraviRix.get_dblPlanetPosition(i) - objAssemblyDraviRix.get_dblPlanetPosition(i - 1)
+                dblPlanetAngles = objAssemblyDraviRix.dblPlanetPosition(i) - objAssemblyDraviRix.dblPlanetPosition(i - 1)
                 ' SystemValue takes angles in radians, so 120 degrees becomes about 2.094.
                 swModel.Parameter("Angle" & i.ToString & "@Sketch1").SystemValue = dblPlanetAngles * (Math.PI / 180)
             Next

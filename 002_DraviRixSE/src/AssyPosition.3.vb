@@ -588,7 +588,7 @@ Partial Public Class AssyPosition
     ''' angles, addenda and tooth thickness for the chosen manufacturing method. Free_Form gears are
     ''' left untouched.
     ''' </summary>
-    Private Sub SetBevelPairProperties(ByVal objB1 As Bevel, ByVal objB2 As Bevel)
+    Public Sub SetBevelPairProperties(ByVal objB1 As Bevel, ByVal objB2 As Bevel)
         '***This subroutine is responsible for changing a persons selection in pitch angel to pitch angle one, two and fce angle
         '*******sets sum of pitch angles when a bevel gears ragne changes and the mate is a bevel
         If objB1.Manufacturing_Method = Bevel.ManuFacturingMethod.Free_Form Or objB2.Manufacturing_Method = Bevel.ManuFacturingMethod.Free_Form Then

@@ -16,7 +16,6 @@ Imports DraviRixSE.OrderedPropertyGrid
 Partial Public Class AssyPosition
 #If Not IsPostCompile Then
 #Region "Public Properties"
-    Private m_dblCenterDistanceSpur As Double
 
     <Browsable(False)>
     Public Property dblCenterDistanceSpur As Double

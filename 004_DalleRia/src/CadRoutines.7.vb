@@ -101,7 +101,7 @@ Partial Module CadRoutines
             End If
             ' The manufacturing method is reduced to a yes/no flag, stored as the text "True" or
             ' "False" under a "str" type code.
-            If objSpurGear.Manufacturing_Method = ManufacturingMethod.Full_Fillet_Radius Then
+            If objSpurGear.Manufacturing_Method = Spur.ManufacturingMethod.Full_Fillet_Radius Then
                 SetCustomInfo(objCadPart, PreString & "Full Fillet Radius", "str", "True", 0, Action)
             Else
                 SetCustomInfo(objCadPart, PreString & "Full Fillet Radius", "str", "False", 0, Action)
@@ -501,7 +501,7 @@ Partial Module CadRoutines
             ' uses the unqualified CADCreatingGoNoGo, which resolves through the module's Imports,
             ' so each branch must compare against its own enum.
             Select Case objSplineInternal.Spline_Gages_INT
-                Case CADCreatingGoNoGo.DalnoNex
+                Case CADCreatingGoNoGo.NotCreatingGoNoGo
                     SetCustomInfo(objCadPart, PreString & "ProductType", "str", "SplineInternal", 0, Action)
                 Case Else
                     SetCustomInfo(objCadPart, PreString & "ProductType", "str", objSplineInternal.Spline_Gages_INT.ToString, 0, Action)

@@ -123,7 +123,7 @@ Partial Module CadRoutines
 
         If Not ap Is Nothing Then
 
-            strNote = ap.GetPlanetAssemblyNoteText()
+            strNote = Join(ap.GetPlanetAssemblyNoteText(), vbCrLf)
 
             MessageBox.Show("Sorry, this function is not available for the Inventor version at this time.", "DalleRia", MessageBoxButtons.OK)
 
@@ -141,7 +141,7 @@ Partial Module CadRoutines
         objOptions.Decimal_Places = Options.enmDecimalPlaces.Normal
         objOptions.Decimal_Places = OutputDecmialPlaces
 
-        Dim strNote As String = objActivePosition.GetAssemblyNoteText
+        Dim strNote As String = Join(objActivePosition.GetAssemblyNoteText, vbCrLf)
 
         ' A result of zero or one character is treated as the active position having no spur
         ' component with a gear mate.

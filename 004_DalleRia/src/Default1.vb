@@ -52,7 +52,7 @@ Module Default1
     ''' code page.
     ''' </summary>
     Public um As String = Convert.ToChar(181) & "m"
-    Public vbWhite As Color = Color.White
+    Public vbWhite As System.Drawing.Color = System.Drawing.Color.White
     Public _Micro As String = Chr(181)
     Public _Diameter As String = Chr(248)
 
@@ -73,7 +73,7 @@ Module Default1
 
     Public Function Path_Options_Old() As String
 
-        Path_Options_Old = Application.CommonAppDataPath
+        Path_Options_Old = System.Windows.Forms.Application.CommonAppDataPath
         Path_Options_Old = Replace(Path_Options_Old, "Oblavio, Inc.", "Oblavio, Inc")
 
         ' Everything from the first "\20" onward is replaced by "\" and the major version. A path

@@ -120,7 +120,7 @@ Partial Module DefaultGTX
 
     Public objDraviRix As New frmDalnoNex
 
-    Public enmGoNoGo As CADCreatingGoNoGo = CADCreatingGoNoGo.NotCreatingGoNoGo
+    Public enmGoNoGo As SplineInternal.CADCreatingGoNoGo = SplineInternal.CADCreatingGoNoGo.NotCreatingGoNoGo
 
     ''' <summary>
     ''' There is one undo list and one redo list for each gear type and for options, matching the

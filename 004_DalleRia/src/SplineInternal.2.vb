@@ -177,11 +177,11 @@ Partial Class SplineInternal
             ' Index 45 of the default indexer holds a note tied to this diameter. It is cleared on
             ' every read, so the note can never outlive a change of standard.
             Dim intIndex As Short = 45
-            Me(intIndex) = ""
+            MyBase.Item(intIndex) = ""
             ' Only DIN 5482 sets the note. Any other standard leaves the slot empty after this
             ' getter runs.
             If Standard = InternationalStandard.DIN_5482 Then
-                Me(intIndex) = "The k chamfer will need to be manually added to the CAD part file."
+                MyBase.Item(intIndex) = "The k chamfer will need to be manually added to the CAD part file."
             End If
             Return Format(dblMinorDiameterMin, strDecimals & LengthUnits)
         End Get

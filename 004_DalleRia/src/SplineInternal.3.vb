@@ -180,12 +180,12 @@ Description("Measurement Over Pins Maximum is the effective measurement over two
             If Not Standard = InternationalStandard.DIN_5480 Then
                 If Standard = InternationalStandard.ANSI_Diametral_B92_1_1996 Or Standard = InternationalStandard.ANSI_Module_B92_2M_1980_R1989 Then
                     If m_intClass > 7 Then
-                        Me(intMyTempError) = "A non-ANSI class is specified for an ANSI Spline."
+                        MyBase.Item(intMyTempError) = "A non-ANSI class is specified for an ANSI Spline."
                     Else
-                        Me(intMyTempError) = ""
+                        MyBase.Item(intMyTempError) = ""
                     End If
                 Else
-                    Me(intMyTempError) = ""
+                    MyBase.Item(intMyTempError) = ""
                 End If
             End If
             Return intClassJIS
@@ -212,12 +212,12 @@ Description("Measurement Over Pins Maximum is the effective measurement over two
             If Not Standard = InternationalStandard.DIN_5480 Then
                 If Standard = InternationalStandard.ANSI_Diametral_B92_1_1996 Or Standard = InternationalStandard.ANSI_Module_B92_2M_1980_R1989 Then
                     If m_intClass > 7 Then
-                        Me(intMyTempError) = "A non-ANSI class is specified for an ANSI Spline."
+                        MyBase.Item(intMyTempError) = "A non-ANSI class is specified for an ANSI Spline."
                     Else
-                        Me(intMyTempError) = ""
+                        MyBase.Item(intMyTempError) = ""
                     End If
                 Else
-                    Me(intMyTempError) = ""
+                    MyBase.Item(intMyTempError) = ""
                 End If
             End If
             ' m_strClass holds the class number as text and is converted back with CInt here. The
@@ -418,12 +418,12 @@ Description("Defines the DIN Tolerance Position for the component.")>
             lngCircles.Zc = 0
             lngCircles.Diameter = dblPitchDiameter
             lngCircles.DimensionName(0) = "PitchDiameter"
-            lngCircles(0) = EntitiesCI.DimensionOrient.Diameter
+            lngCircles.DimOrient(0) = EntitiesCI.DimensionOrient.Diameter
             lngCircles.DimX(0) = dblPitchDiameter
             lngCircles.DimY(0) = dblPitchDiameter
             lngCircles.Construction = True
 
-            lngCircles(1) = EntitiesCI.DimensionOrient.Concentric
+            lngCircles.DimOrient(1) = EntitiesCI.DimensionOrient.Concentric
             lngCircles.DimensionPartner(1) = 0
             collAuxiliary.Add(New CircleCI)
             lngCircles = collAuxiliary(collAuxiliary.Count)
@@ -432,13 +432,13 @@ Description("Defines the DIN Tolerance Position for the component.")>
             lngCircles.Zc = 0
             lngCircles.Diameter = dblFormDiameter
             lngCircles.DimensionName(0) = "FormDiameter"
-            lngCircles(0) = EntitiesCI.DimensionOrient.Diameter
+            lngCircles.DimOrient(0) = EntitiesCI.DimensionOrient.Diameter
             lngCircles.DimX(0) = dblPitchDiameter
             ' The form circle's dimension uses the same X as the pitch circle's but half its Y.
             lngCircles.DimY(0) = dblPitchDiameter * 0.5
             lngCircles.Construction = True
 
-            lngCircles(1) = EntitiesCI.DimensionOrient.Concentric
+            lngCircles.DimOrient(1) = EntitiesCI.DimensionOrient.Concentric
             lngCircles.DimensionPartner(1) = 0
 
             Return collAuxiliary
@@ -711,9 +711,9 @@ Description("Defines the DIN Tolerance Position for the component.")>
             ' Message slot 32 is set before the DIN_5482 reset below, so it reflects the stored
             ' value before any replacement.
             If Me.m_dblBlankDiameter < dblMajorDiameterMax Then
-                Me(intMyTempError) = "The blank diameter is less than the minor diameter."
+                MyBase.Item(intMyTempError) = "The blank diameter is less than the minor diameter."
             Else
-                Me(intMyTempError) = ""
+                MyBase.Item(intMyTempError) = ""
             End If
             ' Force a valid diameter if the DIN minimum standard blank diameter is not met
             If Standard = InternationalStandard.DIN_5482 Then

@@ -41,7 +41,7 @@ Partial Public Class Sprocket
                 Else
                     Return Me.intNumberofTeeth
                 End If
-            ElseIf Me.Teeth_To_Pattern = TeethToPattern.All Then
+            ElseIf Me.Teeth_To_Pattern = TeethToPattern.Maximum Then
                 Return Me.intNumberofTeeth
             Else
                 Return 0

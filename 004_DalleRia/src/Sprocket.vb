@@ -50,15 +50,6 @@ Partial Public Class Sprocket
     Dim m_KeywayPosition As KeywayPos = KeywayPos.On_Space_Center
 
     ''' <summary>
-    ''' Excluded from serialization, so after deserialization this holds Nothing.
-    ''' </summary>
-    <NonSerialized>
-    Dim m_colToothEntities As Collection
-
-    <NonSerialized>
-    Dim m_colRevolveEntities As Collection
-
-    ''' <summary>
     ''' Excluded from serialization. After deserialization it holds the enum's zero value, because
     ''' field initializers do not run then.
     ''' </summary>
@@ -204,12 +195,12 @@ Partial Public Class Sprocket
             Dim shtMessageIndex As Short = 47
             If Chain_Number = ChainNumber.Special_Geometry_ASA Then
                 If Math.Round(dblChainPitch, 5) = 0 Then
-                    Me(shtMessageIndex) = "Special geometry ASA is specified but the chain pitch is set to 0.0000."
+                    MyBase.Item(shtMessageIndex) = "Special geometry ASA is specified but the chain pitch is set to 0.0000."
                 Else
-                    Me(shtMessageIndex) = ""
+                    MyBase.Item(shtMessageIndex) = ""
                 End If
             Else
-                Me(shtMessageIndex) = ""
+                MyBase.Item(shtMessageIndex) = ""
             End If
             ' The format string combines the decimal-places pattern with the length unit suffix.
             Return Format(dblChainPitch, strDecimals & LengthUnits)
@@ -256,12 +247,12 @@ Partial Public Class Sprocket
             Dim shtMessageIndex As Short = 48
             If Chain_Number = ChainNumber.Special_Geometry_ASA Then
                 If Math.Round(dblRollerDiameter, 5) = 0 Then
-                    Me(shtMessageIndex) = "Special geometry ASA is specified but the roller diameter is set to 0.0000."
+                    MyBase.Item(shtMessageIndex) = "Special geometry ASA is specified but the roller diameter is set to 0.0000."
                 Else
-                    Me(shtMessageIndex) = ""
+                    MyBase.Item(shtMessageIndex) = ""
                 End If
             Else
-                Me(shtMessageIndex) = ""
+                MyBase.Item(shtMessageIndex) = ""
             End If
             Return Format(dblRollerDiameter, strDecimals & LengthUnits)
         End Get
@@ -286,12 +277,12 @@ Partial Public Class Sprocket
             Dim shtMessageIndex As Short = 49
             If intNumberOfStrands > 1 Then
                 If Me(m_intSeries) = 0 Then
-                    Me(shtMessageIndex) = "Heavy duty series with multi-strand is not available with this chain number."
+                    MyBase.Item(shtMessageIndex) = "Heavy duty series with multi-strand is not available with this chain number."
                 Else
-                    Me(shtMessageIndex) = ""
+                    MyBase.Item(shtMessageIndex) = ""
                 End If
             Else
-                Me(shtMessageIndex) = ""
+                MyBase.Item(shtMessageIndex) = ""
             End If
             Return m_intNumberOfStrands
         End Get

@@ -62,7 +62,7 @@ Partial Public Class frmCadEditModels
     ''' Runs the update steps in order. Each later step runs only while the message so far is "", so
     ''' a missing base sketch stops everything after it.
     ''' </summary>
-    Public Function UpdateSpur(objCad, strName As String, objCadPart, myAP As AssyPosition) As String
+    Public Function UpdateSpur(objCad As Object, strName As String, objCadPart As Object, myAP As AssyPosition) As String
         UpdateSpur = ""
 
         UpdateSpur = UpdateSpurBase(objCad, objCadPart, grdEditModels.SelectedObject, "SketchRevolve" & strName)
@@ -89,7 +89,7 @@ Partial Public Class frmCadEditModels
     ''' named Side1, Side2 and OutsideRadius. Dimensions with other names are left alone, and if
     ''' none match, nothing changes but "" is still returned.
     ''' </summary>
-    Public Function UpdateSpurBase(objCad, objCadPart, objPartCI, strSketchName As String) As String
+    Public Function UpdateSpurBase(objCad As Object, objCadPart As Object, objPartCI As Object, strSketchName As String) As String
 
         Dim myCad As Inventor.Application
         Dim objLine As LineCI
@@ -135,7 +135,7 @@ Partial Public Class frmCadEditModels
         UpdateSpurBase = ""
     End Function
 
-    Public Function UpdateSpurHelicalSketch(objCad, objCadPart, objPartCI, strSketchName As String) As String
+    Public Function UpdateSpurHelicalSketch(objCad As Object, objCadPart As Object, objPartCI As Object, strSketchName As String) As String
         Dim mySketchRevolve As Inventor.Sketch
         Dim dim1 As Inventor.DimensionConstraint
         Dim mySketchEx As Inventor.ExtrudeFeature
@@ -161,7 +161,7 @@ Partial Public Class frmCadEditModels
     ''' Resets the pitch and height of the helix coil for helical gears. Parts with a helix angle of
     ''' 0.001 degrees or less are skipped and return "".
     ''' </summary>
-    Public Function UpdateSpurHelix(objCad, objCadPart, myAP As AssyPosition, objPartCI, strCutName As String) As String
+    Public Function UpdateSpurHelix(objCad As Object, objCadPart As Object, myAP As AssyPosition, objPartCI As Object, strCutName As String) As String
 
         '  Now variables for the Cut feature
         Dim strCut As String
@@ -230,7 +230,7 @@ Partial Public Class frmCadEditModels
     ''' <summary>
     ''' Same as the spline version, but looks up the tooth data at assembly position myAP.
     ''' </summary>
-    Public Function UpdateSpurToothExtrusion(objCad, objCadPart, objPartCI As Spur, myAP As AssyPosition) As String
+    Public Function UpdateSpurToothExtrusion(objCad As Object, objCadPart As Object, objPartCI As Spur, myAP As AssyPosition) As String
         Dim myCad As Inventor.Application
 
         Dim mySketchEx As Inventor.ExtrudeFeature
@@ -273,7 +273,7 @@ Partial Public Class frmCadEditModels
         UpdateSpurToothExtrusion = ""
     End Function
 
-    Public Function UpdateSpurToothSketch(objCad, objCadPart, objPartCI As Spur, myAP As AssyPosition, strSketchName As String) As String
+    Public Function UpdateSpurToothSketch(objCad As Object, objCadPart As Object, objPartCI As Spur, myAP As AssyPosition, strSketchName As String) As String
         UpdateSpurToothSketch = ""
 
         ' A spur tooth sketch must hold one spline, one arc and no lines.
@@ -290,7 +290,7 @@ Partial Public Class frmCadEditModels
     ''' inches. The sketch must contain exactly one spline, intArcCheck arcs and intLineCheck lines,
     ''' or nothing is changed.
     ''' </summary>
-    Private Function UpdateSketchWithSpline(objCadPart, objPartCI, strSketchName As String, intLineCheck As Short, intArcCheck As Short) As String
+    Private Function UpdateSketchWithSpline(objCadPart As Object, objPartCI As Object, strSketchName As String, intLineCheck As Short, intArcCheck As Short) As String
         Dim myCad As Inventor.Application
         Dim objAP As PartFeaturesALL
         Dim objLnsp As Collection
@@ -539,7 +539,7 @@ Done:
     ''' The base, tooth sketch and tooth extrusion are updated in order. Each step runs only while
     ''' the message so far is "".
     ''' </summary>
-    Public Function UpdateSprocket(objCad, strName As String, objCadPart, myAP As AssyPosition) As String
+    Public Function UpdateSprocket(objCad As Object, strName As String, objCadPart As Object, myAP As AssyPosition) As String
         UpdateSprocket = ""
 
         UpdateSprocket = UpdateSprocketBase(objCad, objCadPart, grdEditModels.SelectedObject, myAP, "SketchRevolve" & strName)
@@ -552,7 +552,7 @@ Done:
 
     End Function
 
-    Public Function UpdateSprocketToothExtrusion(objCad, objCadPart, objPartCI As Sprocket, myAP As AssyPosition) As String
+    Public Function UpdateSprocketToothExtrusion(objCad As Object, objCadPart As Object, objPartCI As Sprocket, myAP As AssyPosition) As String
     
         '   this function will update the height of the extrusion tooth
         Dim myCad As Inventor.Application
@@ -605,7 +605,7 @@ Done:
 
 #Region "Update Belt Pulley in CAD Model"
 
-    Public Function UpdateBeltPulley(objCad, strName As String, objCadPart) As String
+    Public Function UpdateBeltPulley(objCad As Object, strName As String, objCadPart As Object) As String
         ' A pulley is updated without an assembly position, so Nothing is passed on.
         Dim myAP As AssyPosition = Nothing
 

@@ -5,11 +5,6 @@ Imports Inventor
 Partial Public Class frmCadEditModels
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' The local objSketch declared in UpdateGearBeltBase hides this property, so that method never
-    ''' reads or sets it.
-    ''' </summary>
-    Private Property objSketch As Object
 
     ''' <summary>
     ''' Writes computed belt-pulley geometry into the named dimensions of the sketch. When the

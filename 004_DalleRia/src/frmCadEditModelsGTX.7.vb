@@ -144,7 +144,7 @@ Partial Public Class frmCadEditModelsGTX
             DeleteSketchEntities(objCadEditPart, oSketch, True)
             With myB.PartCAD(myAP)
                 CadRoutines.DrawSketch(objCadEditPart, .SketchRevolveBase.SketchCI.Entities, 9, oSketch, , _
-                    .SketchRevolveBase.Name, .SketchRevolveBase.Axis, conv)
+                    .SketchRevolveBase.Name, .SketchRevolveBase.Axis, conv, 0, False)
             End With
             strError = "The profile was recreated for the base sketch.  Please specify the sketch in the revolve base feature."
         Else

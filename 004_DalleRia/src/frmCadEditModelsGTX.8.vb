@@ -229,7 +229,7 @@ Partial Public Class frmCadEditModelsGTX
             ' SplineInternal's by its underlying number. The two enums must keep the same
             ' numbering for each name.
             Dim enumTolerance_Class As SplineExternal.enumTolerance_ClassJIS = [Enum].Parse(GetType(SplineExternal.enumTolerance_ClassJIS), sender.Text)
-            mySplineINT.Tolerance_Class_JIS = DirectCast(enumTolerance_Class, SplineInternal.enumTolerance_ClassJIS)
+            mySplineINT.Tolerance_Class_JIS = CType(enumTolerance_Class, SplineInternal.enumTolerance_ClassJIS)
         ElseIf mySplineINT.Standard = SplineInherit.InternationalStandard.X_None Then
         End If
         UpdateTextBoxesRevised()

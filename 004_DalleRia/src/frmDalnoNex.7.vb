@@ -15,7 +15,7 @@ Partial Public Class frmDalnoNex
         Dim j As Integer
         Dim listmyDB() As Double
         Dim ListXY(,) As Single
-        Dim objAPGear04 As APSpurGear
+        Dim objAPGear04 As AssyPosition
         Dim msg As String
         Dim X As Double
         Dim Y As Double
