@@ -1,0 +1,551 @@
+' Stand-in for the SolidWorks API: only the types and members this program calls. Not the real product.
+' The documents: ModelDoc (what every document has), ModelDoc2, and the part, assembly and drawing documents.
+Imports System.Collections.Generic
+Imports System.IO
+Imports System.Text
+
+Namespace SldWorks
+
+    Public MustInherit Class ModelDoc
+        Friend ReadOnly App As SldWorks
+        Friend Title As String
+        Friend FilePath As String = ""
+        Friend ReadOnly Features As New List(Of Feature)
+        Friend ReadOnly Parameters As New Dictionary(Of String, Dimension)(StringComparer.OrdinalIgnoreCase)
+        Friend ReadOnly Selection As New SelectionMgr()
+        Friend ReadOnly SelectedNames As New List(Of String)
+        Friend ActiveSketch As Sketch
+        Private ReadOnly m_colMade As New Dictionary(Of String, Integer)
+        Friend Units As String = ""
+
+        Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
+            App = objApp
+            Title = strTitle
+        End Sub
+
+        Friend MustOverride ReadOnly Property Kind As String
+
+        ''' "Plane" gives Plane1, Plane2 ...
+        Friend Function NextName(ByVal strBase As String) As String
+            Dim n As Integer = 0
+            m_colMade.TryGetValue(strBase, n)
+            n += 1
+            m_colMade(strBase) = n
+            Return strBase & n
+        End Function
+
+        Friend Function AddFeature(ByVal strName As String, ByVal strKind As String, ByVal strDetail As String) As Feature
+            Dim objFeature As New Feature With {.Name = strName, .Kind = strKind, .Detail = strDetail, .Owner = Me}
+            Features.Add(objFeature)
+            Return objFeature
+        End Function
+
+        Friend Function FindFeature(ByVal strName As String) As Feature
+            Return Features.Find(Function(f) String.Equals(f.Name, strName, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        ''' Selects a named item (a feature, a dimension "D1@Sketch1", a component "Name-1@Assembly" or the origin point);
+        ''' an unnamed selection is kept by its type and point. A name that is not there is not selected.
+        Friend Overridable Function SelectItem(ByVal strName As String, ByVal strType As String, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal blnAppend As Boolean) As Boolean
+            If Not blnAppend Then ClearSelection2(True)
+            Dim objItem As Object = Nothing
+            If strName = "" Then
+                objItem = strType & " at " & Fmt.P3(x, y, z)
+            ElseIf strName.Equals("Point1@Origin", StringComparison.OrdinalIgnoreCase) Then
+                objItem = FindFeature("Origin")
+            Else
+                objItem = FindFeature(strName)
+                If objItem Is Nothing AndAlso Parameters.ContainsKey(strName) Then objItem = Parameters(strName)
+                If objItem Is Nothing AndAlso ActiveSketch IsNot Nothing AndAlso strType.ToUpperInvariant() = "SKETCHSEGMENT" Then objItem = strName
+            End If
+            If objItem Is Nothing Then Return False
+            Selection.Selected.Add(objItem)
+            SelectedNames.Add(If(strName = "", CStr(objItem), strName))
+            Return True
+        End Function
+
+        Public Function SelectByID(ByVal SelID As String, ByVal SelParams As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As Boolean
+            Return SelectItem(SelID, SelParams, x, y, z, False)
+        End Function
+
+        Public Function AndSelectByID(ByVal SelID As String, ByVal SelParams As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As Boolean
+            Return SelectItem(SelID, SelParams, x, y, z, True)
+        End Function
+
+        Public Sub ClearSelection()
+            ClearSelection2(True)
+        End Sub
+
+        Public Sub ClearSelection2(ByVal All As Boolean)
+            Selection.Selected.Clear()
+            SelectedNames.Clear()
+        End Sub
+
+        Public ReadOnly Property SelectionManager As SelectionMgr
+            Get
+                Return Selection
+            End Get
+        End Property
+
+        Public ReadOnly Property Extension As New ModelDocExtension(CType(Me, Object))
+
+        Public ReadOnly Property FeatureManager As New FeatureManager(CType(Me, Object))
+
+        Public ReadOnly Property ActiveView As New ModelView()
+
+        Friend Function SelectionText() As String
+            Return String.Join(" + ", SelectedNames)
+        End Function
+
+        ''' A named value ("D1@Sketch1"); an unknown name gives Nothing, as in SolidWorks.
+        Public Function Parameter(ByVal stringIn As String) As Dimension
+            Dim objDim As Dimension = Nothing
+            Parameters.TryGetValue(stringIn, objDim)
+            Return objDim
+        End Function
+
+        ''' Writes the document as plain text; 0 means no error.
+        Public Function SaveAs2(ByVal NewName As String, ByVal SaveAsVersion As Integer, ByVal SaveAsCopy As Boolean, ByVal Silent As Boolean) As Integer
+            File.WriteAllText(NewName, Text(NewName))
+            If Not SaveAsCopy Then
+                FilePath = NewName
+                Title = Path.GetFileNameWithoutExtension(NewName)
+            End If
+            Return 0
+        End Function
+
+        Public Function SaveSilent() As Integer
+            If FilePath = "" Then Return 1
+            Return SaveAs2(FilePath, 0, False, True)
+        End Function
+
+        Friend Function Text(ByVal strPath As String) As String
+            Dim sb As New StringBuilder()
+            sb.Append("document ").Append(Kind).Append(" ").Append(strPath).Append(vbCrLf)
+            If Units <> "" Then sb.Append("units ").Append(Units).Append(vbCrLf)
+            WriteText(sb)
+            For Each objFeature As Feature In Features
+                sb.Append(objFeature.Text()).Append(vbCrLf)
+                Dim objSketch As Sketch = TryCast(objFeature.SpecificFeature, Sketch)
+                If objSketch IsNot Nothing Then
+                    For Each strSegment As String In objSketch.Segments
+                        sb.Append("  ").Append(strSegment).Append(vbCrLf)
+                    Next
+                End If
+            Next
+            For Each objDim As Dimension In Parameters.Values
+                sb.Append("parameter ").Append(objDim.Name).Append("=").Append(Fmt.N(objDim.SystemValue)).Append(vbCrLf)
+            Next
+            Return sb.ToString()
+        End Function
+
+        Friend Overridable Sub WriteText(ByVal sb As StringBuilder)
+        End Sub
+
+        ''' Reads back the features and parameters of a file this stand-in wrote (or a template in that form).
+        Friend Sub ReadText(ByVal strLines() As String)
+            For Each strLine As String In strLines
+                If strLine.StartsWith("parameter ") Then
+                    Dim strRest As String = strLine.Substring(10)
+                    Dim intEq As Integer = strRest.LastIndexOf("="c)
+                    If intEq < 0 Then Continue For
+                    Dim strName As String = strRest.Substring(0, intEq)
+                    Parameters(strName) = New Dimension With {.Name = strName, .SystemValue = Double.Parse(strRest.Substring(intEq + 1), Globalization.CultureInfo.InvariantCulture)}
+                ElseIf strLine.StartsWith("feature ") Then
+                    Dim strWords() As String = strLine.Split(" "c)
+                    If strWords.Length >= 3 AndAlso FindFeature(strWords(1)) Is Nothing Then AddFeature(strWords(1), strWords(2), String.Join(" ", strWords, 3, strWords.Length - 3))
+                End If
+            Next
+        End Sub
+    End Class
+
+    ''' Reference geometry, sketches, dimensions, configurations, components and mates.
+    Public MustInherit Class ModelDoc2
+        Inherits ModelDoc
+        Public ReadOnly Property ConfigurationManager As New ConfigurationManager()
+        Private m_blnAddToDB As Boolean
+
+        Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
+            MyBase.New(objApp, strTitle)
+        End Sub
+
+        ''' The planes and origin a new part or assembly starts with.
+        Friend Sub AddOriginFeatures()
+            AddFeature("Front Plane", "plane", "origin")
+            AddFeature("Top Plane", "plane", "origin")
+            AddFeature("Right Plane", "plane", "origin")
+            AddFeature("Origin", "origin", "")
+        End Sub
+
+        Friend Function AddRefPlane(ByVal strHow As String) As Feature
+            Return AddFeature(NextName("Plane"), "plane", strHow & " from " & SelectionText())
+        End Function
+
+        ''' An axis where the two selected planes meet. False without two selections.
+        Public Function InsertAxis2(ByVal AutoSize As Boolean) As Boolean
+            If SelectedNames.Count < 2 Then Return False
+            AddFeature(NextName("Axis"), "axis", "between " & SelectionText())
+            Return True
+        End Function
+
+        ''' The feature n places from the end of the tree (0 = the last).
+        Public Function FeatureByPositionReverse(ByVal Num As Integer) As Feature
+            If Num < 0 OrElse Num >= Features.Count Then Return Nothing
+            Return Features(Features.Count - 1 - Num)
+        End Function
+
+        Public Function CreatePlaneAtAngle3(ByVal Val As Double, ByVal FlipDir As Boolean, ByVal PlaneFlag As Boolean) As Object
+            If SelectedNames.Count = 0 Then Return Nothing
+            Return AddRefPlane("angle=" & Fmt.N(Val) & If(FlipDir, " flipped", ""))
+        End Function
+
+        Public Function CreatePlaneAtOffset3(ByVal Val As Double, ByVal FlipDir As Boolean, ByVal PlaneFlag As Boolean) As Object
+            If SelectedNames.Count = 0 Then Return Nothing
+            Return AddRefPlane("offset=" & Fmt.N(Val) & If(FlipDir, " flipped", ""))
+        End Function
+
+        Public Function CreatePlaneThru3Points3(ByVal PlaneFlag As Boolean) As Object
+            If Selection.Selected.Count < 3 Then Return Nothing
+            Dim colPoints As New List(Of String)
+            For Each obj As Object In Selection.Selected
+                Dim p As SketchPoint = TryCast(obj, SketchPoint)
+                colPoints.Add(If(p Is Nothing, CStr(obj.ToString()), Fmt.P3(p.X, p.Y, p.Z)))
+            Next
+            Return AddFeature(NextName("Plane"), "plane", "through " & String.Join(" ", colPoints))
+        End Function
+
+        ''' Hides the selected reference geometry.
+        Public Sub BlankRefGeom()
+            For Each obj As Object In Selection.Selected
+                If TypeOf obj Is Feature Then CType(obj, Feature).Visible = False
+            Next
+        End Sub
+
+        ''' Opens or closes a 3D sketch.
+        Public Sub Insert3DSketch2(ByVal UpdateEditRebuild As Boolean)
+            If ActiveSketch IsNot Nothing Then
+                ActiveSketch = Nothing
+            Else
+                ActiveSketch = New Sketch With {.Name = NextName("3DSketch"), .Is3D = True}
+                AddFeature(ActiveSketch.Name, "sketch3d", "").SpecificFeature = ActiveSketch
+            End If
+        End Sub
+
+        Public Sub SetAddToDB(ByVal Setting As Boolean)
+            m_blnAddToDB = Setting
+        End Sub
+
+        Public Function GetActiveSketch2() As Sketch
+            Return ActiveSketch
+        End Function
+
+        Private Function AddSegment(ByVal strText As String) As Integer
+            If ActiveSketch Is Nothing Then Return -1
+            ActiveSketch.Segments.Add(strText)
+            Return ActiveSketch.Segments.Count - 1
+        End Function
+
+        Public Function CreateLine2(ByVal XStart As Double, ByVal YStart As Double, ByVal ZStart As Double, ByVal XEnd As Double, ByVal YEnd As Double, ByVal ZEnd As Double) As SketchLine
+            Dim i As Integer = AddSegment("line " & Fmt.P3(XStart, YStart, ZStart) & "-" & Fmt.P3(XEnd, YEnd, ZEnd))
+            Return If(i < 0, Nothing, New SketchLine(ActiveSketch, i))
+        End Function
+
+        ''' Direction +1 counter-clockwise, -1 clockwise.
+        Public Function Createarc2(ByVal XC As Double, ByVal YC As Double, ByVal Zc As Double, ByVal Xp1 As Double, ByVal Yp1 As Double, ByVal Zp1 As Double,
+                                   ByVal Xp2 As Double, ByVal Yp2 As Double, ByVal Zp2 As Double, ByVal Direction As Short) As SketchSegment
+            Dim i As Integer = AddSegment("arc center " & Fmt.P3(XC, YC, Zc) & " start " & Fmt.P3(Xp1, Yp1, Zp1) & " end " & Fmt.P3(Xp2, Yp2, Zp2) & If(Direction > 0, " ccw", " cw"))
+            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+        End Function
+
+        Public Function CreateCircleByRadius2(ByVal XC As Double, ByVal YC As Double, ByVal Zc As Double, ByVal Radius As Double) As SketchSegment
+            Dim i As Integer = AddSegment("circle center " & Fmt.P3(XC, YC, Zc) & " radius " & Fmt.N(Radius))
+            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+        End Function
+
+        Public Function CreatePoint2(ByVal PointX As Double, ByVal PointY As Double, ByVal PointZ As Double) As SketchPoint
+            If AddSegment("point " & Fmt.P3(PointX, PointY, PointZ)) < 0 Then Return Nothing
+            Return New SketchPoint With {.X = PointX, .Y = PointY, .Z = PointZ, .Owner = Me}
+        End Function
+
+        Private m_colSplinePoints As New List(Of String)
+
+        ''' Old-style spline input: one call per point, MorePts counting down to 0 at the last point, which makes the spline.
+        Public Function SketchSpline(ByVal MorePts As Integer, ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
+            m_colSplinePoints.Add(Fmt.P3(X, Y, Z))
+            If MorePts > 0 Then Return Nothing
+            Dim strText As String = "spline fit " & String.Join(" ", m_colSplinePoints)
+            m_colSplinePoints.Clear()
+            Dim i As Integer = AddSegment(strText)
+            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+        End Function
+
+        ''' Adds a sketch relation ("sgFIXED", "sgPERPENDICULAR" ...) to the selected items.
+        Public Sub SketchAddConstraints(ByVal IdStr As String)
+            If ActiveSketch Is Nothing Then Return
+            ActiveSketch.Segments.Add("relation " & IdStr & " on " & SelectionText())
+        End Sub
+
+        Private Function AddDimensionKind(ByVal strKind As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As Object
+            If ActiveSketch Is Nothing OrElse SelectedNames.Count = 0 Then Return Nothing
+            Dim objDim As New Dimension With {.Name = NextName("D") & "@" & ActiveSketch.Name}
+            Parameters(objDim.Name) = objDim
+            ActiveSketch.Segments.Add("dimension " & strKind & " " & objDim.Name & " on " & SelectionText() & " at " & Fmt.P3(x, y, z))
+            Return New DisplayDimension(New Annotation(Me, objDim))
+        End Function
+
+        Public Function AddDimension2(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
+            Return AddDimensionKind("smart", X, Y, Z)
+        End Function
+
+        Public Function AddHorizontalDimension2(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
+            Return AddDimensionKind("horizontal", X, Y, Z)
+        End Function
+
+        Public Function AddVerticalDimension2(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
+            Return AddDimensionKind("vertical", X, Y, Z)
+        End Function
+
+        Public Function AddDiameterDimension2(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
+            Return AddDimensionKind("diameter", X, Y, Z)
+        End Function
+
+        Public Function FirstFeature() As Feature
+            Return If(Features.Count = 0, Nothing, Features(0))
+        End Function
+
+        ''' Moves feature FirstFeatureName to just after OwnerFeatureName.
+        Public Function ReorderFeature(ByVal FirstFeatureName As String, ByVal OwnerFeatureName As String) As Boolean
+            Dim objMove As Feature = FindFeature(FirstFeatureName), objAfter As Feature = FindFeature(OwnerFeatureName)
+            If objMove Is Nothing OrElse objAfter Is Nothing OrElse objMove Is objAfter Then Return False
+            Features.Remove(objMove)
+            Features.Insert(Features.IndexOf(objAfter) + 1, objMove)
+            Return True
+        End Function
+
+        Public Function ActivateSelectedFeature() As Boolean
+            Return Selection.Selected.Count > 0
+        End Function
+
+        Public Sub EditRebuild()
+        End Sub
+
+        Public Function EditRebuild3() As Boolean
+            Return True
+        End Function
+
+        Public Function GetConfigurationNames() As Object
+            Return ConfigurationManager.Items.ConvertAll(Function(c) c.Name).ToArray()
+        End Function
+
+        Public Function AddConfiguration3(ByVal Name As String, ByVal Comment As String, ByVal AlternateName As String, ByVal Options As Integer) As Configuration
+            Return ConfigurationManager.AddConfiguration(Name, Comment, AlternateName, Options, "", "")
+        End Function
+
+        ''' Unit system, length unit, decimals, fraction denominator and rounding.
+        Public Sub SetUnits(ByVal UType As Short, ByVal FractBase As Short, ByVal FractDenom As Short, ByVal SigDigits As Short, ByVal RoundToFraction As Boolean)
+            Units = "system=" & UType & " length=" & FractBase & " denominator=" & FractDenom & " digits=" & SigDigits
+        End Sub
+
+        Public Function ShowNamedView2(ByVal VName As String, ByVal ViewId As Integer) As Object
+            Return Nothing
+        End Function
+
+        Public Sub ViewZoomtofit2()
+        End Sub
+
+        ''' Mate data for the kind given (13 rack and pinion).
+        Public Function CreateMateData(ByVal Type As Integer) As Object
+            If Type = 13 Then Return New RackPinionMateFeatureData()
+            Return Nothing
+        End Function
+
+        Public Function CreateMate(ByVal MateData As Object) As Object
+            Dim objData As RackPinionMateFeatureData = TryCast(MateData, RackPinionMateFeatureData)
+            If objData Is Nothing OrElse SelectedNames.Count < 2 Then Return Nothing
+            Dim objFeature As Feature = AddFeature(NextName("Mate"), "mate", "RACKPINION diametertype=" & objData.DiameterType & " diameter=" & Fmt.N(objData.DiameterVal) &
+                                                   If(objData.Reverse, " reversed", "") & " between " & SelectionText())
+            objFeature.SpecificFeature = New Mate2()
+            Return objFeature
+        End Function
+
+        ''' A component (selected before) is fixed or freed in place.
+        Public Sub FixComponent()
+            AddFeature(NextName("Fix"), "fix", SelectionText())
+        End Sub
+
+        Public Sub UnfixComponent()
+            AddFeature(NextName("Unfix"), "unfix", SelectionText())
+        End Sub
+
+        Friend Overrides Sub WriteText(ByVal sb As StringBuilder)
+            For Each objConfig As Configuration In ConfigurationManager.Items
+                sb.Append("configuration ").Append(objConfig.Name).Append(If(objConfig.Comment = "", "", " comment=" & objConfig.Comment)).Append(vbCrLf)
+                For Each objPair As KeyValuePair(Of String, String) In objConfig.CustomPropertyManager.Values
+                    sb.Append("  property ").Append(objPair.Key).Append("=").Append(objPair.Value).Append(vbCrLf)
+                Next
+            Next
+        End Sub
+    End Class
+
+    Public Class PartDoc
+        Inherits ModelDoc2
+
+        Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
+            MyBase.New(objApp, strTitle)
+            AddOriginFeatures()
+        End Sub
+
+        Friend Overrides ReadOnly Property Kind As String
+            Get
+                Return "part"
+            End Get
+        End Property
+    End Class
+
+    Public Class AssemblyDoc
+        Inherits ModelDoc2
+        Private ReadOnly m_colComponents As New List(Of String)
+
+        Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
+            MyBase.New(objApp, strTitle)
+            AddOriginFeatures()
+        End Sub
+
+        Friend Overrides ReadOnly Property Kind As String
+            Get
+                Return "assembly"
+            End Get
+        End Property
+
+        ''' Components are selected as "Name-1@Assembly".
+        Friend Overrides Function SelectItem(ByVal strName As String, ByVal strType As String, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal blnAppend As Boolean) As Boolean
+            If MyBase.SelectItem(strName, strType, x, y, z, blnAppend) Then Return True
+            Dim strComponent As String = strName.Split("@"c)(0)
+            Dim strPart As String = If(strName.Contains("@"), strName.Substring(strName.IndexOf("@"c) + 1), "")
+            For Each strHave As String In m_colComponents
+                If strName.StartsWith(strHave & "@", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(strComponent, strHave, StringComparison.OrdinalIgnoreCase) OrElse
+                   strPart.StartsWith(strHave & "@", StringComparison.OrdinalIgnoreCase) Then
+                    Selection.Selected.Add(strName)
+                    SelectedNames.Add(strName)
+                    Return True
+                End If
+            Next
+            Return False
+        End Function
+
+        ''' Inserts each file at its transform (16 numbers each); a missing file gives Nothing.
+        Public Function AddComponents(ByVal Names As Object, ByVal Transforms As Object) As Object
+            Dim strNames As Array = Names
+            Dim dblTransforms As Array = Transforms
+            Dim colAdded As New List(Of Object)
+            For i As Integer = 0 To strNames.Length - 1
+                Dim strFile As String = CStr(strNames.GetValue(i))
+                If Not File.Exists(strFile) Then Return Nothing
+                Dim strBase As String = Path.GetFileNameWithoutExtension(strFile)
+                Dim n As Integer = 1
+                While m_colComponents.Contains(strBase & "-" & n)
+                    n += 1
+                End While
+                m_colComponents.Add(strBase & "-" & n)
+                Dim colNumbers As New List(Of String)
+                If dblTransforms IsNot Nothing Then
+                    For j As Integer = i * 16 To Math.Min(i * 16 + 15, dblTransforms.Length - 1)
+                        colNumbers.Add(Fmt.N(CDbl(dblTransforms.GetValue(j))))
+                    Next
+                End If
+                AddFeature(strBase & "-" & n, "component", "file=" & strFile & " transform=[" & String.Join(",", colNumbers) & "]")
+                colAdded.Add(strBase & "-" & n)
+            Next
+            Return colAdded.ToArray()
+        End Function
+
+        Private Function MakeMate(ByVal intType As Integer, ByVal intAlign As Integer, ByVal blnFlip As Boolean, ByVal strValues As String, ByRef ErrorStatus As Integer) As Mate2
+            If SelectedNames.Count < 2 Then ErrorStatus = 2 : Return Nothing
+            ErrorStatus = 1
+            Dim strType As String = [Enum].GetName(GetType(swMateType_e), intType)
+            Dim objMate As New Mate2 With {.Flipped = blnFlip}
+            Dim objFeature As Feature = AddFeature(NextName("Mate"), "mate", If(strType, "type" & intType) & " align=" & intAlign & If(blnFlip, " flipped", "") & " " & strValues & " between " & SelectionText())
+            objFeature.SpecificFeature = objMate
+            Return objMate
+        End Function
+
+        Public Function AddMate(ByVal MateTypeFromEnum As Integer, ByVal AlignFromEnum As Integer, ByVal Flip As Boolean, ByVal Distance As Double, ByVal Angle As Double) As Object
+            Return MakeMate(MateTypeFromEnum, AlignFromEnum, Flip, "distance=" & Fmt.N(Distance) & " angle=" & Fmt.N(Angle), 0)
+        End Function
+
+        Public Function AddMate2(ByVal MateTypeFromEnum As Integer, ByVal AlignFromEnum As Integer, ByVal Flip As Boolean, ByVal Distance As Double,
+                                 ByVal DistanceAbsUpperLimit As Double, ByVal DistanceAbsLowerLimit As Double, ByVal GearRatioNumerator As Double,
+                                 ByVal GearRatioDenominator As Double, ByVal Angle As Double, ByVal AngleAbsUpperLimit As Double, ByVal AngleAbsLowerLimit As Double,
+                                 ByRef ErrorStatus As Integer) As Object
+            Return MakeMate(MateTypeFromEnum, AlignFromEnum, Flip, "distance=" & Fmt.N(Distance) & " ratio=" & Fmt.N(GearRatioNumerator) & ":" & Fmt.N(GearRatioDenominator) & " angle=" & Fmt.N(Angle), ErrorStatus)
+        End Function
+
+        Public Function AddMate3(ByVal MateTypeFromEnum As Integer, ByVal AlignFromEnum As Integer, ByVal Flip As Boolean, ByVal Distance As Double,
+                                 ByVal DistanceAbsUpperLimit As Double, ByVal DistanceAbsLowerLimit As Double, ByVal GearRatioNumerator As Double,
+                                 ByVal GearRatioDenominator As Double, ByVal Angle As Double, ByVal AngleAbsUpperLimit As Double, ByVal AngleAbsLowerLimit As Double,
+                                 ByVal ForPositioningOnly As Boolean, ByRef ErrorStatus As Integer) As Object
+            Return MakeMate(MateTypeFromEnum, AlignFromEnum, Flip, "distance=" & Fmt.N(Distance) & " ratio=" & Fmt.N(GearRatioNumerator) & ":" & Fmt.N(GearRatioDenominator) & " angle=" & Fmt.N(Angle), ErrorStatus)
+        End Function
+
+        Private m_strEditing As String = ""
+
+        Public Sub EditAssembly()
+            m_strEditing = ""
+        End Sub
+
+        ''' Edits the selected component in place.
+        Public Function EditPart() As Integer
+            m_strEditing = SelectionText()
+            Return 0
+        End Function
+
+        ''' Cuts the selected components out of the part being edited.
+        Public Sub InsertCavity4(ByVal ScaleFactor_x As Double, ByVal ScaleFactor_y As Double, ByVal ScaleFactor_z As Double, ByVal IsUniform As Boolean, ByVal ScaleType As Integer, ByVal KeepPieceIndex As Integer)
+            AddFeature(NextName("Cavity"), "cavity", "in " & m_strEditing & " of " & SelectionText())
+        End Sub
+
+        Public Sub BreakAllExternalReferences()
+            AddFeature(NextName("BreakReferences"), "break-references", m_strEditing)
+        End Sub
+    End Class
+
+    Public Class DrawingDoc
+        Inherits ModelDoc2
+        Private ReadOnly m_colNotes As New List(Of String)
+        Private ReadOnly m_colTables As New List(Of TableAnnotation)
+        Public ReadOnly Property ActiveDrawingView As New View()
+
+        Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
+            MyBase.New(objApp, strTitle)
+        End Sub
+
+        Friend Overrides ReadOnly Property Kind As String
+            Get
+                Return "drawing"
+            End Get
+        End Property
+
+        Public Function InsertNewNote3(ByVal Text As String, ByVal NoLeader As Boolean, ByVal BentLeader As Boolean, ByVal ArrowStyle As Short, ByVal LeaderSide As Short,
+                                       ByVal Angle As Double, ByVal BalloonStyle As Short, ByVal BalloonFit As Short, ByVal SmartArrow As Short) As Object
+            m_colNotes.Add(Text)
+            Return Text
+        End Function
+
+        Public Function InsertTableAnnotation2(ByVal UseAnchorPoint As Boolean, ByVal X As Double, ByVal Y As Double, ByVal AnchorType As Integer,
+                                               ByVal TableTemplate As String, ByVal Rows As Integer, ByVal Columns As Integer) As TableAnnotation
+            Dim objTable As New TableAnnotation(Rows, Columns)
+            m_colTables.Add(objTable)
+            Return objTable
+        End Function
+
+        Friend Overrides Sub WriteText(ByVal sb As StringBuilder)
+            For Each strNote As String In m_colNotes
+                sb.Append("note ").Append(strNote.Replace(vbCrLf, " | ").Replace(vbLf, " | ")).Append(vbCrLf)
+            Next
+            For Each objTable As TableAnnotation In m_colTables
+                sb.Append(objTable.Text()).Append(vbCrLf)
+            Next
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,562 @@
+' Stand-in for the SolidWorks API (namespaces SldWorks and SwConst): only the types and members this program calls.
+' Not the real product. It keeps what the program makes (documents, sketches with their segments and dimensions,
+' reference planes and axes, features, parameters, configurations with custom properties, components and mates) and
+' SaveAs2 / SaveSilent write it out as plain text, one line per item. OpenDoc6/OpenDoc7 of a missing file fail;
+' of an existing file they read back parameters ("parameter NAME=VALUE" lines), as far as the program needs.
+Imports System.Collections.Generic
+Imports System.Globalization
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports System.Text
+
+Namespace SwConst
+
+    Public Enum swDocumentTypes_e
+        swDocNONE = 0
+        swDocPART = 1
+        swDocASSEMBLY = 2
+        swDocDRAWING = 3
+    End Enum
+
+    Public Enum swUserPreferenceToggle_e
+        swInputDimValOnCreate = 10
+        swFullyConstrainedSketchMode = 131
+    End Enum
+
+    Public Enum swRefPlaneReferenceConstraint_e
+        swRefPlaneReferenceConstraint_Distance = 8
+    End Enum
+
+    Public Enum swConfigurationOptions2_e
+        swConfigOption_LinkToParent = 8
+    End Enum
+
+End Namespace
+
+Namespace SldWorks
+
+    ''' The mate kinds, under the names the program writes.
+    Public Enum swMateType_e
+        swMateCOINCIDENT = 0
+        swMateDISTANCE = 5
+        swMateANGLE = 6
+        swMateGEAR = 10
+    End Enum
+
+    Public Enum swMateAlign_e
+        swMateALIGN_ALIGNED = 0
+        swMateALIGN_ANTI_ALIGNED = 1
+    End Enum
+
+    ''' The application. ProgId "SldWorks.Application"; the numbered ProgIds are the subclasses below.
+    <ProgId("SldWorks.Application")>
+    Public Class SldWorks
+        Public Property Visible As Boolean
+        Public Property CommandInProgress As Boolean
+        Friend ReadOnly Docs As New List(Of ModelDoc2)
+        Friend Active As ModelDoc2
+        Private ReadOnly m_colToggles As New Dictionary(Of Integer, Boolean)
+        Private m_intMade As Integer
+
+        ''' The release asked for by the ProgId ("25.0.0" for SldWorks.Application.25); the plain ProgId names none.
+        Public Overridable Function RevisionNumber() As String
+            Return "0.0.0"
+        End Function
+
+        Public ReadOnly Property ActiveDoc As ModelDoc2
+            Get
+                Return Active
+            End Get
+        End Property
+
+        Public ReadOnly Property IActiveDoc2 As ModelDoc2
+            Get
+                Return Active
+            End Get
+        End Property
+
+        Public Function GetUserPreferenceToggle(ByVal UserPreferenceToggle As Integer) As Boolean
+            Dim blnValue As Boolean = False
+            m_colToggles.TryGetValue(UserPreferenceToggle, blnValue)
+            Return blnValue
+        End Function
+
+        Public Sub SetUserPreferenceToggle(ByVal UserPreferenceValue As Integer, ByVal OnFlag As Boolean)
+            m_colToggles(UserPreferenceValue) = OnFlag
+        End Sub
+
+        Public Sub DocumentVisible(ByVal Visible As Boolean, ByVal Type As Integer)
+        End Sub
+
+        ''' The stand-in's templates are named by kind: "part template", "assembly template", "drawing template".
+        Public Function GetDocumentTemplate(ByVal Mode As Integer, ByVal TemplateName As String, ByVal PaperSize As Integer, ByVal Width As Double, ByVal Height As Double) As String
+            If TemplateName <> "" Then Return TemplateName
+            Select Case Mode
+                Case 2 : Return "assembly template"
+                Case 3 : Return "drawing template"
+                Case Else : Return "part template"
+            End Select
+        End Function
+
+        Public Function NewDocument(ByVal TemplateName As String, ByVal PaperSize As Integer, ByVal Width As Double, ByVal Height As Double) As Object
+            m_intMade += 1
+            Dim objDoc As ModelDoc2
+            Select Case True
+                Case TemplateName.ToLowerInvariant().Contains("assembly") OrElse TemplateName.ToLowerInvariant().EndsWith(".asmdot")
+                    objDoc = New AssemblyDoc(Me, "Assem" & m_intMade)
+                Case TemplateName.ToLowerInvariant().Contains("drawing") OrElse TemplateName.ToLowerInvariant().EndsWith(".drwdot")
+                    objDoc = New DrawingDoc(Me, "Draw" & m_intMade)
+                Case Else
+                    objDoc = New PartDoc(Me, "Part" & m_intMade)
+            End Select
+            Docs.Add(objDoc)
+            Active = objDoc
+            Return objDoc
+        End Function
+
+        ''' Opens a file; a missing file gives Nothing and sets Errors (2 = file not found), as SolidWorks does.
+        Public Function OpenDoc6(ByVal FileName As String, ByVal Type As Integer, ByVal Options As Integer, ByVal Configuration As String, ByRef Errors As Integer, ByRef Warnings As Integer) As ModelDoc2
+            Warnings = 0
+            Dim objDoc As ModelDoc2 = Find(FileName)
+            If objDoc Is Nothing Then
+                If Not File.Exists(FileName) Then Errors = 2 : Return Nothing
+                Select Case Type
+                    Case SwConst.swDocumentTypes_e.swDocASSEMBLY : objDoc = New AssemblyDoc(Me, Path.GetFileNameWithoutExtension(FileName))
+                    Case SwConst.swDocumentTypes_e.swDocDRAWING : objDoc = New DrawingDoc(Me, Path.GetFileNameWithoutExtension(FileName))
+                    Case Else : objDoc = New PartDoc(Me, Path.GetFileNameWithoutExtension(FileName))
+                End Select
+                objDoc.FilePath = FileName
+                objDoc.ReadText(File.ReadAllLines(FileName))
+                Docs.Add(objDoc)
+            End If
+            Errors = 0
+            Active = objDoc
+            Return objDoc
+        End Function
+
+        Public Function GetOpenDocSpec(ByVal FileName As String) As DocumentSpecification
+            Return New DocumentSpecification With {.FileName = FileName}
+        End Function
+
+        Public Function OpenDoc7(ByVal Specification As DocumentSpecification) As ModelDoc2
+            Dim intErrors, intWarnings As Integer
+            Dim objDoc As ModelDoc2 = OpenDoc6(Specification.FileName, Specification.DocumentType, 0, "", intErrors, intWarnings)
+            Specification.Error = intErrors
+            Return objDoc
+        End Function
+
+        ''' Makes an open document active, found by title or path; Nothing (Errors 1) when none is open.
+        Public Function ActivateDoc2(ByVal Name As String, ByVal Silent As Boolean, ByRef Errors As Integer) As Object
+            Dim objDoc As ModelDoc2 = Find(Name)
+            If objDoc Is Nothing Then Errors = 1 : Return Nothing
+            Errors = 0
+            Active = objDoc
+            Return objDoc
+        End Function
+
+        Public Sub CloseDoc(ByVal Name As String)
+            Dim objDoc As ModelDoc2 = Find(Name)
+            If objDoc Is Nothing Then Return
+            Docs.Remove(objDoc)
+            If Active Is objDoc Then Active = If(Docs.Count > 0, Docs(Docs.Count - 1), Nothing)
+        End Sub
+
+        Private Function Find(ByVal strName As String) As ModelDoc2
+            For Each objDoc As ModelDoc2 In Docs
+                If String.Equals(objDoc.FilePath, strName, StringComparison.OrdinalIgnoreCase) OrElse
+                   String.Equals(objDoc.Title, strName, StringComparison.OrdinalIgnoreCase) OrElse
+                   String.Equals(objDoc.Title, Path.GetFileNameWithoutExtension(strName), StringComparison.OrdinalIgnoreCase) Then Return objDoc
+            Next
+            Return Nothing
+        End Function
+
+        Public Function GetMathUtility() As MathUtility
+            Return New MathUtility()
+        End Function
+    End Class
+
+    <ProgId("SldWorks.Application.14")> Public Class SldWorks14 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "14.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.17")> Public Class SldWorks17 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "17.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.18")> Public Class SldWorks18 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "18.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.19")> Public Class SldWorks19 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "19.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.20")> Public Class SldWorks20 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "20.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.21")> Public Class SldWorks21 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "21.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.22")> Public Class SldWorks22 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "22.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.23")> Public Class SldWorks23 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "23.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.24")> Public Class SldWorks24 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "24.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.25")> Public Class SldWorks25 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "25.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.26")> Public Class SldWorks26 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "26.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.27")> Public Class SldWorks27 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "27.0.0"
+        End Function
+    End Class
+    <ProgId("SldWorks.Application.28")> Public Class SldWorks28 : Inherits SldWorks
+        Public Overrides Function RevisionNumber() As String
+            Return "28.0.0"
+        End Function
+    End Class
+
+    Public Class DocumentSpecification
+        Public Property FileName As String
+        Public Property DocumentType As Integer = SwConst.swDocumentTypes_e.swDocPART
+        Public Property Silent As Boolean
+        Public Property ViewOnly As Boolean
+        Public Property [Error] As Integer
+    End Class
+
+    Public Class MathUtility
+        Public Function CreatePoint(ByVal ArrayDataIn As Object) As MathPoint
+            Dim a As Array = ArrayDataIn
+            Return New MathPoint(CDbl(a.GetValue(0)), CDbl(a.GetValue(1)), CDbl(a.GetValue(2)))
+        End Function
+    End Class
+
+    Public Class MathPoint
+        Private ReadOnly m_dbl() As Double
+
+        Friend Sub New(ByVal x As Double, ByVal y As Double, ByVal z As Double)
+            m_dbl = {x, y, z}
+        End Sub
+
+        Public ReadOnly Property ArrayData As Object
+            Get
+                Return m_dbl.Clone()
+            End Get
+        End Property
+
+        Public Function MultiplyTransform(ByVal Transform As MathTransform) As MathPoint
+            Dim r() As Double = Transform.Apply(m_dbl)
+            Return New MathPoint(r(0), r(1), r(2))
+        End Function
+    End Class
+
+    ''' A rotation (rows R) and a translation T: p' = R p + T.
+    Public Class MathTransform
+        Friend R(,) As Double = {{1, 0, 0}, {0, 1, 0}, {0, 0, 1}}
+        Friend T() As Double = {0, 0, 0}
+
+        Friend Function Apply(ByVal p() As Double) As Double()
+            Dim r2(2) As Double
+            For i As Integer = 0 To 2
+                r2(i) = R(i, 0) * p(0) + R(i, 1) * p(1) + R(i, 2) * p(2) + T(i)
+            Next
+            Return r2
+        End Function
+    End Class
+
+    Public Class ModelView
+        Public Property FrameState As Integer
+    End Class
+
+    ''' A feature of the tree: planes, axes, sketches, mates and the rest, one text line each.
+    Public Class Feature
+        Public Property Name As String
+        Friend Kind As String
+        Friend Detail As String
+        Friend Owner As ModelDoc2
+        Friend Visible As Boolean = True
+        Friend SpecificFeature As Object
+
+        Public Function GetNextFeature() As Feature
+            Dim i As Integer = Owner.Features.IndexOf(Me)
+            If i < 0 OrElse i + 1 >= Owner.Features.Count Then Return Nothing
+            Return Owner.Features(i + 1)
+        End Function
+
+        Public Function GetSpecificFeature2() As Object
+            Return SpecificFeature
+        End Function
+
+        Friend Function Text() As String
+            Return "feature " & Name & " " & Kind & If(Detail = "", "", " " & Detail) & If(Visible, "", " hidden")
+        End Function
+    End Class
+
+    Public Class Mate2
+        Public Property Flipped As Boolean
+        Friend Text As String
+    End Class
+
+    Public Class RackPinionMateFeatureData
+        Public Property DiameterType As Integer
+        Public Property DiameterVal As Double
+        Public Property Reverse As Boolean
+    End Class
+
+    ''' A dimension or other named value ("D1@Sketch1"); SystemValue is in metres or radians.
+    Public Class Dimension
+        Friend Name As String
+        Public Property SystemValue As Double
+    End Class
+
+    Public Class Annotation
+        Private ReadOnly m_objDim As Dimension
+        Private ReadOnly m_objOwner As ModelDoc2
+
+        Friend Sub New(ByVal objOwner As ModelDoc2, ByVal objDim As Dimension)
+            m_objOwner = objOwner
+            m_objDim = objDim
+        End Sub
+
+        ''' Renames the dimension: "D1@Sketch1" becomes "NEWNAME@Sketch1".
+        Public Function SetName(ByVal Name As String) As Boolean
+            Dim strOld As String = m_objDim.Name
+            Dim intAt As Integer = strOld.IndexOf("@"c)
+            Dim strNew As String = Name & If(intAt < 0, "", strOld.Substring(intAt))
+            If m_objOwner.Parameters.ContainsKey(strNew) Then Return False
+            m_objOwner.Parameters.Remove(strOld)
+            m_objDim.Name = strNew
+            m_objOwner.Parameters(strNew) = m_objDim
+            Return True
+        End Function
+    End Class
+
+    Public Class DisplayDimension
+        Private ReadOnly m_objAnnotation As Annotation
+
+        Friend Sub New(ByVal objAnnotation As Annotation)
+            m_objAnnotation = objAnnotation
+        End Sub
+
+        Public Function GetAnnotation() As Annotation
+            Return m_objAnnotation
+        End Function
+    End Class
+
+    Public Class SelectData
+    End Class
+
+    Public Class SelectionMgr
+        Friend ReadOnly Selected As New List(Of Object)
+
+        Public Function CreateSelectData() As SelectData
+            Return New SelectData()
+        End Function
+
+        Public Function GetSelectedObjectCount() As Integer
+            Return Selected.Count
+        End Function
+
+        Public Function GetSelectedObject2(ByVal Index As Integer) As Object
+            If Index < 1 OrElse Index > Selected.Count Then Return Nothing
+            Return Selected(Index - 1)
+        End Function
+    End Class
+
+    Public Class ModelDocExtension
+        Private ReadOnly m_objDoc As ModelDoc
+
+        Friend Sub New(ByVal objDoc As ModelDoc)
+            m_objDoc = objDoc
+        End Sub
+
+        Public Function SelectByID2(ByVal Name As String, ByVal Type As String, ByVal X As Double, ByVal Y As Double, ByVal Z As Double,
+                                    ByVal Append As Boolean, ByVal Mark As Integer, ByVal Callout As Object, ByVal SelectOption As Integer) As Boolean
+            Return m_objDoc.SelectItem(Name, Type, X, Y, Z, Append)
+        End Function
+    End Class
+
+    Public Class FeatureManager
+        Private ReadOnly m_objDoc As ModelDoc
+
+        Friend Sub New(ByVal objDoc As ModelDoc)
+            m_objDoc = objDoc
+        End Sub
+
+        ''' A plane at a distance from the selected plane.
+        Public Function InsertRefPlane(ByVal FirstConstraint As Integer, ByVal FirstConstraintAngleOrDistance As Double, ByVal SecondConstraint As Integer,
+                                       ByVal SecondConstraintAngleOrDistance As Double, ByVal ThirdConstraint As Integer, ByVal ThirdConstraintAngleOrDistance As Double) As Object
+            Return CType(m_objDoc, ModelDoc2).AddRefPlane("distance=" & Fmt.N(FirstConstraintAngleOrDistance))
+        End Function
+    End Class
+
+    Public Class CustomPropertyManager
+        Friend ReadOnly Values As New List(Of KeyValuePair(Of String, String))
+
+        ''' Adds a property (type 30 text, 5 number, 11 yes/no); 1 when the name exists already.
+        Public Function Add2(ByVal FieldName As String, ByVal FieldType As Integer, ByVal FieldValue As String) As Integer
+            If Values.Exists(Function(p) String.Equals(p.Key, FieldName, StringComparison.OrdinalIgnoreCase)) Then Return 1
+            Values.Add(New KeyValuePair(Of String, String)(FieldName, FieldValue))
+            Return 0
+        End Function
+
+        Public Function [Set](ByVal FieldName As String, ByVal FieldValue As String) As Integer
+            Dim i As Integer = Values.FindIndex(Function(p) String.Equals(p.Key, FieldName, StringComparison.OrdinalIgnoreCase))
+            If i < 0 Then Return 1
+            Values(i) = New KeyValuePair(Of String, String)(Values(i).Key, FieldValue)
+            Return 0
+        End Function
+    End Class
+
+    Public Class Configuration
+        Public Property Name As String
+        Friend Comment As String
+        Friend Parent As String
+        Public ReadOnly Property CustomPropertyManager As New CustomPropertyManager()
+    End Class
+
+    Public Class ConfigurationManager
+        Friend ReadOnly Items As New List(Of Configuration)
+        Public Property ActiveConfiguration As Configuration
+
+        Friend Sub New()
+            ActiveConfiguration = New Configuration With {.Name = "Default"}
+            Items.Add(ActiveConfiguration)
+        End Sub
+
+        ''' Adds a configuration and makes it active; Nothing when the name is taken.
+        Public Function AddConfiguration(ByVal Name As String, ByVal Comment As String, ByVal AlternateName As String, ByVal Options As Integer,
+                                         ByVal ParentConfigName As String, ByVal Description As String) As Configuration
+            If Items.Exists(Function(c) c.Name = Name) Then Return Nothing
+            Dim objConfig As New Configuration With {.Name = Name, .Comment = Comment, .Parent = ParentConfigName}
+            Items.Add(objConfig)
+            ActiveConfiguration = objConfig
+            Return objConfig
+        End Function
+    End Class
+
+    ''' A 2D or 3D sketch and its segments.
+    Public Class Sketch
+        Friend Name As String
+        Friend Is3D As Boolean
+        Friend ReadOnly Segments As New List(Of String)
+        Friend Plane As String = ""
+
+        ''' Sketch coordinates here are model coordinates: the identity transform.
+        Public ReadOnly Property ModelToSketchTransform As MathTransform
+            Get
+                Return New MathTransform()
+            End Get
+        End Property
+    End Class
+
+    Public Class SketchSegment
+        Friend ReadOnly Sketch As Sketch
+        Friend ReadOnly Index As Integer
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
+            Sketch = objSketch
+            Index = intIndex
+        End Sub
+
+        Public Property ConstructionGeometry As Boolean
+            Get
+                Return Sketch.Segments(Index).EndsWith(" construction")
+            End Get
+            Set(ByVal value As Boolean)
+                Dim strText As String = Sketch.Segments(Index).Replace(" construction", "")
+                Sketch.Segments(Index) = strText & If(value, " construction", "")
+            End Set
+        End Property
+    End Class
+
+    Public Class SketchLine
+        Inherits SketchSegment
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
+            MyBase.New(objSketch, intIndex)
+        End Sub
+    End Class
+
+    Public Class SketchPoint
+        Friend X As Double, Y As Double, Z As Double
+        Friend Owner As ModelDoc2
+
+        Public Function Select4(ByVal Append As Boolean, ByVal Data As SelectData) As Boolean
+            If Not Append Then Owner.Selection.Selected.Clear()
+            Owner.Selection.Selected.Add(Me)
+            Return True
+        End Function
+    End Class
+
+    Public Class View
+        Public Property Name As String = "Drawing View1"
+    End Class
+
+    Public Class TableAnnotation
+        Private ReadOnly m_strCells(,) As String
+        Public Property BorderLineWeight As Integer
+        Public Property TextHorizontalJustification As Integer
+
+        Friend Sub New(ByVal intRows As Integer, ByVal intColumns As Integer)
+            ReDim m_strCells(Math.Max(intRows, 1) - 1, Math.Max(intColumns, 1) - 1)
+        End Sub
+
+        Default Public Property Item(ByVal Row As Integer, ByVal Column As Integer) As String
+            Get
+                Return m_strCells(Row, Column)
+            End Get
+            Set(ByVal value As String)
+                m_strCells(Row, Column) = value
+            End Set
+        End Property
+
+        Friend Function Text() As String
+            Dim sb As New StringBuilder("table rows=" & (m_strCells.GetUpperBound(0) + 1) & " columns=" & (m_strCells.GetUpperBound(1) + 1))
+            For r As Integer = 0 To m_strCells.GetUpperBound(0)
+                Dim colCells As New List(Of String)
+                For c As Integer = 0 To m_strCells.GetUpperBound(1)
+                    colCells.Add(If(m_strCells(r, c), ""))
+                Next
+                sb.Append(vbCrLf).Append("  ").Append(String.Join(vbTab, colCells))
+            Next
+            Return sb.ToString()
+        End Function
+    End Class
+
+    Friend Module Fmt
+        Friend Function N(ByVal dbl As Double) As String
+            Return Math.Round(dbl, 9).ToString("0.#########", CultureInfo.InvariantCulture)
+        End Function
+
+        Friend Function P3(ByVal x As Double, ByVal y As Double, ByVal z As Double) As String
+            Return "(" & N(x) & "," & N(y) & "," & N(z) & ")"
+        End Function
+    End Module
+
+End Namespace
