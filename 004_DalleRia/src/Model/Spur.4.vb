@@ -1,0 +1,435 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.ComponentModel
+Imports System.Math
+
+' Tooth outline, face-gear sections and the CAD recipe of the spur.
+Partial Public Class Spur
+
+    <NonSerialized>
+    Private m_blnDBMinimum As Boolean
+    <NonSerialized>
+    Private m_blnDBPreview As Boolean
+
+#Region " Tooth outline "
+
+    ''' <summary>
+    ''' One tooth space as flat x, y pairs (CreateToothArray layout; racks and face gears: the
+    ''' five-point rack layout). blnMinimum uses the smallest tooth thickness, blnPreview keeps the
+    ''' point count low for the screen. Rebuilt when Recalculate is set or the arguments change.
+    ''' </summary>
+    <Browsable(False)>
+    Public ReadOnly Property myDB(Optional ByVal blnMinimum As Boolean = False, Optional ByVal blnPreview As Boolean = False) As Double()
+        Get
+            If m_dblDB Is Nothing OrElse m_dblDB.Length < 10 OrElse Recalculate OrElse
+               blnMinimum <> m_blnDBMinimum OrElse blnPreview <> m_blnDBPreview Then
+                CreateToothArray(Me, m_dblDB, False, 0.0F, 0.0#, blnMinimum, IsGenerated, blnPreview)
+                m_blnDBMinimum = blnMinimum
+                m_blnDBPreview = blnPreview
+                Recalculate = False
+            End If
+            Return m_dblDB
+        End Get
+    End Property
+
+    ''' <summary>External hobbed/full-fillet teeth get the generated (trochoid) root; shaped and internal teeth a circular fillet.</summary>
+    Private ReadOnly Property IsGenerated() As Boolean
+        Get
+            Return m_intKind = ExternalInternalRack.External And m_intManufacturingMethod <> ManufacturingMethod.Shaping
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Closed tooth-space sketch: the outline as a fit-point spline and the tip-circle arc that
+    ''' closes it. dblFlankOffset thins each flank (crowning sections).
+    ''' </summary>
+    Private Function colToothEntities(ByVal dblFlankOffset As Double) As Collection
+        Dim F As New Collection
+        Dim db() As Double = Nothing
+        CreateToothArray(Me, db, False, 0.0F, dblFlankOffset, False, IsGenerated, False)
+        If db Is Nothing OrElse db.Length < 4 Then Return F
+        Dim Sp1 As New SplineCI
+        Sp1.DB = db
+        Sp1.Is2d = True
+        Sp1.Construction = False
+        If Default1.objOptions.Constrain_Involute_Sketch Then
+            Sp1.Restraint(0) = EntitiesCI.Restraints.Fixed
+        Else
+            Sp1.Restraint(0) = EntitiesCI.Restraints.None
+        End If
+        F.Add(Sp1)
+        Dim A1 As New ArcByCSECI
+        With A1
+            .Xs = db(db.Length - 2)
+            .Ys = db(db.Length - 1)
+            .Xe = db(0)
+            .Ye = db(1)
+            .Xc = 0
+            .Yc = 0
+            .Direction = 1
+            .DimOrient(0) = EntitiesCI.DimensionOrient.Concentric
+            .DimensionPartner(0) = 0
+            If m_intKind = ExternalInternalRack.Internal Then
+                .Layer = "MinorDia"
+            Else
+                .Layer = "MajorDia"
+            End If
+        End With
+        F.Add(A1)
+        Return F
+    End Function
+
+    Private Function NewLine(ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double) As LineCI
+        Dim L As New LineCI
+        L.Xs = xs : L.Ys = ys : L.Xe = xe : L.Ye = ye
+        Return L
+    End Function
+
+    ''' <summary>Blank profile for the base revolve (x along the axis, y radius).</summary>
+    Private Function colRevolveEntities() As Collection
+        Dim F As New Collection
+        Dim x1 As Double = -dblFaceWidth / 2, x2 As Double = dblFaceWidth / 2
+        Dim y1, y2 As Double
+        If m_intKind = ExternalInternalRack.Internal Then
+            y1 = dblMinorDiameter / 2
+            y2 = dblBlankOD / 2
+        Else
+            y1 = 0
+            y2 = dblMajorDiameter / 2
+        End If
+        Dim L1 As LineCI = NewLine(x1, y1, x2, y1)
+        L1.Restraint(0) = EntitiesCI.Restraints.Horizontal
+        F.Add(L1)
+        Dim L2 As LineCI = NewLine(x2, y1, x2, y2)
+        L2.Restraint(0) = EntitiesCI.Restraints.Vertical
+        F.Add(L2)
+        Dim L3 As LineCI = NewLine(x2, y2, x1, y2)
+        L3.Restraint(0) = EntitiesCI.Restraints.Horizontal
+        L3.DimOrient(0) = EntitiesCI.DimensionOrient.Diameter
+        L3.DimensionPartner(0) = -1
+        L3.DimensionName(0) = If(m_intKind = ExternalInternalRack.Internal, "BlankOD", "MajorDiameter")
+        L3.DimX(0) = 0
+        L3.DimY(0) = y2 * 1.1
+        F.Add(L3)
+        Dim L4 As LineCI = NewLine(x1, y2, x1, y1)
+        L4.Restraint(0) = EntitiesCI.Restraints.Vertical
+        L4.DimOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+        L4.DimensionPartner(0) = 2
+        L4.DimensionName(0) = "FaceWidth"
+        L4.DimX(0) = 0
+        L4.DimY(0) = y2 * 1.2
+        F.Add(L4)
+        Return F
+    End Function
+
+#End Region
+
+#Region " Face gear "
+
+    ''' <summary>
+    ''' Section of a face-gear tooth at dblZ from the inner (pitch) radius, as lines with x across the
+    ''' tooth (arc length) and y along the axis (pitch plane 0, tip at dblAddendum). The mate pinion
+    ''' (intFaceGearMateTeeth) acts there like a rack of pressure angle cos α_R = R₀·cos α₀/R, and the
+    ''' space equals the pinion tooth thickness on its radius r = R·z₁/z₂ (plus backlash).
+    ''' blnSpace = False: the tooth (root, flank, tip, flank, root; callers skip the first line);
+    ''' True: the closed space between two teeth, reaching past the tips, for the CAD cut.
+    ''' </summary>
+    Public Function colFaceGearSketchEntities(ByVal dblZ As Double, ByVal dblAddendum As Double, ByVal blnSpace As Boolean) As Collection
+        Dim F As New Collection
+        Dim z2 As Integer = intNumberOfTeeth
+        Dim z1 As Integer = Max(1, m_intFaceGearMateTeeth)
+        Dim m As Double = dblCirclePitch / PI
+        Dim R0 As Double = dblPitchDiameter / 2
+        Dim R As Double = R0 + dblZ
+        Dim a0 As Double = AlphaT
+        Dim ca As Double = R0 * Cos(a0) / R
+        If ca > 1 Then ca = 1
+        Dim aR As Double = Acos(ca)
+        Dim r1 As Double = z1 * m / 2
+        Dim rr As Double = R * z1 / z2
+        Dim s1 As Double = 2 * rr * ((PI * m / 2) / (2 * r1) + (Tan(a0) - a0) - (Tan(aR) - aR))
+        Dim p As Double = 2 * PI * R / z2
+        Dim s2 As Double = p - s1 - dblBacklash
+        Dim t As Double = Tan(aR)
+        Dim ha As Double = dblAddendum
+        Dim hf As Double = dblDedendum
+        If blnSpace Then
+            Dim top As Double = ha + 0.5 * m
+            Dim wTop As Double = p / 2 - s2 / 2 + top * t
+            Dim wRoot As Double = Max(0, p / 2 - s2 / 2 - hf * t)
+            F.Add(NewLine(-wTop, top, -wRoot, -hf))
+            F.Add(NewLine(-wRoot, -hf, wRoot, -hf))
+            F.Add(NewLine(wRoot, -hf, wTop, top))
+            F.Add(NewLine(wTop, top, -wTop, top))
+            Return F
+        End If
+        Dim halfRoot As Double = Min(p / 2, s2 / 2 + hf * t)
+        Dim halfTip As Double = Max(0, s2 / 2 - ha * t)
+        ' A pointed tooth ends where the flanks meet.
+        Dim yTip As Double = ha
+        If s2 / 2 - ha * t < 0 And t > 0 Then yTip = s2 / 2 / t
+        F.Add(NewLine(-p / 2, -hf, -halfRoot, -hf))
+        F.Add(NewLine(-halfRoot, -hf, -halfTip, yTip))
+        F.Add(NewLine(-halfTip, yTip, halfTip, yTip))
+        F.Add(NewLine(halfTip, yTip, halfRoot, -hf))
+        F.Add(NewLine(halfRoot, -hf, p / 2, -hf))
+        Return F
+    End Function
+
+#End Region
+
+#Region " CAD recipe "
+
+    ''' <summary>
+    ''' CAD recipe: revolved blank, tooth-space cut (straight extrude; helical sweep along the lead;
+    ''' loft through the crowning sections) patterned around the axis, hubs, bore and keyway. Racks
+    ''' are an extruded bar with a linear pattern of spaces.
+    ''' </summary>
+    <Browsable(False)>
+    Public ReadOnly Property PartCAD(Optional ByVal myAP As AssyPosition = Nothing, Optional ByVal blnForDXF As Boolean = False) As PartFeaturesALL
+        Get
+            Dim C As New PartFeaturesALL
+            C.Units = Units
+            C.PartName = strName
+            If m_intKind = ExternalInternalRack.Rack Then
+                RackCAD(C)
+                Return C
+            End If
+
+            Dim L1 As New LineCI
+            L1.Xs = 0 : L1.Ys = 0 : L1.Xe = 1 : L1.Ye = 0
+            L1.Restraint(0) = EntitiesCI.Restraints.Fixed
+            L1.Construction = True
+
+            With C.SketchRevolveBase
+                .Name = strName
+                .SketchCI.Entities = colRevolveEntities()
+                .SketchCI.SketchName = "SketchRevolve" & strName
+                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+                .Axis = L1
+                .Degrees = 360
+                .IsCut = False
+            End With
+
+            With C.SketchExtrudeTooth
+                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+                .SketchCI.SketchName = "SketchTooth" & strName
+                .Name = "ToothExtrudeCut" & strName
+                .IsCut = True
+                .intSideSE = 2
+                .Offset = JoinedOffset(myAP)
+                If m_intKind = ExternalInternalRack.Face Then
+                    .SketchCI.Entities = colFaceGearSketchEntities(dblFaceWidth / 2, dblAddendum, True)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Top
+                    .Offset = dblPitchDiameter / 2 + dblFaceWidth / 2
+                    .Depth1 = dblFaceWidth / 2 + dblAddendum
+                    .Depth2 = dblFaceWidth / 2 + dblAddendum
+                Else
+                    .SketchCI.Entities = colToothEntities(0)
+                    ' A helical or sectionally crowned tooth is made by the sweep/loft below; the
+                    ' sketch stays for CreateToothEntitiesOnly and a zero extrude adds nothing.
+                    If isHelical Or intNumOfSketches > 1 Then
+                        .Depth1 = 0
+                        .Depth2 = 0
+                    Else
+                        .Depth1 = dblFaceWidth / 2
+                        .Depth2 = dblFaceWidth / 2
+                    End If
+                End If
+            End With
+
+            If isHelical And m_intKind <> ExternalInternalRack.Face Then
+                With C.HelicalGearTooth
+                    .SketchCI.Entities = colToothEntities(0)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+                    .SketchCI.SketchName = "SketchHelicalTooth" & strName
+                    .SketchName = "HelicalToothPlane" & strName
+                    .CutName = "HelicalToothCut" & strName
+                    .HelixName = "Helix" & strName
+                    .HelixPlaneName = "HelixPlane" & strName
+                    .IsCut = True
+                    .dblHelixDiameter = dblPitchDiameter
+                    .dblYc = 0
+                    .dblWormLead = dblLead
+                    ' Plane offset in inches: the sweep starts on one face and runs over the face width.
+                    .dblPlaneOffset = -dblFaceWidth / 2 / Inch
+                    .StartPlane = PartFeaturesALL.PlanesCI.Front
+                    .ToothStartPlane = PartFeaturesALL.PlanesCI.Front
+                    .Clockwise = (m_intHelixDirection = HelixDirection.Right_Hand)
+                    .Reversed = False
+                    .FlipPlaneDirection = False
+                End With
+            ElseIf intNumOfSketches > 1 And m_intKind <> ExternalInternalRack.Face Then
+                With C.SketchLoftTooth
+                    .Name = "CrownedToothLoft" & strName
+                    .IsCut = True
+                    .Offsetplane = PartFeaturesALL.PlanesCI.Front
+                    .intSketches = intNumOfSketches
+                    For i As Integer = 1 To intNumOfSketches
+                        Dim S As New SketchCI
+                        S.Entities = colToothEntities(CrowningOffset(i))
+                        S.Plane = PartFeaturesALL.PlanesCI.Front
+                        S.SketchName = "CrownSection" & i.ToString & strName
+                        .Sketch(i - 1) = S
+                        .Offset(i - 1) = CrowningSectionZ(i) / Inch
+                    Next
+                End With
+            End If
+
+            With C.Pattern
+                .Name = "Pattern" & strName
+                .Plane = PartFeaturesALL.PlanesCI.Front
+                .PatternType = EntitiesCI.PatternType.Circular
+                .RepeatIncrement = 2 * PI / intNumberOfTeeth
+                .dblPatternRadius = dblPitchDiameter / 2
+                .TeethToPattern = intTeethToPattern
+                .blnGeoPattern = True
+            End With
+
+            If m_intKind = ExternalInternalRack.External Or m_intKind = ExternalInternalRack.Face Then
+                With C.HubRevolve1
+                    .SketchCI.Entities = colHubRevolveEntities(1, dblMidPlane)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+                    .SketchCI.SketchName = "HubSketchSide1"
+                    .Name = "HubRevolve1"
+                    .Degrees = 360
+                    .IsCut = Not (Length(1) > 0)
+                    .Axis = L1
+                End With
+                With C.HubRevolve2
+                    .SketchCI.Entities = colHubRevolveEntities(2, dblMidPlane)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+                    .SketchCI.SketchName = "HubSketchSide2"
+                    .Name = "HubRevolve2"
+                    .Degrees = 360
+                    .IsCut = Not (Length(2) > 0)
+                    .Axis = L1
+                End With
+                With C.TaperBoreRevolve
+                    .SketchCI.Entities = colBoreCutRevolveEntities(Me, 0)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+                    .SketchCI.SketchName = "BoreRevolveSketch"
+                    .Axis = L1
+                    .Degrees = 360
+                    .IsCut = True
+                    .Name = "BoreRevolveCut"
+                End With
+                C.objBore = GetChildBoreObject(Me)
+                With C.Keyway
+                    .SketchCI.Entities = colKeyway(Me, 0)
+                    .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+                    .SketchCI.SketchName = "KeywaySketch"
+                    .Name = "Keyway"
+                    .IsCut = True
+                End With
+            End If
+
+            ' Pitch circle for the gear mates of the assembly.
+            Dim Aux As New Collection
+            Dim A1 As New ArcByCSECI
+            With A1
+                .Xc = 0 : .Yc = 0
+                .Xs = dblPitchDiameter / 2 : .Ys = 0
+                .Xe = dblPitchDiameter / 2 : .Ye = 0
+                .Direction = 1
+                .Construction = True
+                .DimOrient(0) = EntitiesCI.DimensionOrient.Diameter
+                .DimensionName(0) = "PitchDiameter"
+                .DimX(0) = dblPitchDiameter / 4
+                .DimY(0) = dblPitchDiameter / 4
+            End With
+            Aux.Add(A1)
+            With C.AuxiliarySketch
+                .SketchCI.Entities = Aux
+                .SketchCI.SketchName = "AuxiliarySketch" & strName
+                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+                .Depth1 = 0
+                .Depth2 = 0
+            End With
+            Return C
+        End Get
+    End Property
+
+    ''' <summary>Sketch-plane offset of the tooth cut of a part joined to another (mid planes stacked).</summary>
+    Private Function JoinedOffset(ByVal myAP As AssyPosition) As Double
+        If myAP Is Nothing Then Return 0
+        If Not (myAP.intMateType = MateType.Joined_Part_Side_1 Or myAP.intMateType = MateType.Joined_Part_Side_2) Then Return 0
+        Dim child As Object = myAP.objComponent
+        If child Is Nothing OrElse child Is Me Then Return 0
+        Dim d As Double = Me.dblMidPlane + child.dblMidPlane / child.Inch * Me.Inch
+        If myAP.intMateType = MateType.Joined_Part_Side_2 Then d = -d
+        Return d
+    End Function
+
+    ''' <summary>Rack: bar from the tip line to the back, one space cut repeated every circular pitch.</summary>
+    Private Sub RackCAD(ByVal C As PartFeaturesALL)
+        Dim p As Double = dblCirclePitch
+        Dim z As Integer = intNumberOfTeeth
+        Dim ha As Double = dblAddendum, hf As Double = dblDedendum
+        Dim t As Double = Tan(AlphaT)
+        Dim s As Double = dblToothThicknessMaximum
+        Dim xBack As Double = dblPitchDepthRack
+        Dim y0 As Double = -p / 2, y1 As Double = (z - 0.5) * p
+        Dim B As New Collection
+        B.Add(NewLine(-ha, y0, xBack, y0))
+        B.Add(NewLine(xBack, y0, xBack, y1))
+        B.Add(NewLine(xBack, y1, -ha, y1))
+        B.Add(NewLine(-ha, y1, -ha, y0))
+        With C.SketchExtrudeBase
+            .SketchCI.Entities = B
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+            .SketchCI.SketchName = "SketchRackBar" & strName
+            .Name = "RackBar" & strName
+            .Depth1 = dblFaceWidth / 2
+            .Depth2 = dblFaceWidth / 2
+            .IsCut = False
+            .intSideSE = 2
+        End With
+        ' Space centred on y = −p/2, between the tooth on y = −p and the tooth on y = 0; it reaches
+        ' half a module past the tip line.
+        Dim e As Double = 0.5 * (p / PI)
+        Dim hTip As Double = s / 2 - ha * t
+        Dim hRoot As Double = s / 2 + hf * t
+        Dim yc As Double = -p / 2
+        Dim wTop As Double = p / 2 - hTip + e * t
+        Dim wRoot As Double = Max(0, p / 2 - hRoot)
+        Dim colSpace As New Collection
+        colSpace.Add(NewLine(-ha - e, yc - wTop, hf, yc - wRoot))
+        colSpace.Add(NewLine(hf, yc - wRoot, hf, yc + wRoot))
+        colSpace.Add(NewLine(hf, yc + wRoot, -ha - e, yc + wTop))
+        colSpace.Add(NewLine(-ha - e, yc + wTop, -ha - e, yc - wTop))
+        With C.SketchExtrudeTooth
+            .SketchCI.Entities = colSpace
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+            .SketchCI.SketchName = "SketchTooth" & strName
+            .Name = "ToothExtrudeCut" & strName
+            .Depth1 = dblFaceWidth / 2
+            .Depth2 = dblFaceWidth / 2
+            .IsCut = True
+            .intSideSE = 2
+        End With
+        If isHelical Then
+            With C.HelicalRackTooth
+                .SketchCI.Entities = colSpace
+                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+                .SketchName = "SketchHelicalRackTooth" & strName
+                .CutName = "HelicalRackToothCut" & strName
+                .IsCut = True
+                .dblHelixAngle = dblHelicalAngle
+                .dblHelixDepth = dblFaceWidth
+            End With
+        End If
+        With C.Pattern
+            .Name = "Pattern" & strName
+            .Plane = PartFeaturesALL.PlanesCI.Front
+            .PatternType = EntitiesCI.PatternType.Linear
+            .RepeatIncrement = p
+            .TeethToPattern = z + 1
+            .blnGeoPattern = True
+        End With
+    End Sub
+
+#End Region
+
+End Class
