@@ -163,11 +163,12 @@ Partial Module CadRoutines
     End Sub
 
     ''' <summary>
-    ''' Places the carrier plate file at the carrier position (Y and Z negated), scaled to CAD units.
+    ''' Places the carrier plate file at the carrier position, scaled to CAD units, the way CreateAll
+    ''' places the gears.
     ''' </summary>
     Public Function AddCarrierPlate(ByVal objCad As Object, ByVal objCadAssy As Object, ByVal myAP As AssyPosition, ByVal objPC As PlanetCarrier,
                                     ByVal myInstance As Integer, ByVal dblCadScaling As Double, ByRef strPathNameExt As String) As Object
-        Return AddComponentToAssembly(objCad, objCadAssy, strPathNameExt, "Default", myAP.dblX * dblCadScaling, -myAP.dblY * dblCadScaling, -myAP.dblZ * dblCadScaling, 0, "Z"c)
+        Return AddComponentToAssembly(objCad, objCadAssy, strPathNameExt, "Default", myAP.dblX * dblCadScaling, myAP.dblY * dblCadScaling, myAP.dblZ * dblCadScaling, 0, "Z"c)
     End Function
 
 #End Region

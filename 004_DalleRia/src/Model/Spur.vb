@@ -181,7 +181,6 @@ Partial Public Class Spur
     Private m_dblTorque As Double
     Private m_strNameComponent As String = ""
     Private m_objAnnotation As AnnotationSpur
-    <NonSerialized>
     Private m_blnVisible As Boolean = True
     <NonSerialized>
     Private m_blnUpdatingCenterDistance As Boolean
