@@ -24,7 +24,7 @@ Partial Module CadRoutines
     Public Sub ProcessCustomProperty(ByVal objComponent As Object, ByVal objCadPart As Object, ByVal PreString As String, ByVal strPostString As String, ByVal Action As String)
         ' The flag is cleared on every call, before any property is written. This happens whatever
         ' the component type, including a type that matches no branch below.
-        frmDraviRix.blnCreatingModel = False
+        objDraviRix.blnCreatingModel = False
         ' The version is taken from the running assembly, so it names the build that made this
         ' call. When objComponent matches none of the types below, this is the only property
         ' written.

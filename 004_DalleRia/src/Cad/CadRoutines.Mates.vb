@@ -330,7 +330,7 @@ Partial Module CadRoutines
         If objRack Is Nothing Or objPinion Is Nothing Then Exit Sub
 
         FlushCI(objAssy, OccPlaneCI(objRack, intFrontCI), OccPlaneCI(objPinion, intFrontCI), PlaneDistanceMeters)
-        MateCI(objAssy, OccPlaneCI(objRack, intRightCI), AssyPlaneCI(objAssy, intRightCI), dblCD)
+        FlushCI(objAssy, AssyPlaneCI(objAssy, intRightCI), OccPlaneCI(objRack, intRightCI), dblCD)
         PositionOnlyCI(FlushCI(objAssy, OccPlaneCI(objRack, intTopCI), AssyPlaneCI(objAssy, intTopCI), dblHalfPitch))
         Try
             objAssy.ComponentDefinition.Constraints.AddRotateTranslateConstraint(OccAxisCI(objPinion, 1), OccAxisCI(objRack, 1), PI * dblPitchDia, False)
