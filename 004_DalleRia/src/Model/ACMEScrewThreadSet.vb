@@ -223,8 +223,7 @@ Partial Public Class ACMEScrewThreadSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblLead() As Double
+    Private ReadOnly Property dblLead() As Double
         Get
             Return m_intStarts * m_dblPitch
         End Get
@@ -252,8 +251,7 @@ Partial Public Class ACMEScrewThreadSet
     End Property
 
     ''' <summary>Basic thread height: 0.5 p (general purpose), 0.3 p (stub).</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblThreadHeight() As Double
+    Private ReadOnly Property dblThreadHeight() As Double
         Get
             If m_intStandard = ACMEStandard.Stub Then Return 0.3 * m_dblPitch
             Return 0.5 * m_dblPitch
@@ -381,8 +379,7 @@ Partial Public Class ACMEScrewThreadSet
     End Property
 
     ''' <summary>Helix (lead) angle at the pitch diameter, degrees.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblHelixAngle() As Double
+    Private ReadOnly Property dblHelixAngle() As Double
         Get
             Return Atan(dblLead / (PI * dblPitchDiameter)) / Rad
         End Get

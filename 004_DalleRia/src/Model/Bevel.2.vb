@@ -144,19 +144,39 @@ Partial Public Class Bevel
     End Property
 
     <Category("a Bevel Gear Data"), PropertyOrder(109)>
-    <Description("Pitch cone angle.")>
-    Public ReadOnly Property Angle_Pitch() As String
+    <Description("Pitch cone angle; entered only for the free-form method.")>
+    Public Property Angle_Pitch() As String
         Get
             Return Format(m_dblPitchAngle, strDecimals & "deg")
         End Get
+        Set(ByVal value As String)
+            If Not blnLocked Then
+                Dim blnOK As Boolean
+                Dim dblTemp As Double
+                Default1.ExtractDegreeValue(value, dblTemp, 4, blnOK)
+                If blnOK Then
+                    If m_intManufacturingMethod = ManuFacturingMethod.Free_Form AndAlso dblTemp > 0 AndAlso dblTemp < 180 Then m_dblPitchAngle = dblTemp
+                End If
+            End If
+        End Set
     End Property
 
     <Category("a Bevel Gear Data"), PropertyOrder(110)>
-    <Description("Face (tip) cone angle.")>
-    Public ReadOnly Property Angle_Face() As String
+    <Description("Face (tip) cone angle; entered only for the free-form method.")>
+    Public Property Angle_Face() As String
         Get
             Return Format(dblFaceAngle, strDecimals & "deg")
         End Get
+        Set(ByVal value As String)
+            If Not blnLocked Then
+                Dim blnOK As Boolean
+                Dim dblTemp As Double
+                Default1.ExtractDegreeValue(value, dblTemp, 4, blnOK)
+                If blnOK Then
+                    If m_intManufacturingMethod = ManuFacturingMethod.Free_Form AndAlso dblTemp > 0 AndAlso dblTemp < 180 Then m_dblFaceAngle = dblTemp
+                End If
+            End If
+        End Set
     End Property
 
     <Category("a Bevel Gear Data"), PropertyOrder(111)>
@@ -274,11 +294,21 @@ Partial Public Class Bevel
     End Property
 
     <Category("d Tooth Data"), PropertyOrder(301)>
-    <Description("Dedendum at the outer end.")>
-    Public ReadOnly Property Dedendum() As String
+    <Description("Dedendum at the outer end; entered only for the free-form method.")>
+    Public Property Dedendum() As String
         Get
             Return Format(dblDedendum, strDecimals & LengthUnits)
         End Get
+        Set(ByVal value As String)
+            If Not blnLocked Then
+                Dim blnOK As Boolean
+                Dim dblTemp As Double
+                Default1.ExtractLinearValue(value, dblTemp, 4, LengthUnits, blnOK)
+                If blnOK Then
+                    If m_intManufacturingMethod = ManuFacturingMethod.Free_Form AndAlso dblTemp > 0 Then m_dblDedendumFree = dblTemp
+                End If
+            End If
+        End Set
     End Property
 
     <Category("d Tooth Data"), PropertyOrder(302)>

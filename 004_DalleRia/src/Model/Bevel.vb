@@ -77,6 +77,7 @@ Partial Public Class Bevel
     Private m_dblWeb As Double = 0
     Private m_dblCrownToBack As Double = 0
     Private m_dblFilletCoef As Double = 0.3
+    Private m_dblDedendumFree As Double = 0
     Private m_intLeadCrowning As LeadCrowning = LeadCrowning.None
     Private m_dblLeadCrowningDrop As Double = 0
     Private m_strMaterial As String = "Steel"
@@ -318,8 +319,7 @@ Partial Public Class Bevel
     End Property
 
     ''' <summary>Clearance: 0.188 / P + 0.002 in for straight bevels, 0.188 / P for spiral bevels.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblClearance() As Double
+    Private ReadOnly Property dblClearance() As Double
         Get
             If m_intBevelType = BevelType.Straight Then
                 Return (0.188 / m_dblDiametralPitch + 0.002) * Inch
@@ -329,22 +329,20 @@ Partial Public Class Bevel
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblWholeDepth() As Double
+    Private ReadOnly Property dblWholeDepth() As Double
         Get
+            If m_intManufacturingMethod = ManuFacturingMethod.Free_Form AndAlso m_dblDedendumFree > 0 Then Return m_dblAddendum + m_dblDedendumFree
             Return dblWorkingDepth + dblClearance
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblDedendum() As Double
+    Private ReadOnly Property dblDedendum() As Double
         Get
             Return dblWholeDepth - m_dblAddendum
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblAddendumAngle() As Double
+    Private ReadOnly Property dblAddendumAngle() As Double
         Get
             If dblConeDistance <= 0 Then Return 0
             Return Atan(m_dblAddendum / dblConeDistance) / Rad
@@ -373,24 +371,21 @@ Partial Public Class Bevel
         End Set
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblRootAngle() As Double
+    Private ReadOnly Property dblRootAngle() As Double
         Get
             Return m_dblPitchAngle - dblDedendumAngle
         End Get
     End Property
 
     ''' <summary>Outside diameter at the crown: d + 2 a cos γ.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblOutsideDiameter() As Double
+    Private ReadOnly Property dblOutsideDiameter() As Double
         Get
             Return dblPitchDiameter + 2 * m_dblAddendum * Cos(m_dblPitchAngle * Rad)
         End Get
     End Property
 
     ''' <summary>Axial distance from the pitch apex to the crown: A0 cos γ − a sin γ.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblCrownToApex() As Double
+    Private ReadOnly Property dblCrownToApex() As Double
         Get
             Return dblConeDistance * Cos(m_dblPitchAngle * Rad) - m_dblAddendum * Sin(m_dblPitchAngle * Rad)
         End Get
@@ -400,8 +395,7 @@ Partial Public Class Bevel
     ''' Axial distance from the crown to the back (locating) face. Stored 0 means 1.5 whole depths,
     ''' shortened so that the back cone, which is normal to the pitch cone, ends above the bore.
     ''' </summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblCrownToBack() As Double
+    Private ReadOnly Property dblCrownToBack() As Double
         Get
             Dim dblCtB As Double = m_dblCrownToBack
             If dblCtB <= 0 Then dblCtB = 1.5 * dblWholeDepth
@@ -430,8 +424,7 @@ Partial Public Class Bevel
     End Property
 
     ''' <summary>Radius of the tip at the inner (toe) end of the face.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblInnerTipRadius() As Double
+    Private ReadOnly Property dblInnerTipRadius() As Double
         Get
             Return dblOutsideDiameter / 2 - dblFaceSlant * Sin(dblFaceAngle * Rad)
         End Get
@@ -461,8 +454,7 @@ Partial Public Class Bevel
     End Property
 
     ''' <summary>Virtual (back-cone) number of teeth z / cos γ (Tredgold).</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblVirtualTeeth() As Double
+    Private ReadOnly Property dblVirtualTeeth() As Double
         Get
             Dim c As Double = Cos(m_dblPitchAngle * Rad)
             If c <= 0.0001 Then Return m_intNumberOfTeeth * 10000
@@ -507,8 +499,7 @@ Partial Public Class Bevel
         End Set
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblFilletRadius() As Double
+    Private ReadOnly Property dblFilletRadius() As Double
         Get
             Return m_dblFilletCoef / m_dblDiametralPitch * Inch
         End Get

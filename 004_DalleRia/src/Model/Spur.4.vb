@@ -150,25 +150,27 @@ Partial Public Class Spur
         Dim rr As Double = R * z1 / z2
         Dim s1 As Double = 2 * rr * ((PI * m / 2) / (2 * r1) + (Tan(a0) - a0) - (Tan(aR) - aR))
         Dim p As Double = 2 * PI * R / z2
-        Dim s2 As Double = p - s1 - dblBacklash
         Dim t As Double = Tan(aR)
         Dim ha As Double = dblAddendum
         Dim hf As Double = dblDedendum
+        ' Half width of the face-gear tooth at height y: the rack's rolling line lies at r1 − r
+        ' (the pinion axis stays r1 above the reference plane y = 0), its tooth there is p − s1 wide.
+        Dim w0 As Double = (p - s1 - dblBacklash) / 2 - (rr - r1) * t
         If blnSpace Then
             Dim top As Double = ha + 0.5 * m
-            Dim wTop As Double = p / 2 - s2 / 2 + top * t
-            Dim wRoot As Double = Max(0, p / 2 - s2 / 2 - hf * t)
+            Dim wTop As Double = p / 2 - Max(0, w0 - top * t)
+            Dim wRoot As Double = Max(0, p / 2 - Max(0, w0 + hf * t))
             F.Add(NewLine(-wTop, top, -wRoot, -hf))
             F.Add(NewLine(-wRoot, -hf, wRoot, -hf))
             F.Add(NewLine(wRoot, -hf, wTop, top))
             F.Add(NewLine(wTop, top, -wTop, top))
             Return F
         End If
-        Dim halfRoot As Double = Min(p / 2, s2 / 2 + hf * t)
-        Dim halfTip As Double = Max(0, s2 / 2 - ha * t)
+        Dim halfRoot As Double = Min(p / 2, Max(0, w0 + hf * t))
+        Dim halfTip As Double = Max(0, w0 - ha * t)
         ' A pointed tooth ends where the flanks meet.
         Dim yTip As Double = ha
-        If s2 / 2 - ha * t < 0 And t > 0 Then yTip = s2 / 2 / t
+        If w0 - ha * t < 0 And t > 0 Then yTip = Max(-hf, w0 / t)
         F.Add(NewLine(-p / 2, -hf, -halfRoot, -hf))
         F.Add(NewLine(-halfRoot, -hf, -halfTip, yTip))
         F.Add(NewLine(-halfTip, yTip, halfTip, yTip))

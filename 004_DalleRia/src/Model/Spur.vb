@@ -221,6 +221,7 @@ Partial Public Class Spur
     End Property
 
     ''' <summary>Units; setting them rescales every stored length (as Sprocket.Units does).</summary>
+    <Category("b Part Modeling"), PropertyOrder(319), Description("Sets the units for the component, select inches or mm.")>
     Public Overrides Property Units() As ciUnits
         Get
             Return m_intUnits
@@ -335,6 +336,34 @@ Partial Public Class Spur
         Recalculate = True
         m_blnRecalculateMTT = True
         IsDirty = True
+        UpdateAlerts()
+    End Sub
+
+    ''' <summary>Message slots 60 (undercut) and 61 (narrow or pointed top land).</summary>
+    Private Sub UpdateAlerts()
+        Const intUndercut As Short = 60
+        Const intTopLand As Short = 61
+        Tag(intUndercut) = ""
+        Tag(intTopLand) = ""
+        If intNumberOfTeeth < 1 Or m_dblNormalDiametralPitch <= 0 Then Exit Sub
+        If m_intKind = ExternalInternalRack.External And Gear_Standard <> Standards.Free_Form Then
+            ' The cutter's straight flank must reach the interference point: b ≤ r·sin²α_t.
+            Dim a As Double = AlphaT
+            Dim b As Double = dblDedendum - dblFilletRadius * (1 - Sin(a))
+            Dim bMax As Double = dblPitchDiameter / 2 * Sin(a) ^ 2
+            If b > bMax + 0.0000001 Then
+                Tag(intUndercut) = "The teeth are undercut. A profile shift coefficient of at least " &
+                    Format(m_dblAddModCoef + (b - bMax) / mn, "0.000") & " avoids it."
+            End If
+        End If
+        If m_intKind = ExternalInternalRack.External Or m_intKind = ExternalInternalRack.Internal Then
+            Dim sa As Double = dblToothThicknessAtMajorDiameter
+            If sa <= 0 Then
+                Tag(intTopLand) = "The teeth are pointed: reduce the profile shift or the tip diameter."
+            ElseIf sa < 0.25 * mn Then
+                Tag(intTopLand) = "The top land " & Format(sa, strDecimals & LengthUnits) & " is less than a quarter of the normal module."
+            End If
+        End If
     End Sub
 
 #End Region

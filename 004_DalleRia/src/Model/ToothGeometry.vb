@@ -45,7 +45,8 @@ Public Module ToothGeometry
     End Function
 
     ''' <summary>
-    ''' Fills db with the outline of one tooth space of obj (Spur, SplineInternal or SplineExternal).
+    ''' Fills db with the outline of one tooth space of obj (Spur, SplineInternal or SplineExternal;
+    ''' anything else gives an empty array).
     ''' blnDense asks for a fine fillet (sizing), sngRotate turns the result by that many degrees,
     ''' dblFlankOffset thins every flank by that arc length (crowning sections), blnMinimum uses the
     ''' minimum tooth thickness, blnGenerated makes the root fillet the trochoid a rack cutter leaves
@@ -94,17 +95,21 @@ Public Module ToothGeometry
             T.rTip = SI.dblMinorDiameterMin / 2
             T.rRoot = SI.dblMajorDiameterMax / 2
             T.rho = SI.dblFilletRadius
-        Else
-            ' External spline (late bound).
-            T.z = CInt(obj.intNumberOfTeeth)
-            T.rp = CDbl(obj.dblPitchDiameter) / 2
-            T.rb = CDbl(obj.dblBaseDiameter) / 2
-            T.alpha = CDbl(obj.dblPressureAngle) * Formulas.Deg2Rad
-            T.s = CDbl(obj.dblToothThickness)
+        ElseIf TypeOf obj Is SplineExternal Then
+            Dim SE As SplineExternal = CType(obj, SplineExternal)
+            T.z = SE.intNumberOfTeeth
+            T.rp = SE.dblPitchDiameter / 2
+            T.rb = SE.dblBaseDiameter / 2
+            T.alpha = SE.dblPressureAngle * Formulas.Deg2Rad
+            If blnMinimum Then T.s = SE.dblMinActualToothThickness Else T.s = SE.dblMaxActualToothThickness
+            If T.s <= 0 Then T.s = SE.dblToothThickness
             T.internal = False
-            T.rTip = CDbl(obj.dblMajorDiameterMax) / 2
-            T.rRoot = CDbl(obj.dblMinorDiameterMin) / 2
-            T.rho = CDbl(obj.dblFilletRadius)
+            T.rTip = SE.dblMajorDiameterMax / 2
+            T.rRoot = SE.dblMinorDiameterMin / 2
+            T.rho = SE.dblFilletRadius
+        Else
+            ReDim db(-1)
+            Exit Sub
         End If
         T.s -= 2 * dblFlankOffset
         If T.z < 1 Or T.rp <= 0 Or T.rb <= 0 Then

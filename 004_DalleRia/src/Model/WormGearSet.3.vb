@@ -205,6 +205,11 @@ Partial Public Class WormGearSet
         Return colE
     End Function
 
+    ''' <summary>The component recipe of the set is the wheel (the part with the hub and bore).</summary>
+    Public Function PartCAD(Optional ByVal myAP As AssyPosition = Nothing, Optional ByVal blnForDXF As Boolean = False) As PartFeaturesALL
+        Return PartCADGear(myAP)
+    End Function
+
     ''' <summary>Worm recipe (threads cut as a helical sweep of the thread space).</summary>
     Public ReadOnly Property PartCADworm() As PartFeaturesALL
         Get

@@ -285,16 +285,14 @@ Partial Public Class WormGearSet
 
 #Region "Geometry"
 
-    <Browsable(False)>
-    Public ReadOnly Property dblDiametralPitch() As Double
+    Private ReadOnly Property dblDiametralPitch() As Double
         Get
             Return m_dblDiametralPitch
         End Get
     End Property
 
     ''' <summary>Axial module in mm (25.4 / P).</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblModule() As Double
+    Private ReadOnly Property dblModule() As Double
         Get
             Return 25.4 / m_dblDiametralPitch
         End Get
@@ -372,16 +370,14 @@ Partial Public Class WormGearSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblNormalPitch() As Double
+    Private ReadOnly Property dblNormalPitch() As Double
         Get
             Return dblCirclePitch * dblCosLead
         End Get
     End Property
 
     ''' <summary>Normal pressure angle; for a ZA worm the entered angle is the axial one.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblPressureAngleNormal() As Double
+    Private ReadOnly Property dblPressureAngleNormal() As Double
         Get
             If m_intProfile = DIN3972Profile.ZA Then Return Atan(Tan(m_dblPressureAngle * Rad) * dblCosLead) / Rad
             Return m_dblPressureAngle
@@ -398,8 +394,7 @@ Partial Public Class WormGearSet
     End Property
 
     ''' <summary>Addendum (before modification) by the tooth standard.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblAddendum() As Double
+    Private ReadOnly Property dblAddendum() As Double
         Get
             Select Case m_intStandard
                 Case Standards.ANSI_AGMA_6022_C93, Standards.Fine_Pitch_ASA_B6_9_1956
@@ -413,8 +408,7 @@ Partial Public Class WormGearSet
     End Property
 
     ''' <summary>Whole depth by the tooth standard.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblWholeDepth() As Double
+    Private ReadOnly Property dblWholeDepth() As Double
         Get
             Select Case m_intStandard
                 Case Standards.ANSI_AGMA_6022_C93
@@ -429,8 +423,7 @@ Partial Public Class WormGearSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblDedendum() As Double
+    Private ReadOnly Property dblDedendum() As Double
         Get
             Return dblWholeDepth - dblAddendum
         End Get
@@ -442,15 +435,13 @@ Partial Public Class WormGearSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblAddModWheel() As Double
+    Private ReadOnly Property dblAddModWheel() As Double
         Get
             Return m_dblAddModCoefWheel * dblM
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblAddModWorm() As Double
+    Private ReadOnly Property dblAddModWorm() As Double
         Get
             Return m_dblAddModCoefWorm * dblM
         End Get
@@ -471,25 +462,16 @@ Partial Public Class WormGearSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblWormRootDiameter() As Double
+    Private ReadOnly Property dblWormRootDiameter() As Double
         Get
             Return dblWormPitchDiameter - 2 * (dblDedendum - dblAddModWorm)
         End Get
     End Property
 
     ''' <summary>Wheel throat diameter D + 2 (a + x2 m).</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblThroatDiameter() As Double
+    Private ReadOnly Property dblThroatDiameter() As Double
         Get
             Return dblPitchDiameter + 2 * (dblAddendum + dblAddModWheel)
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property dblGearRootDiameter() As Double
-        Get
-            Return dblPitchDiameter - 2 * (dblDedendum - dblAddModWheel)
         End Get
     End Property
 
@@ -497,8 +479,7 @@ Partial Public Class WormGearSet
     ''' Wheel outside diameter: throat plus 0.4775 px for one or two threads, 0.3183 px for three
     ''' or four, 0.1592 px for more.
     ''' </summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblGearOD() As Double
+    Private ReadOnly Property dblGearOD() As Double
         Get
             Dim k As Double
             Select Case m_intThreads
@@ -554,16 +535,14 @@ Partial Public Class WormGearSet
     End Property
 
     ''' <summary>Axial thread thickness of the worm at its pitch diameter, backlash taken off.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblToothThicknessWorm() As Double
+    Private ReadOnly Property dblToothThicknessWorm() As Double
         Get
             Return dblCirclePitch / 2 + 2 * dblAddModWorm * Tan(dblPressureAngle * Rad) - m_dblBacklashWorm
         End Get
     End Property
 
     ''' <summary>Transverse tooth thickness of the wheel at its pitch diameter, backlash taken off.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblToothThicknessGear() As Double
+    Private ReadOnly Property dblToothThicknessGear() As Double
         Get
             Return dblCirclePitch / 2 + 2 * dblAddModWheel * Tan(dblPressureAngle * Rad) - m_dblBacklashGear
         End Get
@@ -573,8 +552,7 @@ Partial Public Class WormGearSet
     ''' Contact ratio in the mid plane of the wheel, the worm acting as a rack:
     ''' (√(ra² − rb²) − r sin φ + (a − x2 m) / sin φ) / (px cos φ).
     ''' </summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblContactRatio() As Double
+    Private ReadOnly Property dblContactRatio() As Double
         Get
             Dim phi As Double = dblPressureAngle * Rad
             Dim ra As Double = dblThroatDiameter / 2, rb As Double = dblBaseDiameter / 2, r As Double = dblPitchDiameter / 2
@@ -584,16 +562,14 @@ Partial Public Class WormGearSet
     End Property
 
     ''' <summary>Best wire for the worm thread, px / (2 cos φx).</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblPinDiameter() As Double
+    Private ReadOnly Property dblPinDiameter() As Double
         Get
             Return dblCirclePitch / (2 * Cos(dblPressureAngle * Rad))
         End Get
     End Property
 
     ''' <summary>Measurement over three wires: d − s cot φx + w (1 + 1 / sin φx), s the axial space width.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property dblOver3Pins() As Double
+    Private ReadOnly Property dblOver3Pins() As Double
         Get
             Dim phi As Double = dblPressureAngle * Rad
             Dim s As Double = dblCirclePitch - dblToothThicknessWorm
@@ -601,8 +577,7 @@ Partial Public Class WormGearSet
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblFilletRadius() As Double
+    Private ReadOnly Property dblFilletRadius() As Double
         Get
             Return m_dblCoefFillet * dblM * dblCosLead
         End Get
