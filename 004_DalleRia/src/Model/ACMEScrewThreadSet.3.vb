@@ -179,12 +179,12 @@ Partial Public Class ACMEScrewThreadSet
         Dim rMaj As Double = a.dblMajorMaxExt / 2, rMin As Double = a.dblMinorMaxExt / 2, rP As Double = a.dblPitchDiameter / 2
         Dim colP As New List(Of List(Of Double()))
         For Each x As Double In New Double() {-Lh, Lh}
-            colP.Add(CircleX(rMaj, x, 0, 0, 36))
-            colP.Add(CircleX(rMin, x, 0, 0, 36))
+            colP.Add(CircleAboutX(rMaj, x, 0, 0, 36))
+            colP.Add(CircleAboutX(rMin, x, 0, 0, 36))
         Next
         For i As Integer = 0 To 3
             Dim ang As Double = PI / 2 * i
-            colP.Add(Segment(-Lh, rMaj * Cos(ang), rMaj * Sin(ang), Lh, rMaj * Cos(ang), rMaj * Sin(ang)))
+            colP.Add(SegmentWF(-Lh, rMaj * Cos(ang), rMaj * Sin(ang), Lh, rMaj * Cos(ang), rMaj * Sin(ang)))
         Next
         Dim dblSign As Double = 1
         If a.m_intHand = HandDirection.Left_Hand Then dblSign = -1
@@ -201,14 +201,14 @@ Partial Public Class ACMEScrewThreadSet
         Dim Nh As Double = a.dblFaceWidth / 2
         Dim rBlank As Double = a.dblNutBlank / 2
         For Each x As Double In New Double() {-Nh, Nh}
-            colP.Add(CircleX(rBlank, x, 0, 0, 48))
+            colP.Add(CircleAboutX(rBlank, x, 0, 0, 48))
         Next
         For i As Integer = 0 To 5
             Dim ang As Double = PI / 3 * i
-            colP.Add(Segment(-Nh, rBlank * Cos(ang), rBlank * Sin(ang), Nh, rBlank * Cos(ang), rBlank * Sin(ang)))
+            colP.Add(SegmentWF(-Nh, rBlank * Cos(ang), rBlank * Sin(ang), Nh, rBlank * Cos(ang), rBlank * Sin(ang)))
         Next
         For Each pts As List(Of Double()) In colP
-            Polyline(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
+            PolylineWF(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
         Next
         myPenC.Dispose()
     End Sub

@@ -137,10 +137,24 @@ Partial Public Class Bevel
 
     <Category("a Bevel Gear Data"), PropertyOrder(108)>
     <Description("Shaft angle, the sum of the pitch angles of the pair.")>
-    Public ReadOnly Property Angles_Sum_of_Pitch() As String
+    Public Property Angles_Sum_of_Pitch() As String
         Get
             Return Format(m_dblSumofPitchAngles, strDecimals & "deg")
         End Get
+        Set(ByVal value As String)
+            If Not blnLocked Then
+                Dim blnOK As Boolean
+                Dim dblTemp As Double
+                Default1.ExtractDegreeValue(value, dblTemp, 4, blnOK)
+                If blnOK Then
+                    If dblTemp > 10 And dblTemp < 180 Then
+                        If Math.Round(dblTemp, 3) <> Math.Round(m_dblSumofPitchAngles, 3) Then IsDirty = True
+                        m_dblSumofPitchAngles = dblTemp
+                        m_blnBevelRecalculate = True
+                    End If
+                End If
+            End If
+        End Set
     End Property
 
     <Category("a Bevel Gear Data"), PropertyOrder(109)>

@@ -317,12 +317,12 @@ Partial Public Class Bevel
         Dim n As Integer = 48
 
         Dim colP As New List(Of List(Of Double()))
-        colP.Add(CircleZ(rC, zC, n))
-        colP.Add(CircleZ(rI, zI, n))
-        colP.Add(CircleZ(rB, zB, n))
+        colP.Add(CircleAboutZ(rC, zC, n))
+        colP.Add(CircleAboutZ(rI, zI, n))
+        colP.Add(CircleAboutZ(rB, zB, n))
         If rBore > 0 Then
-            colP.Add(CircleZ(rBore, zI, n))
-            colP.Add(CircleZ(rBore, zB, n))
+            colP.Add(CircleAboutZ(rBore, zI, n))
+            colP.Add(CircleAboutZ(rBore, zB, n))
         End If
         For i As Integer = 0 To 11
             Dim a As Double = PI * i / 6
@@ -336,14 +336,14 @@ Partial Public Class Bevel
             Dim A0 As Double = b.dblConeDistance, A1 As Double = A0 - b.dblFaceWidth
             For i As Integer = 0 To b.intNumberOfTeeth - 1
                 Dim a As Double = Rotation + 2 * PI * i / b.intNumberOfTeeth
-                colP.Add(Segment(A0 * Sin(gam) * Cos(a), A0 * Sin(gam) * Sin(a), A0 * Cos(gam),
+                colP.Add(SegmentWF(A0 * Sin(gam) * Cos(a), A0 * Sin(gam) * Sin(a), A0 * Cos(gam),
                                  A1 * Sin(gam) * Cos(a), A1 * Sin(gam) * Sin(a), A1 * Cos(gam)))
             Next
         End If
 
         For Each pts As List(Of Double()) In colP
-            If dblShaft <> 0 Then pts = RotateY(pts, dblShaft)
-            Polyline(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
+            If dblShaft <> 0 Then pts = RotateAboutY(pts, dblShaft)
+            PolylineWF(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
         Next
         myPenC.Dispose()
     End Sub

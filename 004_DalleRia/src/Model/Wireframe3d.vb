@@ -9,7 +9,7 @@ Imports System.Math
 ''' </summary>
 Friend Module Wireframe3d
 
-    Friend Sub Polyline(ByVal g As Graphics, ByVal myPen As Pen, ByVal pts As List(Of Double()),
+    Friend Sub PolylineWF(ByVal g As Graphics, ByVal myPen As Pen, ByVal pts As List(Of Double()),
                         ByVal X0 As Double, ByVal Y0 As Double, ByVal Z0 As Double,
                         ByVal sngEW As Single, ByVal sngNS As Single, ByVal sngScale As Single)
         For i As Integer = 1 To pts.Count - 1
@@ -19,7 +19,7 @@ Friend Module Wireframe3d
     End Sub
 
     ''' <summary>Circle of radius r about the Z axis at height z (closed, n segments).</summary>
-    Friend Function CircleZ(ByVal r As Double, ByVal z As Double, ByVal n As Integer) As List(Of Double())
+    Friend Function CircleAboutZ(ByVal r As Double, ByVal z As Double, ByVal n As Integer) As List(Of Double())
         Dim pts As New List(Of Double())
         For i As Integer = 0 To n
             Dim a As Double = 2 * PI * i / n
@@ -29,7 +29,7 @@ Friend Module Wireframe3d
     End Function
 
     ''' <summary>Circle of radius r about the X axis at station x, centred at (x, yc, zc).</summary>
-    Friend Function CircleX(ByVal r As Double, ByVal x As Double, ByVal yc As Double, ByVal zc As Double, ByVal n As Integer) As List(Of Double())
+    Friend Function CircleAboutX(ByVal r As Double, ByVal x As Double, ByVal yc As Double, ByVal zc As Double, ByVal n As Integer) As List(Of Double())
         Dim pts As New List(Of Double())
         For i As Integer = 0 To n
             Dim a As Double = 2 * PI * i / n
@@ -38,7 +38,7 @@ Friend Module Wireframe3d
         Return pts
     End Function
 
-    Friend Function Segment(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double,
+    Friend Function SegmentWF(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double,
                             ByVal x2 As Double, ByVal y2 As Double, ByVal z2 As Double) As List(Of Double())
         Dim pts As New List(Of Double())
         pts.Add(New Double() {x1, y1, z1})
@@ -47,7 +47,7 @@ Friend Module Wireframe3d
     End Function
 
     ''' <summary>Turns every point about the Y axis by dblDeg degrees (Z towards X).</summary>
-    Friend Function RotateY(ByVal pts As List(Of Double()), ByVal dblDeg As Double) As List(Of Double())
+    Friend Function RotateAboutY(ByVal pts As List(Of Double()), ByVal dblDeg As Double) As List(Of Double())
         Dim c As Double = Cos(dblDeg * PI / 180), s As Double = Sin(dblDeg * PI / 180)
         Dim res As New List(Of Double())
         For Each p As Double() In pts

@@ -331,12 +331,12 @@ Partial Public Class WormGearSet
         Dim colP As New List(Of List(Of Double()))
 
         For Each x As Double In New Double() {-Lh, Lh}
-            colP.Add(CircleX(rO, x, 0, 0, n))
-            colP.Add(CircleX(rR, x, 0, 0, n))
+            colP.Add(CircleAboutX(rO, x, 0, 0, n))
+            colP.Add(CircleAboutX(rR, x, 0, 0, n))
         Next
         For i As Integer = 0 To 3
             Dim a As Double = PI / 2 * i
-            colP.Add(Segment(-Lh, rO * Cos(a), rO * Sin(a), Lh, rO * Cos(a), rO * Sin(a)))
+            colP.Add(SegmentWF(-Lh, rO * Cos(a), rO * Sin(a), Lh, rO * Cos(a), rO * Sin(a)))
         Next
         Dim dblSign As Double = 1
         If w.Direction_Gear = Direction.Left_Hand Then dblSign = -1
@@ -354,21 +354,21 @@ Partial Public Class WormGearSet
         Dim C As Double = w.dblCenterDistance
         Dim hb As Double = w.dblGearFaceWidth / 2
         Dim colWheel As New List(Of List(Of Double()))
-        colWheel.Add(CircleZ(w.dblGearOD / 2, -hb, 72))
-        colWheel.Add(CircleZ(w.dblGearOD / 2, hb, 72))
-        colWheel.Add(CircleZ(w.dblThroatDiameter / 2, 0, 72))
-        colWheel.Add(CircleZ(w.dblPitchDiameter / 2, 0, 72))
+        colWheel.Add(CircleAboutZ(w.dblGearOD / 2, -hb, 72))
+        colWheel.Add(CircleAboutZ(w.dblGearOD / 2, hb, 72))
+        colWheel.Add(CircleAboutZ(w.dblThroatDiameter / 2, 0, 72))
+        colWheel.Add(CircleAboutZ(w.dblPitchDiameter / 2, 0, 72))
         Dim rB As Double = w.dblBore(w) / 2
         If rB > 0 Then
-            colWheel.Add(CircleZ(rB, -hb, 36))
-            colWheel.Add(CircleZ(rB, hb, 36))
+            colWheel.Add(CircleAboutZ(rB, -hb, 36))
+            colWheel.Add(CircleAboutZ(rB, hb, 36))
         End If
         If w.intNumberOfTeeth <= 200 Then
             Dim rW As Double = w.dblPitchDiameter / 2
             Dim dblTwist As Double = dblSign * Tan(w.dblWormHelixAngle * Rad) * hb / rW
             For i As Integer = 0 To w.intNumberOfTeeth - 1
                 Dim a As Double = 2 * PI * i / w.intNumberOfTeeth
-                colWheel.Add(Segment(rW * Cos(a - dblTwist), rW * Sin(a - dblTwist), -hb, rW * Cos(a + dblTwist), rW * Sin(a + dblTwist), hb))
+                colWheel.Add(SegmentWF(rW * Cos(a - dblTwist), rW * Sin(a - dblTwist), -hb, rW * Cos(a + dblTwist), rW * Sin(a + dblTwist), hb))
             Next
         End If
         For Each pts As List(Of Double()) In colWheel
@@ -380,7 +380,7 @@ Partial Public Class WormGearSet
         Next
 
         For Each pts As List(Of Double()) In colP
-            Polyline(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
+            PolylineWF(g, myPenC, pts, X0, Y0, Z0, sngEW, sngNS, sngS)
         Next
         myPenC.Dispose()
     End Sub
