@@ -1,4 +1,3 @@
-Namespace Global.DraviRixSE
 #If Not IsPostCompile Then
 Imports SolidEdgeAssembly
 Imports SolidEdgeFramework
@@ -12,6 +11,7 @@ Imports System.Security.Cryptography
 Imports System.Windows.Forms
 Imports DraviRixSE.Enumerations
 Imports DraviRixSE.OrderedPropertyGrid
+Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition
 #If Not IsPostCompile Then

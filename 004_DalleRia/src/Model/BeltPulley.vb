@@ -39,7 +39,6 @@ Partial Public Class BeltPulley
     Public Sub New(ByVal Name As String)
         MyBase.New(Name)
         Annotation = New AnnotationBeltPulley
-        If m_intUnits = ciUnits.Metric Then m_dblPitchDiameter *= 25.4
         CheckDiameter()
     End Sub
 

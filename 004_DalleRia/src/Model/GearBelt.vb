@@ -130,7 +130,6 @@ Partial Public Class GearBelt
     Public Sub New(ByVal Name As String)
         MyBase.New(Name)
         Annotation = New AnnotationGearBelt
-        If m_intUnits = ciUnits.Metric Then m_dblBeltWidth = 10
         CheckTeeth()
     End Sub
 
