@@ -70,7 +70,7 @@ Partial Module CadRoutines
         ' below.
         If swApp Is Nothing Then
             Try
-                swApp = GetObject(, "Sldworks.application")
+                swApp = GetCAD()
                 swApp.Visible = True
             Catch
                 Try
@@ -627,7 +627,7 @@ Partial Module CadRoutines
         Dim swApp As SldWorks.SldWorks = GetCAD()
         If swApp Is Nothing Then
             Try
-                swApp = GetObject(, "Sldworks.application")
+                swApp = GetCAD()
                 swApp.Visible = True
             Catch
                 Try
@@ -719,7 +719,7 @@ Partial Module CadRoutines
         Dim swApp As SldWorks.SldWorks = GetCAD()
         If swApp Is Nothing Then
             Try
-                swApp = GetObject(, "Sldworks.application")
+                swApp = GetCAD()
                 swApp.Visible = True
             Catch
                 Try

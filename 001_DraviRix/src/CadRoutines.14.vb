@@ -52,7 +52,7 @@ Partial Module CadRoutines
         ' fails, objCAD stays Nothing and the message below is shown.
         If objCAD Is Nothing Then
             Try
-                objCAD = CType(GetObject(, "Sldworks.application"), SldWorks.SldWorks)
+                objCAD = CType(GetCAD(), SldWorks.SldWorks)
                 objCAD.Visible = True
             Catch
                 Try

@@ -27,7 +27,7 @@ Public Class AnnotationCycloidal
     ''' order, set in CreateAnnotationString.
     ''' </summary>
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(0), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(0), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Tangency() As Boolean
         Get
@@ -38,7 +38,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(1), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(1), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Number_of_Lobes() As Boolean
         Get
@@ -49,7 +49,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(2), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(2), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Ratio() As Boolean
         Get
@@ -60,7 +60,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(3), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(3), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Eccentric_Radius() As Boolean
         Get
@@ -71,7 +71,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(4), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(4), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Pin_Diameter() As Boolean
         Get
@@ -82,7 +82,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(5), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(5), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Pitch_Diameter() As Boolean
         Get
@@ -93,7 +93,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(6), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(6), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property Thickness() As Boolean
         Get
@@ -104,7 +104,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(7), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(7), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property r1() As Boolean
         Get
@@ -115,7 +115,7 @@ Public Class AnnotationCycloidal
         End Set
     End Property
     <System.ComponentModel.Category("Cycloidal"), _
-     DraviRixSE.OrderedPropertyGrid.PropertyOrder(8), _
+     DalleRia.OrderedPropertyGrid.PropertyOrder(8), _
       System.ComponentModel.Description("Sets which items will be used during annotating a CAD document.")>
     Public Property r2() As Boolean
         Get

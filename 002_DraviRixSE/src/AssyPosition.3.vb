@@ -27,7 +27,7 @@ Partial Public Class AssyPosition
                 Dim objComponent As Object = Formulas.GetComponetFromAP(Me)
                 Dim objAP As AssyPosition = Me.objParentAssyPosition
                 Dim objParentcomponent As Object = Me.objComponentParent
-                If Me.intMateType = DraviRixSE.MateType.Gear Then
+                If Me.intMateType = MateType.Gear Then
                     If TypeOf objParentcomponent Is Spur And TypeOf objComponent Is Spur Then
                         Dim objParentGear As Spur = objParentcomponent
                         Dim objGear As Spur = objComponent
@@ -154,7 +154,7 @@ Partial Public Class AssyPosition
                             Me.sngMateCompensateAngle = objAP.sngMateCompensateAngle
                         End If
                     ElseIf TypeOf objParentcomponent Is WormGearSet And TypeOf objComponent Is Spur Then
-                        If Me.intMateType = DraviRixSE.MateType.Gear Then
+                        If Me.intMateType = MateType.Gear Then
                             ' A spur driven by a worm gets only a half-tooth offset and ignores
                             ' the parent's compensation.
                             Return Math.PI / objComponent.intNumberOfTeeth
@@ -162,7 +162,7 @@ Partial Public Class AssyPosition
                     ElseIf TypeOf objParentcomponent Is Bevel And TypeOf objComponent Is Bevel Then
                         Dim objParentBevel As Bevel = objParentcomponent
                         Dim objBevel As Bevel = objComponent
-                        If Me.intMateType = DraviRixSE.MateType.Gear Then
+                        If Me.intMateType = MateType.Gear Then
                             ' Half a pitch of this bevel, plus another half pitch when the parent
                             ' has an odd tooth count.
                             Dim dblRackPosition As Double = Math.PI / (objBevel.intNumberOfTeeth)
@@ -177,7 +177,7 @@ Partial Public Class AssyPosition
                     ElseIf TypeOf objParentcomponent Is Elliptical And TypeOf objComponent Is Elliptical Then
                         Dim objParentEllipse As Elliptical = objParentcomponent
                         Dim objEllipse As Elliptical = objComponent
-                        If Me.intMateType = DraviRixSE.MateType.Gear Then
+                        If Me.intMateType = MateType.Gear Then
                             Return -Me.GetMateEllipticalAngle_deg(objAP.sngMateCompensateAngle)
                         Else
                             Return m_sngMateCompensateAngle

@@ -5,7 +5,7 @@ Imports SolidEdgePart
 Imports System.Math
 Imports System.Runtime.InteropServices
 Imports System.Collections.ObjectModel
-Imports DraviRixSE.OrderedPropertyGrid
+Imports DalleRia.OrderedPropertyGrid
 Namespace Global.DraviRixSE
 
 

@@ -10,7 +10,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.Security.Cryptography
 Imports System.Windows.Forms
 Imports DraviRixSE.Enumerations
-Imports DraviRixSE.OrderedPropertyGrid
+Imports DalleRia.OrderedPropertyGrid
 Namespace Global.DraviRixSE
 
 Partial Public Class AssyPosition

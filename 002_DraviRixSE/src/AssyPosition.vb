@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports SolidEdgeAssembly
 Imports SolidEdgeFramework
-Imports DraviRixSE.OrderedPropertyGrid
+Imports DalleRia.OrderedPropertyGrid
 Namespace Global.DraviRixSE
 
 <Serializable>

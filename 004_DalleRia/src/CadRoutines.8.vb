@@ -158,7 +158,7 @@ Partial Module CadRoutines
 
     Public Sub InsertAnnotationsSplineAssembly(ByVal AsText As Boolean)
 
-        Dim strNote As String = objActivePosition.GetSplineAssemblyNoteText
+        Dim strNote As String = Join(objActivePosition.GetSplineAssemblyNoteText, vbCrLf)
 
         ' The same length test applies to spline notes: zero or one character counts as nothing to
         ' place.

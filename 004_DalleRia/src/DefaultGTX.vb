@@ -116,7 +116,6 @@ Partial Module DefaultGTX
     Public objEllipticalAssy As New AssemblyGTX
     Public objAPElliptical1 As New AssyPosition("apElliptical1")
     Public objAPElliptical2 As New AssyPosition("apElliptical2")
-    Public objEllipticalGear As New Elliptical("Elliptical01")
 
     Public objDraviRix As New frmDalnoNex
 

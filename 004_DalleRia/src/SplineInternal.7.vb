@@ -718,7 +718,7 @@ Partial Public Class SplineInternal : Inherits SplineInherit
                     Sp1.Restraint(0) = EntitiesCI.Restraints.None
                 End If
 
-                If Default1.objOptions.Tooth_Creation = Options.ToothCreation.Defined_With_Composites Then
+                If Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Defined_With_Composites Then
                     F.Add(New ArcByCSECI)
 
                     ' Joins the mirrored ends of the involute data. It runs from (myDB(0),
