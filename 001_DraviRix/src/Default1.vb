@@ -5,23 +5,71 @@ Namespace Global.DraviRix
 Module Default1
     Public myYGI As New YourGearInterface()
     Public objCadAssy As Object
-    Public objRegistration As New Registration
-    Public colGears As New Collection
-    Public objAssemblyDraviRix As AssemblyGTQ = New AssemblyGTQ
+    Public ReadOnly Property objRegistration As Registration
+        Get
+            Return DalleRia.Default1.objRegistration
+        End Get
+    End Property
+    Public ReadOnly Property colGears As Collection
+        Get
+            Return DalleRia.Default1.colGears
+        End Get
+    End Property
+    Public ReadOnly Property objAssemblyDraviRix As AssemblyGTX
+        Get
+            Return DalleRia.Default1.objAssemblyDraviRix
+        End Get
+    End Property
     Public strPartExtension As String = ".SLDPRT"
     Public strAssemblyExtension As String = ".sldasm"
-    Public AddingNewComponent As Boolean = False
-    Public CreatingNewComponent As Boolean = False
-    Public objOptions As New Options
-    Public objEditComp As New frmCadEditModels
-    Public Weight_Units As String = "gram"
-    Public Spring_Units As String = "gram/mm"
-    Public Velocity_Units As String = "mm/sec"
-    Public Angle_Units As String = "deg"
+    Public ReadOnly Property AddingNewComponent As Boolean
+        Get
+            Return DalleRia.Default1.AddingNewComponent
+        End Get
+    End Property
+    Public ReadOnly Property CreatingNewComponent As Boolean
+        Get
+            Return DalleRia.Default1.CreatingNewComponent
+        End Get
+    End Property
+    Public ReadOnly Property objOptions As Options
+        Get
+            Return DalleRia.Default1.objOptions
+        End Get
+    End Property
+    Public ReadOnly Property objEditComp As frmCadEditModels
+        Get
+            Return DalleRia.Default1.objEditComp
+        End Get
+    End Property
+    Public ReadOnly Property Weight_Units As String
+        Get
+            Return DalleRia.Default1.Weight_Units
+        End Get
+    End Property
+    Public ReadOnly Property Spring_Units As String
+        Get
+            Return DalleRia.Default1.Spring_Units
+        End Get
+    End Property
+    Public ReadOnly Property Velocity_Units As String
+        Get
+            Return DalleRia.Default1.Velocity_Units
+        End Get
+    End Property
+    Public ReadOnly Property Angle_Units As String
+        Get
+            Return DalleRia.Default1.Angle_Units
+        End Get
+    End Property
     ''' <summary>
     ''' Micro sign followed by "m", the micrometre label.
     ''' </summary>
-    Public um As String = ChrW(181) + "m"
+    Public ReadOnly Property um As String
+        Get
+            Return DalleRia.Default1.um
+        End Get
+    End Property
     Public Const strDraviRix As String = "DraviRix"
     ''' <summary>
     ''' Millimetres per inch.
@@ -40,19 +88,58 @@ Module Default1
     ''' </summary>
     Public Const PI2 As Double = 6.283185307179586
     Public Const intAlpha As Integer = 120
-    Public blnDoNotRecalculate As Boolean = False
-    Public blnMouseDownSmoothing As Boolean
+    Public Property blnDoNotRecalculate As Boolean
+        Get
+            Return DalleRia.Default1.blnDoNotRecalculate
+        End Get
+        Set(value As Boolean)
+            DalleRia.Default1.blnDoNotRecalculate = value
+        End Set
+    End Property
+    Public ReadOnly Property blnMouseDownSmoothing As Boolean
+        Get
+            Return DalleRia.Default1.blnMouseDownSmoothing
+        End Get
+    End Property
     Public varRetString As String
-    Public objActiveComponent As Object
-    Public objActivePosition As AssyPosition
+    Public ReadOnly Property objActiveComponent As Object
+        Get
+            Return DalleRia.Default1.objActiveComponent
+        End Get
+    End Property
+    Public ReadOnly Property objActivePosition As AssyPosition
+        Get
+            Return DalleRia.Default1.objActivePosition
+        End Get
+    End Property
     Public objAddGearBelt As frmAddGearBelt
     Public vbWhite As Color = Color.White
     Public PenHidden As SystemPens
-    Public objAPCycloidal As New AssyPosition("apCycloidal")
-    Public objCycloidalSet As New CycloidalSet("Cycloidal01")
-    Public objAPElliptical1 As New AssyPosition("apElliptical1")
-    Public objAPElliptical2 As New AssyPosition("apElliptical2")
-    Public objEllipticalGear As New Elliptical("Elliptical01")
+    Public ReadOnly Property objAPCycloidal As AssyPosition
+        Get
+            Return DalleRia.DefaultGTX.objAPCycloidal
+        End Get
+    End Property
+    Public ReadOnly Property objCycloidalSet As CycloidalSet
+        Get
+            Return DalleRia.DefaultGTX.objCycloidalSet
+        End Get
+    End Property
+    Public ReadOnly Property objAPElliptical1 As AssyPosition
+        Get
+            Return DalleRia.DefaultGTX.objAPElliptical1
+        End Get
+    End Property
+    Public ReadOnly Property objAPElliptical2 As AssyPosition
+        Get
+            Return DalleRia.DefaultGTX.objAPElliptical2
+        End Get
+    End Property
+    Public ReadOnly Property objEllipticalGear As Elliptical
+        Get
+            Return DalleRia.DefaultGTX.objEllipticalGear
+        End Get
+    End Property
     ''' <summary>
     ''' Settings live in Documents\DraviRix\&lt;major version&gt; and the folder is created on first
     ''' use, so each major version keeps its own folder. There is no trailing backslash; callers add
@@ -676,7 +763,7 @@ L31:
             Return ComponentActiveType.AnnotationSelectorActive
         ElseIf TypeOf (myObj) Is AssyPosition Then
             Return ComponentActiveType.AssyPosition
-        ElseIf TypeOf (myObj) Is AssemblyGTQ Then
+        ElseIf TypeOf (myObj) Is AssemblyGTX Then
             Return ComponentActiveType.Assembly
         Else
             Return ComponentActiveType.Other

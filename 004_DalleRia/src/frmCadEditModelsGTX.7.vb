@@ -143,7 +143,7 @@ Partial Public Class frmCadEditModelsGTX
             ' the new profile, which is what the message asks of the user.
             DeleteSketchEntities(objCadEditPart, oSketch, True)
             With myB.PartCAD(myAP)
-                CadRoutines.DrawSketch(objCadEditPart, .SketchRevolveBase.SketchCI.Entities, 9, oSketch, , _
+                CadRoutines.DrawSketch(objCadEditPart, .SketchRevolveBase.SketchCI.Entities, 9, oSketch, Nothing, _
                     .SketchRevolveBase.Name, .SketchRevolveBase.Axis, conv, 0, False)
             End With
             strError = "The profile was recreated for the base sketch.  Please specify the sketch in the revolve base feature."

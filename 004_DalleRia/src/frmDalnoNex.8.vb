@@ -1,7 +1,7 @@
 Partial Public Class frmDalnoNex
     Inherits System.Windows.Forms.Form
 
-  Private Sub OpenSizing()
+  Public Sub OpenSizing()
 
     ' Returns whichever button is pressed; the module never opens with this option.
     If objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute Then

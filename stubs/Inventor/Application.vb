@@ -34,6 +34,8 @@ Namespace Inventor
     <System.Runtime.InteropServices.ProgId("Inventor.Application")>
     Public Class Application
         Public Property Visible As Boolean
+        ''' True while the program wants no dialogs; the stand-in never shows any.
+        Public Property SilentOperation As Boolean
         Public ReadOnly Property Documents As Documents
         Public ReadOnly Property ActiveView As New View()
         Public ReadOnly Property TransientGeometry As New TransientGeometry()
@@ -120,6 +122,22 @@ Namespace Inventor
 
         ''' Opens a file this stand-in wrote (or a template in the same text form). A missing file raises an error.
         Public Function Open(ByVal FullDocumentName As String, Optional ByVal OpenVisible As Boolean = True) As Document
+            Dim objDoc As Document = Load(FullDocumentName)
+            Active = objDoc
+            Return objDoc
+        End Function
+
+        ''' The document of the file a component or derived part refers to: the open one saved to that file, else the
+        ''' file read in (listed among the documents but not made active).
+        Friend Function Reference(ByVal FullDocumentName As String) As Document
+            Dim strFull As String = Path.GetFullPath(FullDocumentName)
+            For Each objDoc As Document In m_colDocs
+                If objDoc.FullFileName <> "" AndAlso String.Equals(Path.GetFullPath(objDoc.FullFileName), strFull, StringComparison.OrdinalIgnoreCase) Then Return objDoc
+            Next
+            Return Load(FullDocumentName)
+        End Function
+
+        Private Function Load(ByVal FullDocumentName As String) As Document
             If Not File.Exists(FullDocumentName) Then Throw New FileNotFoundException("File not found: " & FullDocumentName, FullDocumentName)
             Dim strLines() As String = File.ReadAllLines(FullDocumentName)
             Dim strKind As String = Path.GetExtension(FullDocumentName).ToLowerInvariant()
@@ -133,7 +151,6 @@ Namespace Inventor
             objDoc.FullFileName = FullDocumentName
             objDoc.ReadText(strLines)
             m_colDocs.Add(objDoc)
-            Active = objDoc
             Return objDoc
         End Function
 
@@ -193,6 +210,10 @@ Namespace Inventor
             End If
         End Sub
 
+        ''' Brings the model up to date. The stand-in keeps nothing stale (it solves no constraints), so nothing changes.
+        Public Sub Update()
+        End Sub
+
         Public Sub Save()
             If FullFileName = "" Then Throw New InvalidOperationException("The document has never been saved; use SaveAs.")
             SaveAs(FullFileName, False)
@@ -235,10 +256,11 @@ Namespace Inventor
 
     Public Class AssemblyDocument
         Inherits Document
-        Public ReadOnly Property ComponentDefinition As New AssemblyComponentDefinition()
+        Public ReadOnly Property ComponentDefinition As AssemblyComponentDefinition
 
         Friend Sub New(ByVal objApp As Application, ByVal strName As String)
             MyBase.New(objApp, strName)
+            ComponentDefinition = New AssemblyComponentDefinition(Me)
         End Sub
 
         Public Overrides ReadOnly Property DocumentType As DocumentTypeEnum
@@ -528,6 +550,32 @@ Namespace Inventor
                 M(i, 3) = p(i) - (R(i, 0) * p(0) + R(i, 1) * p(1) + R(i, 2) * p(2))
             Next
         End Sub
+
+        ''' Makes this transform the product Other x this (Other applied after).
+        Friend Sub PreMultiply(ByVal Other As Matrix)
+            Dim R(3, 3) As Double
+            For i As Integer = 0 To 3
+                For j As Integer = 0 To 3
+                    For k As Integer = 0 To 3
+                        R(i, j) += Other.M(i, k) * M(k, j)
+                    Next
+                Next
+            Next
+            Array.Copy(R, M, 16)
+        End Sub
+
+        ''' Reads the form Text writes.
+        Friend Shared Function FromText(ByVal str As String) As Matrix
+            Dim objMatrix As New Matrix()
+            Dim strRows() As String = str.Trim().TrimStart("["c).TrimEnd("]"c).Split(";"c)
+            For i As Integer = 0 To Math.Min(2, strRows.Length - 1)
+                Dim strCells() As String = strRows(i).Split(","c)
+                For j As Integer = 0 To Math.Min(3, strCells.Length - 1)
+                    objMatrix.M(i, j) = Fmt.D(strCells(j))
+                Next
+            Next
+            Return objMatrix
+        End Function
 
         Friend Function Text() As String
             Dim colRows As New List(Of String)

@@ -1,5 +1,5 @@
 ' Stand-in for the Autodesk Inventor API: only the types and members this program calls. Not the real product.
-' The part and assembly definitions: work geometry, sketches, features, parameters and occurrences.
+' The part and assembly definitions: work geometry, sketches, features, bodies, parameters, occurrences and constraints.
 Imports System.Collections.Generic
 Imports System.Text
 
@@ -46,7 +46,7 @@ Namespace Inventor
     End Class
 
     Public Class PartComponentDefinition
-        Friend ReadOnly Document As PartDocument
+        Public ReadOnly Property Document As PartDocument
         Public ReadOnly Property WorkPlanes As New WorkPlanes(Me)
         Public ReadOnly Property WorkAxes As New WorkAxes(Me)
         Public ReadOnly Property WorkPoints As New WorkPoints(Me)
@@ -54,32 +54,31 @@ Namespace Inventor
         Public ReadOnly Property Sketches3D As New Sketches3D(Me)
         Public ReadOnly Property Features As New PartFeatures(Me)
         Public ReadOnly Property Parameters As New Parameters()
+        Public ReadOnly Property SurfaceBodies As New SurfaceBodies()
+        Public ReadOnly Property ReferenceComponents As ReferenceComponents
 
         Friend Sub New(ByVal objDoc As PartDocument)
             Document = objDoc
+            ReferenceComponents = New ReferenceComponents(Me)
         End Sub
 
         Friend Sub WriteText(ByVal sb As StringBuilder)
             Parameters.WriteText(sb)
-            For Each objPlane As WorkPlane In WorkPlanes.Items
-                sb.Append("workplane ").Append(objPlane.Name).Append(" ").Append(objPlane.Definition).Append(If(objPlane.Visible, "", " hidden")).Append(vbCrLf)
-            Next
-            For Each objAxis As WorkAxis In WorkAxes.Items
-                sb.Append("workaxis ").Append(objAxis.Name).Append(" ").Append(objAxis.Definition).Append(vbCrLf)
-            Next
-            For Each objPoint As WorkPoint In WorkPoints.Items
-                sb.Append("workpoint ").Append(objPoint.Name).Append(" ").Append(Fmt.P3(objPoint.X, objPoint.Y, objPoint.Z)).Append(vbCrLf)
-            Next
+            WorkPlanes.WriteText(sb)
+            WorkAxes.WriteText(sb)
+            WorkPoints.WriteText(sb)
             For Each objSketch As PlanarSketch In Sketches.Items
                 objSketch.WriteText(sb)
             Next
             For Each objSketch As Sketch3D In Sketches3D.Items
                 objSketch.WriteText(sb)
             Next
+            ReferenceComponents.DerivedPartComponents.WriteText(sb)
             Features.WriteText(sb)
+            SurfaceBodies.WriteText(sb)
         End Sub
 
-        ''' Reads back sketches (entities and dimensions by name) and parameters.
+        ''' Reads back work geometry, sketches (entities and dimensions by name), parameters and bodies.
         Friend Sub ReadText(ByVal strLines() As String)
             Dim objSketch As PlanarSketch = Nothing
             For Each strLine As String In strLines
@@ -95,53 +94,16 @@ Namespace Inventor
                 Else
                     objSketch = Nothing
                     If strLine.StartsWith("parameter ") Then Parameters.ReadLine(strLine)
+                    If strLine.StartsWith("workplane ") Then WorkPlanes.ReadLine(strLine)
+                    If strLine.StartsWith("workaxis ") Then WorkAxes.ReadLine(strLine)
+                    If strLine.StartsWith("workpoint ") Then WorkPoints.ReadLine(strLine)
+                    If strLine.StartsWith("body ") Then SurfaceBodies.ReadLine(strLine)
                 End If
             Next
         End Sub
     End Class
 
-    Public Class AssemblyComponentDefinition
-        Public ReadOnly Property Occurrences As New ComponentOccurrences()
-
-        Friend Sub WriteText(ByVal sb As StringBuilder)
-            For Each objOcc As ComponentOccurrence In Occurrences.Items
-                sb.Append("occurrence ").Append(objOcc.Name).Append(" file=").Append(objOcc.FileName).Append(" matrix=").Append(objOcc.Transformation.Text())
-                sb.Append(If(objOcc.Grounded, " grounded", "")).Append(vbCrLf)
-            Next
-        End Sub
-    End Class
-
-    Public Class ComponentOccurrences
-        Inherits ItemList(Of ComponentOccurrence)
-
-        ''' Places the file given; a missing file raises an error.
-        Public Function Add(ByVal FullDocumentName As String, ByVal Position As Matrix) As ComponentOccurrence
-            If Not System.IO.File.Exists(FullDocumentName) Then Throw New System.IO.FileNotFoundException("File not found: " & FullDocumentName, FullDocumentName)
-            Dim objOcc As New ComponentOccurrence(System.IO.Path.GetFileNameWithoutExtension(FullDocumentName) & ":" & (Items.Count + 1), FullDocumentName, Position)
-            Items.Add(objOcc)
-            Return objOcc
-        End Function
-
-        Default Public ReadOnly Property Item(ByVal Index As Object) As ComponentOccurrence
-            Get
-                Return ByIndexOrName(Index, Function(o) o.Name)
-            End Get
-        End Property
-    End Class
-
-    Public Class ComponentOccurrence
-        Public Property Name As String
-        Public Property Grounded As Boolean
-        Friend ReadOnly FileName As String
-        Friend ReadOnly Transformation As Matrix
-
-        Friend Sub New(ByVal strName As String, ByVal strFile As String, ByVal objMatrix As Matrix)
-            Name = strName
-            FileName = strFile
-            Transformation = objMatrix
-        End Sub
-    End Class
-
+@@ASSY@@
     ''' A work plane: an origin and two in-plane unit axes (sketch X and Y).
     Public Class WorkPlane
         Public Property Name As String

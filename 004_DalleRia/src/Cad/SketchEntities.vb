@@ -240,7 +240,7 @@ End Class
 Public Class SplineCI
     Inherits SketchEntityCI
 
-    Public DB() As Double
+    Public Property DB As Double()
     Public Is2d As Boolean
 
 End Class
