@@ -377,7 +377,7 @@ Out:
         ' Create a double array of transform 
         ' values; the array represents only one transformation 
 
-        If objAssemblyDraviRix(strText) = True Then
+        If TypeOf objAssemblyDraviRix(strText) Is AssemblyGTX Then
             ' Callers get Nothing both here and when AddComponents fails, so they must check the
             ' result before using it.
             Return Nothing

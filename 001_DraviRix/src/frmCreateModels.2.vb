@@ -144,7 +144,7 @@ Partial Public Class frmCreateModels
                     ' Non-worm items for which objAssemblyDraviRix.Item(name) is true are left off
                     ' both lists, although the file check above has already run. Worm sets never
                     ' go through this test.
-                    If Not DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Then
+                    If Not TypeOf DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Is AssemblyGTX Then
                         If blnOldComponent Then
                             If strExistingModels = "" Then
                                 strExistingModels = "The following existing component(s) will be overwritten:" & vbNewLine & _
@@ -241,7 +241,7 @@ Partial Public Class frmCreateModels
                             blnOldComponent = Formulas.DetermineIfFileExists(strPath & objItem.strname & "_nut" & DraviRix.Default1.strPartExtension)
                         Else
                             blnOldComponent = Formulas.DetermineIfFileExists(strPath & objItem.strname & DraviRix.Default1.strPartExtension)
-                            If Not DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Then
+                            If Not TypeOf DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Is AssemblyGTX Then
                                 If blnOldComponent Then
                                     If strExistingModels = "" Then
                                         strExistingModels = "The following existing component(s) will be used:" & vbNewLine & _
@@ -332,7 +332,7 @@ Partial Public Class frmCreateModels
                         Else
                             ' Here the Item test comes before the file check, so the file is not
                             ' looked up for names the test excludes.
-                            If Not DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Then
+                            If Not TypeOf DraviRix.Default1.objAssemblyDraviRix.Item(objItem.strName) Is AssemblyGTX Then
                                 blnOldComponent = Formulas.DetermineIfFileExists(strPath & objItem.strname & DraviRix.Default1.strPartExtension)
                                 If blnOldComponent Then
                                     If strExistingModels = "" Then

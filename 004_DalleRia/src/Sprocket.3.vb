@@ -380,7 +380,7 @@ Partial Public Class Sprocket
                 ' branches.
                 OD = dblPitchDiameter + 1.25 * dblChainPitch - dblRollerDiameter
 
-            ElseIf Chain_Number >= ChainNumber.ASME_B29_2M_2007_Silent_Chain_3_18mm_Pitch And Chain_Number <= ChainNumber.ASME_B29_2M_2007_Silent_Chain_60_90mm_Pitch Then
+            ElseIf Chain_Number >= ChainNumber.ASME_B29_2M_2007_Silent_Chain_0_1875_Pitch And Chain_Number <= ChainNumber.ASME_B29_2M_2007_Silent_Chain_50_80mm_Pitch Then
                 ' Silent-chain OD is whatever MHD returns, so changing the silent-chain branch of
                 ' MHD also changes OD.
                 OD = MHD
@@ -489,7 +489,7 @@ Partial Public Class Sprocket
             If Chain_Number >= ChainNumber.DIN_03_8187_1 Then
                 'for roller chain
                 MHD = dblChainPitch * Cotan(360.0# / intNumberofTeeth / 2.0# * (Math.PI / 180.0#)) - 1.05 * dblPlateDepthG - 2 * r4 - 0.03937007874015748 * Inch
-            ElseIf Chain_Number >= ChainNumber.ASME_B29_2M_2007_Silent_Chain_3_18mm_Pitch Then
+            ElseIf Chain_Number >= ChainNumber.ASME_B29_2M_2007_Silent_Chain_0_1875_Pitch Then
                 'for silent chain
                 MHD = dblSC_E(Me) + dblSC_TipRadius(Me) * 2
             ElseIf bSprocketDoublePitch = False Then

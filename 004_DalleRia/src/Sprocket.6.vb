@@ -21,7 +21,7 @@ Partial Public Class Sprocket
         Get
             ' Chain numbers from DIN_Series_04B onward always report one strand. The setter still
             ' stores the value, but the getter ignores it for these chains.
-            If Me.Chain_Number >= ChainNumber.DIN_Series_04B Then
+            If Me.Chain_Number >= ChainNumber.DIN_04_8187_1 Then
                 Return 1
             Else
                 Return m_intNumberOfStrands
@@ -413,7 +413,7 @@ Partial Public Class Sprocket
                 DrawRoutines.DrawCircle3d(G, myPenC, s.MHD, myAP.dblX, dblY, myAP.dblZ - sngHubWidth + s.pitch(s.intSeries) + MissingCuts, 0, sngEW, sngNS, 60, Scale / sngInch, 0.25, False, 0)
                 DrawRoutines.DrawCylinderEdges(G, myPenC, "Z"c, s.MHD, (s.pitch(s.intSeries) - s.dblSprocketWidth) / 2, s.MHD, -(s.pitch(s.intSeries) - s.dblSprocketWidth) / 2, myAP.dblX, dblY, myAP.dblZ - sngHubWidth + s.dblSprocketWidth + (s.pitch(s.intSeries) - s.dblSprocketWidth) / 2 + MissingCuts, 0, sngEW, sngNS, Scale / sngInch)
             End If
-            If s.Chain_Number <= ChainNumber.ASME_Series_48A Then
+            If s.Chain_Number <= ChainNumber.ANSI_240__ISO_48A_Chain Then
                 s.DrawToothCutASME_B29_10M_1997(G, s, myAP, myInstance, myPen, sngEW, sngNS, myAP.dblX, dblY, myAP.dblZ - sngHubWidth + s.dblSprocketWidth / 2 + MissingCuts, Rotation, Scale / sngInch)
             Else
                 s.DrawToothCutASME_B29_10M_1997(G, s, myAP, myInstance, myPen, sngEW, sngNS, myAP.dblX, dblY, myAP.dblZ - sngHubWidth + s.dblSprocketWidth / 2 + MissingCuts, Rotation, Scale / sngInch)

@@ -34,7 +34,7 @@ Partial Public Class Sprocket
         Else
             ' Relies on ChainNumber order: members up to this roller chain use the 0.65 slope, the
             ' rest 0.95.
-            If Me.Chain_Number <= ChainNumber.ASME_B29_1M_1997_Precision_Power_Transmission_35_Roller_Chain Then
+            If Me.Chain_Number <= ChainNumber.ANSI_35__ISO_06C_Chain Then
                 ' Empirical start angle in radians. For example, N = 16 gives 1.5 - (10/30) × 0.65
                 ' ≈ 1.283, and N = 36 gives 0.85.
                 a4 = 1.5 - ((Me.intNumberofTeeth - 6) / 30) * 0.65
@@ -52,7 +52,7 @@ Partial Public Class Sprocket
         Dim oMe As PointF, oWf As PointF, oPC As PointF, oWe As PointF, oRt As PointF, oEnd As PointF, oRm As PointF, x2 As Single
 
         If Me.intNumberofTeeth > 36 Then Exit Sub 'because the point won't get set
-        If Me.Chain_Number <= ChainNumber.ASME_B29_1M_1997_Precision_Power_Transmission_35_Roller_Chain Then
+        If Me.Chain_Number <= ChainNumber.ANSI_35__ISO_06C_Chain Then
             If Me.intNumberofTeeth < 7 Then Exit Sub 'because points 2, 3 & 4 end up getting set at the same place which throws off the drawing routine.
         Else
             If Me.intNumberofTeeth < 6 Then Exit Sub 'because the curve will turn inside out
@@ -364,7 +364,7 @@ Partial Public Class Sprocket
         Get
             ' Depends on the declared order of ChainNumber; a member added inside this range
             ' changes which chains get a half-pitch tip radius.
-            If Chain_Number >= ChainNumber.ASME_B29_1M_1997_Precision_Power_Transmission_25_Roller_Chain And Chain_Number <= ChainNumber.ASME_B29_2M_2007_Silent_Chain_18_75CP Then
+            If Chain_Number >= ChainNumber.ANSI_25__ISO_04C_Chain And Chain_Number <= ChainNumber.ASME_B29_2M_2007_Silent_Chain_0_1875_Pitch Then
                 dblRt = 0.5 * dblChainPitch
             Else
                 dblRt = dblSC_TipRadius(Me)

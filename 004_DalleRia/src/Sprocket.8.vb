@@ -80,33 +80,33 @@ Partial Public Class Sprocket
                 ' no Case Else, so a chain number in no range leaves both sketches' Entities as
                 ' PartFeaturesALL set them.
                 Select Case Me.Chain_Number
-                    Case Is < Sprocket.ChainNumber.A38 'ANSI profile
+                    Case Is < Sprocket.ChainNumber.ASME_B29_2M_2007_Silent_Chain_0_1875_Pitch 'ANSI profile
 
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colANSIRevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colANSIToothEntities(blnForDXF)
 
-                    Case Is < Sprocket.ChainNumber.A45
+                    Case Is < Sprocket.ChainNumber.DIN_03_8187_1
 
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colASMERevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colASMESilentChainToothEntities(blnForDXF)
 
-                    Case Sprocket.ChainNumber.B92_40 To Sprocket.ChainNumber.B140
+                    Case Sprocket.ChainNumber.ASME_B29_10M_1997_No_2010 To Sprocket.ChainNumber.ASME_B29_10M_1997_No_5628
 
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colANSIRevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colASME_B92_10M_15M_ToothEntities(blnForDXF)
 
 
-                    Case Sprocket.ChainNumber.B145_40 To Sprocket.ChainNumber.B212_50
+                    Case Sprocket.ChainNumber.ASME_B29_15M_1997_No_2915_10 To Sprocket.ChainNumber.ASME_B29_15M_1997_No_2915_90
 
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colANSIRevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colASME_B92_10M_15M_ToothEntities(blnForDXF)
 
 
-                    Case Sprocket.ChainNumber.A45 To (ChainNumber.A88 - 1) 'DIN profile
+                    Case Sprocket.ChainNumber.DIN_03_8187_1 To (ChainNumber.ASME_B29_10M_1997_No_2010 - 1) 'DIN profile
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colDINRevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colDINToothEntities(blnForDXF)
 
-                    Case Sprocket.ChainNumber.B915 To ChainNumber.B875 'BTB profile
+                    Case Sprocket.ChainNumber.Non_standard_Bicycle_with_Deraileur To ChainNumber.Non_standard_630 'BTB profile
                         m_CADFeatures.SketchRevolveBase.SketchCI.Entities = Me.colANSIRevolveEntities
                         m_CADFeatures.SketchExtrudeTooth.SketchCI.Entities = Me.colANSIToothEntities(blnForDXF)
 
@@ -183,7 +183,7 @@ Partial Public Class Sprocket
             m_CADFeatures.Pattern.PatternType = EntitiesCI.PatternType.Circular
             m_CADFeatures.Pattern.TeethToPattern = Me.intTeethToPattern
 
-            If Me.Chain_Number >= Sprocket.ChainNumber.B92_40 And Me.Chain_Number <= Sprocket.ChainNumber.B212_50 Then
+            If Me.Chain_Number >= Sprocket.ChainNumber.ASME_B29_10M_1997_No_2010 And Me.Chain_Number <= Sprocket.ChainNumber.ASME_B29_15M_1997_No_2915_90 Then
                 m_CADFeatures.Pattern.blnGeoPattern = False 'try linear repeats due to issues with sk_tool.
             Else
                 m_CADFeatures.Pattern.blnGeoPattern = True

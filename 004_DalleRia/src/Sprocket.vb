@@ -445,10 +445,10 @@ Partial Public Class Sprocket
             dblHubFilletSide(1) = dblHubFilletSide(1) * sngFactor
             ' Indexes 1 and 2 of the default indexer are scaled with the side 1 and side 2 hub
             ' values.
-            Me(1) = Me(1) * sngFactor
+            MyBase.Item(1) = MyBase.Item(1) * sngFactor
             dblHubDiameterSide(2) = dblHubDiameterSide(2) * sngFactor
             dblHubFilletSide(2) = dblHubFilletSide(2) * sngFactor
-            Me(2) = Me(2) * sngFactor
+            MyBase.Item(2) = MyBase.Item(2) * sngFactor
         End If
     End Sub
 

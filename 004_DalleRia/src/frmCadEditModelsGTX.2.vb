@@ -28,7 +28,7 @@ Partial Public Class frmCadEditModelsGTX
     ''' Runs only if the form's own Handles clause or an AddHandler call wires it up. Item(1) throws
     ''' ArgumentOutOfRangeException when the control has fewer than two tab pages.
     ''' </summary>
-    Private Sub frmCadEditModelsGTX_FormClosing(sender As Object,  e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmCadEditModelsGTX_FormClosing(sender As Object,  e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' While the second tab is enabled, the global assembly and active position are reset to
         ' the values held in myHoldEditAssy and myAPHold.
@@ -45,7 +45,7 @@ Partial Public Class frmCadEditModelsGTX
 
     End Sub
 
-    Private Sub frmCadEditModelsGTX_Load(sender As Object, e As EventArgs)
+    Private Sub frmCadEditModelsGTX_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         ' Component names are copied from the models before LinkToCAD, so the lists and text boxes
         ' are filled with these names already in place.

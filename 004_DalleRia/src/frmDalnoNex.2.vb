@@ -1211,7 +1211,7 @@ Partial Public Class frmDalnoNex
                             ' up use ANSI; any other value below 45 uses ASME; 45 through 66
                             ' use DIN; 67 through 83 use ASME_B92_10_15. Cycloidal_Tangential
                             ' is checked first and overrides all of these.
-                            If p791.Chain_Number = Sprocket.ChainNumber.ChainNumber_0 Then
+                            If p791.Chain_Number = Sprocket.ChainNumber.Special_geometry_ASA Then
                                 Sprocket.RevolveSprocketANSI(p791, Def_Element,
                                                                      999, g, pnAQ, sngEW(intTabNum),
                                                                      sngNS(intTabNum),

@@ -610,6 +610,16 @@ Namespace Inventor
             Return Double.Parse(str, CultureInfo.InvariantCulture)
         End Function
 
+        ''' Where the definition starts in "NAME DEFINITION": the first of the markers found (" origin" only at the end), or -1.
+        Friend Function DefinitionStart(ByVal str As String, ByVal ParamArray strMarkers() As String) As Integer
+            Dim intFirst As Integer = -1
+            For Each strMarker As String In strMarkers
+                Dim i As Integer = If(strMarker = " origin", If(str.EndsWith(strMarker), str.Length - strMarker.Length, -1), str.IndexOf(strMarker))
+                If i >= 0 AndAlso (intFirst < 0 OrElse i < intFirst) Then intFirst = i
+            Next
+            Return intFirst
+        End Function
+
         ''' Reads "(x,y)" or "(x,y,z)" into numbers.
         Friend Function Coords(ByVal str As String) As Double()
             Dim strParts() As String = str.Trim().TrimStart("("c).TrimEnd(")"c).Split(","c)

@@ -1,6 +1,7 @@
 ' Stand-in for the Autodesk Inventor API: only the types and members this program calls. Not the real product.
 ' The part and assembly definitions: work geometry, sketches, features, bodies, parameters, occurrences and constraints.
 Imports System.Collections.Generic
+Imports System.Linq
 Imports System.Text
 
 Namespace Inventor
@@ -103,7 +104,6 @@ Namespace Inventor
         End Sub
     End Class
 
-@@ASSY@@
     ''' A work plane: an origin and two in-plane unit axes (sketch X and Y).
     Public Class WorkPlane
         Public Property Name As String
@@ -118,12 +118,11 @@ Namespace Inventor
         End Property
     End Class
 
+    ''' The work planes of a part or assembly definition.
     Public Class WorkPlanes
         Inherits ItemList(Of WorkPlane)
-        Private ReadOnly m_objDef As PartComponentDefinition
 
-        Friend Sub New(ByVal objDef As PartComponentDefinition)
-            m_objDef = objDef
+        Friend Sub New(ByVal objDef As Object)
             Make("YZ Plane", {0, 0, 0}, {0, 1, 0}, {0, 0, 1}, "origin")
             Make("XZ Plane", {0, 0, 0}, {1, 0, 0}, {0, 0, -1}, "origin")
             Make("XY Plane", {0, 0, 0}, {1, 0, 0}, {0, 1, 0}, "origin")
@@ -139,6 +138,31 @@ Namespace Inventor
         Private Function NextName() As String
             Return "Work Plane" & (Items.Count - 2)
         End Function
+
+        Friend Sub WriteText(ByVal sb As StringBuilder)
+            For Each objPlane As WorkPlane In Items
+                sb.Append("workplane ").Append(objPlane.Name).Append(" ").Append(objPlane.Definition).Append(If(objPlane.Visible, "", " hidden"))
+                sb.Append(" at ").Append(Fmt.P3(objPlane.Origin(0), objPlane.Origin(1), objPlane.Origin(2)))
+                sb.Append(" x=").Append(Fmt.P3(objPlane.XAxis(0), objPlane.XAxis(1), objPlane.XAxis(2)))
+                sb.Append(" y=").Append(Fmt.P3(objPlane.YAxis(0), objPlane.YAxis(1), objPlane.YAxis(2))).Append(vbCrLf)
+            Next
+        End Sub
+
+        ''' Reads back a plane WriteText wrote (the origin planes are there already).
+        Friend Sub ReadLine(ByVal strLine As String)
+            Dim strRest As String = strLine.Substring("workplane ".Length)
+            Dim intAt As Integer = strRest.LastIndexOf(" at (")
+            If intAt < 0 Then Return
+            Dim strWords() As String = strRest.Substring(intAt + 4).Split(" "c)
+            Dim strHead As String = strRest.Substring(0, intAt)
+            Dim blnHidden As Boolean = strHead.EndsWith(" hidden")
+            If blnHidden Then strHead = strHead.Substring(0, strHead.Length - 7)
+            Dim intDef As Integer = Fmt.DefinitionStart(strHead, " offset from ", " through ", " origin")
+            If intDef < 0 OrElse strHead.Substring(intDef + 1) = "origin" Then Return
+            Dim strName As String = strHead.Substring(0, intDef)
+            If Items.Exists(Function(p) p.Name = strName) Then Return
+            Make(strName, Fmt.Coords(strWords(0)), Fmt.Coords(strWords(1).Substring(2)), Fmt.Coords(strWords(2).Substring(2)), strHead.Substring(intDef + 1)).Visible = Not blnHidden
+        End Sub
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As WorkPlane
             Get
@@ -194,13 +218,37 @@ Namespace Inventor
         Friend Definition As String
     End Class
 
+    ''' The work axes of a part or assembly definition.
     Public Class WorkAxes
         Inherits ItemList(Of WorkAxis)
 
-        Friend Sub New(ByVal objDef As PartComponentDefinition)
+        Friend Sub New(ByVal objDef As Object)
             Items.Add(New WorkAxis With {.Name = "X Axis", .Origin = {0, 0, 0}, .Direction = {1, 0, 0}, .Definition = "origin"})
             Items.Add(New WorkAxis With {.Name = "Y Axis", .Origin = {0, 0, 0}, .Direction = {0, 1, 0}, .Definition = "origin"})
             Items.Add(New WorkAxis With {.Name = "Z Axis", .Origin = {0, 0, 0}, .Direction = {0, 0, 1}, .Definition = "origin"})
+        End Sub
+
+        Friend Sub WriteText(ByVal sb As StringBuilder)
+            For Each objAxis As WorkAxis In Items
+                sb.Append("workaxis ").Append(objAxis.Name).Append(" ").Append(objAxis.Definition)
+                sb.Append(" at ").Append(Fmt.P3(objAxis.Origin(0), objAxis.Origin(1), objAxis.Origin(2)))
+                sb.Append(" direction=").Append(Fmt.P3(objAxis.Direction(0), objAxis.Direction(1), objAxis.Direction(2))).Append(vbCrLf)
+            Next
+        End Sub
+
+        ''' Reads back an axis WriteText wrote (the origin axes are there already).
+        Friend Sub ReadLine(ByVal strLine As String)
+            Dim strRest As String = strLine.Substring("workaxis ".Length)
+            Dim intAt As Integer = strRest.LastIndexOf(" at (")
+            If intAt < 0 Then Return
+            Dim strWords() As String = strRest.Substring(intAt + 4).Split(" "c)
+            Dim strHead As String = strRest.Substring(0, intAt)
+            Dim intDef As Integer = Fmt.DefinitionStart(strHead, " between ", " origin")
+            If intDef < 0 OrElse strHead.Substring(intDef + 1) = "origin" Then Return
+            Dim strName As String = strHead.Substring(0, intDef)
+            If Items.Exists(Function(a) a.Name = strName) Then Return
+            Items.Add(New WorkAxis With {.Name = strName, .Origin = Fmt.Coords(strWords(0)), .Direction = Fmt.Coords(strWords(1).Substring(10)),
+                                         .Definition = strHead.Substring(intDef + 1)})
         End Sub
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As WorkAxis
@@ -232,11 +280,28 @@ Namespace Inventor
         Friend X As Double, Y As Double, Z As Double
     End Class
 
+    ''' The work points of a part or assembly definition.
     Public Class WorkPoints
         Inherits ItemList(Of WorkPoint)
 
-        Friend Sub New(ByVal objDef As PartComponentDefinition)
+        Friend Sub New(ByVal objDef As Object)
             Items.Add(New WorkPoint With {.Name = "Center Point"})
+        End Sub
+
+        Friend Sub WriteText(ByVal sb As StringBuilder)
+            For Each objPoint As WorkPoint In Items
+                sb.Append("workpoint ").Append(objPoint.Name).Append(" ").Append(Fmt.P3(objPoint.X, objPoint.Y, objPoint.Z)).Append(vbCrLf)
+            Next
+        End Sub
+
+        Friend Sub ReadLine(ByVal strLine As String)
+            Dim strRest As String = strLine.Substring("workpoint ".Length)
+            Dim intAt As Integer = strRest.LastIndexOf(" (")
+            If intAt < 0 Then Return
+            Dim strName As String = strRest.Substring(0, intAt)
+            If Items.Exists(Function(p) p.Name = strName) Then Return
+            Dim c() As Double = Fmt.Coords(strRest.Substring(intAt + 1))
+            Items.Add(New WorkPoint With {.Name = strName, .X = c(0), .Y = c(1), .Z = c(2)})
         End Sub
 
         Default Public ReadOnly Property Item(ByVal Index As Object) As WorkPoint
@@ -254,8 +319,26 @@ Namespace Inventor
     End Class
 
     Public Class Parameter
-        Public Property Name As String
+        Private m_strName As String
+        Friend Owner As Parameters
         Public Property Value As Object
+
+        ''' As in Inventor, a name must start with a letter, hold only letters, digits and underscores, and be free in the
+        ''' document; otherwise setting it raises an error.
+        Public Property Name As String
+            Get
+                Return m_strName
+            End Get
+            Set(ByVal value As String)
+                If String.IsNullOrEmpty(value) OrElse Not Char.IsLetter(value(0)) OrElse Not value.All(Function(c) Char.IsLetterOrDigit(c) OrElse c = "_"c) Then
+                    Throw New ArgumentException("""" & value & """ is not a valid parameter name.")
+                End If
+                If Owner IsNot Nothing AndAlso Owner.Items.Exists(Function(p) p IsNot Me AndAlso p.Name = value) Then
+                    Throw New ArgumentException("The parameter name """ & value & """ is taken.")
+                End If
+                m_strName = value
+            End Set
+        End Property
 
         Public Property Expression As String
             Get
@@ -278,7 +361,7 @@ Namespace Inventor
         End Property
 
         Friend Function Make(ByVal dblValue As Double, Optional ByVal strName As String = Nothing) As Parameter
-            Dim objParam As New Parameter With {.Name = If(strName, "d" & Items.Count), .Value = dblValue}
+            Dim objParam As New Parameter With {.Name = If(strName, "d" & Items.Count), .Value = dblValue, .Owner = Me}
             Items.Add(objParam)
             Return objParam
         End Function

@@ -17,8 +17,25 @@ Namespace Inventor
         kDashDottedLineType = 37638
     End Enum
 
+    ''' The kinds of sketch constraint (only the ground value is Inventor's; the others are the stand-in's own numbers).
     Public Enum ObjectTypeEnum
         kGroundConstraintObject = 83972
+        kHorizontalConstraintObject
+        kVerticalConstraintObject
+        kEqualLengthConstraintObject
+        kEqualRadiusConstraintObject
+        kParallelConstraintObject
+        kTangentSketchConstraintObject
+        kCollinearConstraintObject
+        kPerpendicularConstraintObject
+        kCoincidentConstraintObject
+        kMidpointConstraintObject
+        kConcentricConstraintObject
+    End Enum
+
+    Public Enum DimensionOrientationEnum
+        kHorizontalDim = 19202
+        kVerticalDim = 19203
     End Enum
 
     ''' Declared by the program but never given a value here.
@@ -42,6 +59,8 @@ Namespace Inventor
         Public ReadOnly Property SketchSplines As New SketchSplines(Me)
         Public ReadOnly Property DimensionConstraints As New DimensionConstraints(Me)
         Public ReadOnly Property GeometricConstraints As New GeometricConstraints(Me)
+        ''' Points and lines projected from work geometry, in the order made.
+        Friend ReadOnly ProjectedEntities As New List(Of SketchEntity)
 
         Friend Sub New(ByVal objOwner As PartComponentDefinition)
             Owner = objOwner
@@ -56,6 +75,7 @@ Namespace Inventor
 
         Friend Sub WriteEntities(ByVal sb As StringBuilder)
             For Each objLine As SketchLine In SketchLines.Items
+                If objLine.Projected <> "" Then Continue For
                 sb.Append("  line ").Append(objLine.StartSketchPoint.Text()).Append("-").Append(objLine.EndSketchPoint.Text()).Append(objLine.Flags()).Append(vbCrLf)
             Next
             For Each objArc As SketchArc In SketchArcs.Items
@@ -75,11 +95,14 @@ Namespace Inventor
             For Each objPoint As SketchPoint In SketchPoints.Items
                 If objPoint.Standalone Then sb.Append("  point ").Append(objPoint.Text()).Append(vbCrLf)
             Next
+            For Each objEntity As SketchEntity In ProjectedEntities
+                sb.Append("  projected ").Append(objEntity.Projected).Append(" as ").Append(objEntity.Describe(False)).Append(vbCrLf)
+            Next
             For Each objDim As DimensionConstraint In DimensionConstraints.Items
-                sb.Append("  dimension ").Append(objDim.Parameter.Name).Append("=").Append(Fmt.V(objDim.Parameter.Value)).Append(vbCrLf)
+                sb.Append("  dimension ").Append(objDim.Parameter.Name).Append("=").Append(Fmt.V(objDim.Parameter.Value)).Append(objDim.Text()).Append(vbCrLf)
             Next
             For Each objCon As GeometricConstraint In GeometricConstraints.Items
-                sb.Append("  constraint ").Append(objCon.Kind).Append(vbCrLf)
+                sb.Append("  constraint ").Append(objCon.Text()).Append(vbCrLf)
             Next
         End Sub
 
@@ -114,7 +137,9 @@ Namespace Inventor
                 Case "dimension"
                     Dim strRest As String = strLine.Substring("dimension ".Length)
                     Dim intEq As Integer = strRest.IndexOf("="c)
-                    DimensionConstraints.Make(Fmt.D(strRest.Substring(intEq + 1)), strRest.Substring(0, intEq))
+                    Dim intEnd As Integer = strRest.IndexOf(" "c, intEq)
+                    If intEnd < 0 Then intEnd = strRest.Length
+                    DimensionConstraints.Make(Fmt.D(strRest.Substring(intEq + 1, intEnd - intEq - 1)), strRest.Substring(0, intEq)).Kind = strRest.Substring(intEnd)
             End Select
             If objEntity IsNot Nothing Then objEntity.Construction = blnConstruction
         End Sub
@@ -135,6 +160,40 @@ Namespace Inventor
         Public Function ModelToSketchSpace(ByVal ModelPoint As Point) As Point2d
             Dim d() As Double = {ModelPoint.X - Plane.Origin(0), ModelPoint.Y - Plane.Origin(1), ModelPoint.Z - Plane.Origin(2)}
             Return New Point2d(Geo.Dot(d, Plane.XAxis), Geo.Dot(d, Plane.YAxis))
+        End Function
+
+        ''' Leaves sketch edit. No sketch is ever opened for edit in the stand-in, so nothing changes.
+        Public Sub ExitEdit()
+        End Sub
+
+        ''' The work point (as a sketch point) or work axis (as a line one unit long from the point nearest the axis'
+        ''' origin; a point where the axis pierces the sketch plane) in this sketch. Projecting the same item again gives
+        ''' the projection made before.
+        Public Function AddByProjectingEntity(ByVal Entity As Object) As SketchEntity
+            Dim strName As String
+            Dim o() As Double, d() As Double = Nothing
+            If TypeOf Entity Is WorkPoint Then
+                Dim objPoint As WorkPoint = Entity
+                strName = objPoint.Name : o = {objPoint.X, objPoint.Y, objPoint.Z}
+            ElseIf TypeOf Entity Is WorkAxis Then
+                Dim objAxis As WorkAxis = Entity
+                strName = objAxis.Name : o = objAxis.Origin : d = {Geo.Dot(objAxis.Direction, Plane.XAxis), Geo.Dot(objAxis.Direction, Plane.YAxis)}
+            Else
+                Throw New ArgumentException("Only work points and work axes are projected here.")
+            End If
+            Dim objDone As SketchEntity = ProjectedEntities.Find(Function(e) e.Projected = strName AndAlso Not e.Deleted)
+            If objDone IsNot Nothing Then Return objDone
+            Dim p As Point2d = ModelToSketchSpace(New Point(o(0), o(1), o(2)))
+            Dim objEntity As SketchEntity
+            If d Is Nothing OrElse Math.Sqrt(d(0) * d(0) + d(1) * d(1)) < 0.000000001 Then
+                objEntity = SketchPoints.Make(p.X, p.Y)
+            Else
+                Dim l As Double = Math.Sqrt(d(0) * d(0) + d(1) * d(1))
+                objEntity = SketchLines.AddByTwoPoints(p, New Point2d(p.X + d(0) / l, p.Y + d(1) / l))
+            End If
+            objEntity.Projected = strName
+            ProjectedEntities.Add(objEntity)
+            Return objEntity
         End Function
 
         Friend Sub WriteText(ByVal sb As StringBuilder)
@@ -186,7 +245,7 @@ Namespace Inventor
                                                      colEnds(strKey) = If(colEnds.ContainsKey(strKey), colEnds(strKey), 0) + 1
                                                  End Sub
             For Each objLine As SketchLine In objSketch.SketchLines.Items
-                If objLine.Construction Then Continue For
+                If objLine.Construction OrElse objLine.Projected <> "" Then Continue For
                 intCurves += 1 : add(objLine.StartSketchPoint) : add(objLine.EndSketchPoint)
             Next
             For Each objArc As SketchArc In objSketch.SketchArcs.Items
@@ -245,6 +304,8 @@ Namespace Inventor
         Friend ReadOnly Sketch As Sketch
         Public Property Construction As Boolean
         Friend Deleted As Boolean
+        ''' The name of the work geometry this entity was projected from, or "".
+        Friend Projected As String = ""
 
         Friend Sub New(ByVal objSketch As Sketch)
             Sketch = objSketch
@@ -253,13 +314,25 @@ Namespace Inventor
         ''' The geometric constraints that use this entity.
         Public ReadOnly Property Constraints As GeometricConstraintsEnumerator
             Get
-                Return New GeometricConstraintsEnumerator(Sketch.GeometricConstraints.Items.FindAll(Function(c) c.Entity Is Me))
+                Return New GeometricConstraintsEnumerator(Sketch.GeometricConstraints.Items.FindAll(Function(c) c.Uses(Me)))
             End Get
         End Property
 
         Friend Function Flags() As String
             Return If(Construction, " construction", "")
         End Function
+
+        ''' The entity in words for a constraint or dimension line ("line (0,0)-(1,0)"); a projection by its source.
+        Friend Function Describe(Optional ByVal blnBySource As Boolean = True) As String
+            If blnBySource AndAlso Projected <> "" Then Return "projected " & Projected
+            Return Shape()
+        End Function
+
+        Friend MustOverride Function Shape() As String
+
+        ''' Puts objNew wherever this entity uses objOld (SketchPoint.Merge).
+        Friend Overridable Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+        End Sub
 
         Public MustOverride Sub Delete()
     End Class
@@ -284,6 +357,29 @@ Namespace Inventor
             m_objGeometry = New Point2d(Position.X, Position.Y)
         End Sub
 
+        ''' Merges Point into this point: every curve, constraint and dimension that used Point uses this one, and Point
+        ''' is removed. Points of another sketch, or the point itself, raise an error.
+        Public Sub Merge(ByVal Point As SketchPoint)
+            If Point Is Me OrElse Point Is Nothing OrElse Point.Sketch IsNot Sketch Then Throw New ArgumentException("The points cannot be merged.")
+            For Each objEntity As SketchEntity In Sketch.AllCurves()
+                objEntity.ReplacePoint(Point, Me)
+            Next
+            For Each objCon As GeometricConstraint In Sketch.GeometricConstraints.Items
+                objCon.ReplacePoint(Point, Me)
+            Next
+            For Each objDim As DimensionConstraint In Sketch.DimensionConstraints.Items
+                objDim.ReplacePoint(Point, Me)
+            Next
+            If Point.Standalone Then Standalone = True
+            Point.Deleted = True
+            Sketch.SketchPoints.Items.Remove(Point)
+            Sketch.ProjectedEntities.Remove(Point)
+        End Sub
+
+        Friend Overrides Function Shape() As String
+            Return "point " & Text()
+        End Function
+
         ''' Removes the point; a spline loses it as a fit point.
         Public Overrides Sub Delete()
             Deleted = True
@@ -291,7 +387,7 @@ Namespace Inventor
             For Each objSpline As SketchSpline In Sketch.SketchSplines.Items
                 objSpline.FitPoints.Items.Remove(Me)
             Next
-            Sketch.GeometricConstraints.Items.RemoveAll(Function(c) c.Entity Is Me)
+            Sketch.GeometricConstraints.Items.RemoveAll(Function(c) c.Uses(Me))
         End Sub
 
         Friend Function Text() As String
@@ -336,6 +432,15 @@ Namespace Inventor
             Deleted = True
             Sketch.SketchLines.Items.Remove(Me)
         End Sub
+
+        Friend Overrides Function Shape() As String
+            Return "line " & StartSketchPoint.Text() & "-" & EndSketchPoint.Text()
+        End Function
+
+        Friend Overrides Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            If _StartSketchPoint Is objOld Then _StartSketchPoint = objNew
+            If _EndSketchPoint Is objOld Then _EndSketchPoint = objNew
+        End Sub
     End Class
 
     Public Class SketchLines
@@ -377,6 +482,16 @@ Namespace Inventor
             Deleted = True
             Sketch.SketchArcs.Items.Remove(Me)
         End Sub
+
+        Friend Overrides Function Shape() As String
+            Return "arc center " & CenterSketchPoint.Text() & " start " & StartSketchPoint.Text() & " end " & EndSketchPoint.Text()
+        End Function
+
+        Friend Overrides Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            If _CenterSketchPoint Is objOld Then _CenterSketchPoint = objNew
+            If _StartSketchPoint Is objOld Then _StartSketchPoint = objNew
+            If _EndSketchPoint Is objOld Then _EndSketchPoint = objNew
+        End Sub
     End Class
 
     Public Class SketchArcs
@@ -401,6 +516,24 @@ Namespace Inventor
             Return objArc
         End Function
 
+        ''' The arc from StartPoint through PointOnArc to EndPoint (ends as Point2d or SketchPoint); kept counter-clockwise
+        ''' from start to end, so a clockwise run has its ends swapped. Three points in line raise an error.
+        Public Function AddByThreePoints(ByVal StartPoint As Object, ByVal PointOnArc As Object, ByVal EndPoint As Object) As SketchArc
+            Dim a As Point2d = Position(StartPoint), b As Point2d = Position(PointOnArc), c As Point2d = Position(EndPoint)
+            Dim dblCross As Double = (b.X - a.X) * (c.Y - a.Y) - (b.Y - a.Y) * (c.X - a.X)
+            If Math.Abs(dblCross) < 0.000000000001 Then Throw New ArgumentException("The three points are in line.")
+            Dim dblA As Double = a.X * a.X + a.Y * a.Y, dblB As Double = b.X * b.X + b.Y * b.Y, dblC As Double = c.X * c.X + c.Y * c.Y
+            Dim dblD As Double = 2 * (a.X * (b.Y - c.Y) + b.X * (c.Y - a.Y) + c.X * (a.Y - b.Y))
+            Dim objCenter As New Point2d((dblA * (b.Y - c.Y) + dblB * (c.Y - a.Y) + dblC * (a.Y - b.Y)) / dblD,
+                                         (dblA * (c.X - b.X) + dblB * (a.X - c.X) + dblC * (b.X - a.X)) / dblD)
+            Return AddByCenterStartEndPoint(objCenter, StartPoint, EndPoint, dblCross > 0)
+        End Function
+
+        Private Shared Function Position(ByVal obj As Object) As Point2d
+            If TypeOf obj Is SketchPoint Then Return CType(obj, SketchPoint).Geometry
+            Return obj
+        End Function
+
         Default Public ReadOnly Property Item(ByVal Index As Integer) As SketchArc
             Get
                 Return Items(Index - 1)
@@ -422,6 +555,14 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchCircles.Items.Remove(Me)
+        End Sub
+
+        Friend Overrides Function Shape() As String
+            Return "circle center " & CenterSketchPoint.Text() & " radius " & Fmt.N(Radius)
+        End Function
+
+        Friend Overrides Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            If _CenterSketchPoint Is objOld Then _CenterSketchPoint = objNew
         End Sub
     End Class
 
@@ -485,6 +626,16 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchSplines.Items.Remove(Me)
+        End Sub
+
+        Friend Overrides Function Shape() As String
+            Return "spline " & StartSketchPoint.Text() & "-" & EndSketchPoint.Text()
+        End Function
+
+        Friend Overrides Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            For i As Integer = 0 To FitPoints.Items.Count - 1
+                If FitPoints.Items(i) Is objOld Then FitPoints.Items(i) = objNew
+            Next
         End Sub
     End Class
 

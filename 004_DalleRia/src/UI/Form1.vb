@@ -595,7 +595,7 @@ Public Class Form1
             objCycloidalAssy = assy : objCycloidalSet = first : objAPCycloidal = P.Item(1)
             Return iCycloidal
         ElseIf TypeOf first Is Elliptical Then
-            objEllipticalAssy = assy : DefaultGTX.objEllipticalGear = first : objAPElliptical1 = P.Item(1)
+            objEllipticalAssy = assy : objEllipticalGear = first : objAPElliptical1 = P.Item(1)
             If P.Count > 1 Then objAPElliptical2 = P.Item(2)
             Return iElliptical
         End If

@@ -5,6 +5,7 @@
 Public Module Module1
 
     Public lblFormTitle As New LabelKC
+    Public objPlanetarySetup As New PlanetarySetup
     Public cboDalnoNexTabs As New ComboBoxKC
 
     ' tab 0: spur / helical (p = pinion objSpurGear1, g = gear objSpurGear2)
