@@ -424,7 +424,7 @@ Partial Public Class AssyPosition
             Next
 
             strName = value
-            frmDraviRix.UpdateActivePartLists("ACTIVEASSEMBLYPOSITION")
+            objDraviRix.UpdateActivePartLists("ACTIVEASSEMBLYPOSITION")
         End Set
     End Property
 

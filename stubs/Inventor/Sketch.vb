@@ -1,6 +1,7 @@
 ' Stand-in for the Autodesk Inventor API: only the types and members this program calls. Not the real product.
 ' Sketches with their entities (real coordinates), profiles, dimensions and constraints.
 Imports System.Collections.Generic
+Imports System.Linq
 Imports System.Text
 
 Namespace Inventor
@@ -65,6 +66,16 @@ Namespace Inventor
         Friend Sub New(ByVal objOwner As PartComponentDefinition)
             Owner = objOwner
         End Sub
+
+        ''' The curves of the sketch (lines, arcs, circles, splines).
+        Friend Function AllCurves() As List(Of SketchEntity)
+            Dim colCurves As New List(Of SketchEntity)
+            colCurves.AddRange(SketchLines.Items)
+            colCurves.AddRange(SketchArcs.Items)
+            colCurves.AddRange(SketchCircles.Items)
+            colCurves.AddRange(SketchSplines.Items)
+            Return colCurves
+        End Function
 
         ''' A point given as coordinates becomes a new sketch point; a sketch point is shared.
         Friend Function PointFrom(ByVal obj As Object) As SketchPoint
@@ -680,12 +691,29 @@ Namespace Inventor
         End Property
     End Class
 
-    ''' A sketch dimension; its value is a parameter of the part.
+    ''' A sketch dimension; its value is a parameter of the part. It keeps what it measures (for the saved text).
     Public Class DimensionConstraint
         Public ReadOnly Property Parameter As Parameter
+        ''' What is measured ("horizontal", "angle", "diameter" ...); a dimension read back keeps the rest of its line.
+        Friend Kind As String = ""
+        Friend ReadOnly Entities As New List(Of SketchEntity)
 
         Friend Sub New(ByVal objParam As Parameter)
             Parameter = objParam
+        End Sub
+
+        Friend Function Text() As String
+            Dim sb As New StringBuilder(If(Entities.Count = 0, Kind, " " & Kind))
+            For Each objEntity As SketchEntity In Entities
+                sb.Append(" ").Append(objEntity.Describe())
+            Next
+            Return sb.ToString()
+        End Function
+
+        Friend Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            For i As Integer = 0 To Entities.Count - 1
+                If Entities(i) Is objOld Then Entities(i) = objNew
+            Next
         End Sub
     End Class
 
@@ -697,17 +725,67 @@ Namespace Inventor
             m_objSketch = objSketch
         End Sub
 
+        ''' A dimension of the value given; a name not given is the part's next model parameter name (d0, d1 ...).
         Friend Function Make(ByVal dblValue As Double, ByVal strName As String) As DimensionConstraint
             Dim objParam As Parameter
             If m_objSketch.Owner IsNot Nothing Then
-                objParam = m_objSketch.Owner.Parameters.Items.Find(Function(p) p.Name = strName)
+                If strName IsNot Nothing Then objParam = m_objSketch.Owner.Parameters.Items.Find(Function(p) p.Name = strName) Else objParam = Nothing
                 If objParam Is Nothing Then objParam = m_objSketch.Owner.Parameters.Make(dblValue, strName)
             Else
-                objParam = New Parameter With {.Name = strName, .Value = dblValue}
+                objParam = New Parameter With {.Name = If(strName, "d" & Items.Count), .Value = dblValue}
             End If
             Dim objDim As New DimensionConstraint(objParam)
             Items.Add(objDim)
             Return objDim
+        End Function
+
+        Private Function Measure(ByVal dblValue As Double, ByVal strKind As String, ByVal ParamArray objEntities() As SketchEntity) As DimensionConstraint
+            For Each objEntity As SketchEntity In objEntities
+                If objEntity Is Nothing OrElse objEntity.Sketch IsNot m_objSketch Then Throw New ArgumentException("The entity is not in this sketch.")
+            Next
+            Dim objDim As DimensionConstraint = Make(dblValue, Nothing)
+            objDim.Kind = strKind
+            objDim.Entities.AddRange(objEntities)
+            Return objDim
+        End Function
+
+        ''' The horizontal or vertical distance between two sketch points, as they lie now.
+        Public Function AddTwoPointDistance(ByVal PointOne As SketchPoint, ByVal PointTwo As SketchPoint, ByVal Orientation As DimensionOrientationEnum, ByVal TextPoint As Point2d) As DimensionConstraint
+            If PointOne Is PointTwo Then Throw New ArgumentException("The two points are the same point.")
+            Dim a As Point2d = PointOne.Geometry, b As Point2d = PointTwo.Geometry
+            Select Case Orientation
+                Case DimensionOrientationEnum.kHorizontalDim : Return Measure(Math.Abs(b.X - a.X), "horizontal", PointOne, PointTwo)
+                Case DimensionOrientationEnum.kVerticalDim : Return Measure(Math.Abs(b.Y - a.Y), "vertical", PointOne, PointTwo)
+                Case Else : Throw New ArgumentException("Unknown orientation.")
+            End Select
+        End Function
+
+        ''' The angle (radians) between two lines, in the corner where the text point lies, as Inventor picks it.
+        Public Function AddTwoLineAngle(ByVal LineOne As SketchLine, ByVal LineTwo As SketchLine, ByVal TextPoint As Point2d) As DimensionConstraint
+            Dim p1 As Point2d = LineOne.StartSketchPoint.Geometry, p2 As Point2d = LineTwo.StartSketchPoint.Geometry
+            Dim d1() As Double = {LineOne.EndSketchPoint.Geometry.X - p1.X, LineOne.EndSketchPoint.Geometry.Y - p1.Y}
+            Dim d2() As Double = {LineTwo.EndSketchPoint.Geometry.X - p2.X, LineTwo.EndSketchPoint.Geometry.Y - p2.Y}
+            Dim dblDet As Double = d1(0) * d2(1) - d1(1) * d2(0)
+            If Math.Abs(dblDet) < 0.000000000001 Then Throw New ArgumentException("The lines are parallel.")
+            ' The corner where they cross, then the text point as a*d1 + b*d2 from there: the signs of a and b pick the rays.
+            Dim t As Double = ((p2.X - p1.X) * d2(1) - (p2.Y - p1.Y) * d2(0)) / dblDet
+            Dim ox As Double = p1.X + t * d1(0), oy As Double = p1.Y + t * d1(1)
+            Dim a As Double = ((TextPoint.X - ox) * d2(1) - (TextPoint.Y - oy) * d2(0)) / dblDet
+            Dim b As Double = (d1(0) * (TextPoint.Y - oy) - d1(1) * (TextPoint.X - ox)) / dblDet
+            Dim s1 As Double = If(a < 0, -1, 1), s2 As Double = If(b < 0, -1, 1)
+            Dim dblCos As Double = s1 * s2 * (d1(0) * d2(0) + d1(1) * d2(1)) / (Math.Sqrt(d1(0) * d1(0) + d1(1) * d1(1)) * Math.Sqrt(d2(0) * d2(0) + d2(1) * d2(1)))
+            Return Measure(Math.Acos(Math.Max(-1.0, Math.Min(1.0, dblCos))), "angle", LineOne, LineTwo)
+        End Function
+
+        ''' The diameter of an arc or circle.
+        Public Function AddDiameter(ByVal ArcOrCircle As SketchEntity, ByVal TextPoint As Point2d) As DimensionConstraint
+            If TypeOf ArcOrCircle Is SketchCircle Then Return Measure(2 * CType(ArcOrCircle, SketchCircle).Radius, "diameter", ArcOrCircle)
+            If TypeOf ArcOrCircle Is SketchArc Then
+                Dim objArc As SketchArc = ArcOrCircle
+                Dim c As Point2d = objArc.CenterSketchPoint.Geometry, s As Point2d = objArc.StartSketchPoint.Geometry
+                Return Measure(2 * Math.Sqrt((s.X - c.X) ^ 2 + (s.Y - c.Y) ^ 2), "diameter", ArcOrCircle)
+            End If
+            Throw New ArgumentException("A diameter needs an arc or a circle.")
         End Function
 
         Default Public ReadOnly Property Item(ByVal Index As Integer) As DimensionConstraint
@@ -717,24 +795,41 @@ Namespace Inventor
         End Property
     End Class
 
+    ''' A sketch constraint as recorded: its kind and the one or two entities it ties. The stand-in solves nothing.
     Public Class GeometricConstraint
         Friend ReadOnly Sketch As Sketch
-        Friend ReadOnly Entity As Object
         Friend ReadOnly Kind As String
+        Friend Entity As SketchEntity, EntityTwo As SketchEntity
         Public ReadOnly Property Type As ObjectTypeEnum
 
-        Friend Sub New(ByVal objSketch As Sketch, ByVal objEntity As Object, ByVal enmType As ObjectTypeEnum, ByVal strKind As String)
+        Friend Sub New(ByVal objSketch As Sketch, ByVal strKind As String, ByVal enmType As ObjectTypeEnum, ByVal objEntity As SketchEntity, ByVal objEntityTwo As SketchEntity)
             Sketch = objSketch
-            Entity = objEntity
-            Type = enmType
             Kind = strKind
+            Type = enmType
+            Entity = objEntity
+            EntityTwo = objEntityTwo
         End Sub
 
         Public Sub Delete()
             Sketch.GeometricConstraints.Items.Remove(Me)
         End Sub
+
+        Friend Function Uses(ByVal objEntity As SketchEntity) As Boolean
+            Return Entity Is objEntity OrElse EntityTwo Is objEntity
+        End Function
+
+        Friend Sub ReplacePoint(ByVal objOld As SketchPoint, ByVal objNew As SketchPoint)
+            If Entity Is objOld Then Entity = objNew
+            If EntityTwo Is objOld Then EntityTwo = objNew
+        End Sub
+
+        Friend Function Text() As String
+            Return Kind & " " & Entity.Describe() & If(EntityTwo Is Nothing, "", " " & EntityTwo.Describe())
+        End Function
     End Class
 
+    ''' Sketch constraints. Each is recorded with the entities it ties; entities of the wrong kind or of another sketch
+    ''' raise an error (a real host may also refuse a redundant one: the stand-in records it).
     Public Class GeometricConstraints
         Inherits ItemList(Of GeometricConstraint)
         Private ReadOnly m_objSketch As Sketch
@@ -743,13 +838,73 @@ Namespace Inventor
             m_objSketch = objSketch
         End Sub
 
-        ''' Fixes the entity where it is.
-        Public Function AddGround(ByVal Entity As Object) As GeometricConstraint
-            Dim strWhat As String = Entity.GetType().Name
-            If TypeOf Entity Is SketchPoint Then strWhat &= " " & CType(Entity, SketchPoint).Text()
-            Dim objCon As New GeometricConstraint(m_objSketch, Entity, ObjectTypeEnum.kGroundConstraintObject, "ground " & strWhat)
+        Private Function Make(ByVal strKind As String, ByVal enmType As ObjectTypeEnum, ByVal objOne As Object, ByVal objTwo As Object,
+                              ByVal strKindsOne As String, ByVal strKindsTwo As String) As GeometricConstraint
+            Dim objCon As New GeometricConstraint(m_objSketch, strKind, enmType, Check(objOne, strKindsOne), If(strKindsTwo Is Nothing, Nothing, Check(objTwo, strKindsTwo)))
+            If objCon.Entity Is objCon.EntityTwo Then Throw New ArgumentException("The two entities are the same.")
             Items.Add(objCon)
             Return objCon
+        End Function
+
+        ''' The entity, when it is a sketch entity of this sketch of one of the kinds named ("line arc circle point spline").
+        Private Function Check(ByVal obj As Object, ByVal strKinds As String) As SketchEntity
+            Dim objEntity As SketchEntity = TryCast(obj, SketchEntity)
+            If objEntity Is Nothing OrElse objEntity.Sketch IsNot m_objSketch OrElse objEntity.Deleted Then Throw New ArgumentException("The entity is not in this sketch.")
+            Dim strKind As String = objEntity.Shape().Split(" "c)(0)
+            If Not strKinds.Split(" "c).Contains(strKind) Then Throw New ArgumentException("A " & strKind & " cannot take this constraint.")
+            Return objEntity
+        End Function
+
+        ''' Fixes the entity where it is.
+        Public Function AddGround(ByVal Entity As Object) As GeometricConstraint
+            Return Make("ground", ObjectTypeEnum.kGroundConstraintObject, Entity, Nothing, "line arc circle point spline", Nothing)
+        End Function
+
+        Public Function AddHorizontal(ByVal Line As Object) As GeometricConstraint
+            Return Make("horizontal", ObjectTypeEnum.kHorizontalConstraintObject, Line, Nothing, "line", Nothing)
+        End Function
+
+        Public Function AddVertical(ByVal Line As Object) As GeometricConstraint
+            Return Make("vertical", ObjectTypeEnum.kVerticalConstraintObject, Line, Nothing, "line", Nothing)
+        End Function
+
+        Public Function AddEqualLength(ByVal LineOne As Object, ByVal LineTwo As Object) As GeometricConstraint
+            Return Make("equallength", ObjectTypeEnum.kEqualLengthConstraintObject, LineOne, LineTwo, "line", "line")
+        End Function
+
+        Public Function AddEqualRadius(ByVal CircleOne As Object, ByVal CircleTwo As Object) As GeometricConstraint
+            Return Make("equalradius", ObjectTypeEnum.kEqualRadiusConstraintObject, CircleOne, CircleTwo, "arc circle", "arc circle")
+        End Function
+
+        Public Function AddParallel(ByVal LineOne As Object, ByVal LineTwo As Object) As GeometricConstraint
+            Return Make("parallel", ObjectTypeEnum.kParallelConstraintObject, LineOne, LineTwo, "line", "line")
+        End Function
+
+        Public Function AddTangent(ByVal CurveOne As Object, ByVal CurveTwo As Object) As GeometricConstraint
+            Return Make("tangent", ObjectTypeEnum.kTangentSketchConstraintObject, CurveOne, CurveTwo, "line arc circle spline", "line arc circle spline")
+        End Function
+
+        Public Function AddCollinear(ByVal LineOne As Object, ByVal LineTwo As Object) As GeometricConstraint
+            Return Make("collinear", ObjectTypeEnum.kCollinearConstraintObject, LineOne, LineTwo, "line", "line")
+        End Function
+
+        Public Function AddPerpendicular(ByVal LineOne As Object, ByVal LineTwo As Object) As GeometricConstraint
+            Return Make("perpendicular", ObjectTypeEnum.kPerpendicularConstraintObject, LineOne, LineTwo, "line", "line")
+        End Function
+
+        ''' A point on a curve or on another point (either may come first).
+        Public Function AddCoincident(ByVal EntityOne As Object, ByVal EntityTwo As Object) As GeometricConstraint
+            If Not TypeOf EntityOne Is SketchPoint AndAlso Not TypeOf EntityTwo Is SketchPoint Then Throw New ArgumentException("A coincident constraint needs a point.")
+            Return Make("coincident", ObjectTypeEnum.kCoincidentConstraintObject, EntityOne, EntityTwo, "line arc circle point spline", "line arc circle point spline")
+        End Function
+
+        ''' A point at the middle of a line.
+        Public Function AddMidpoint(ByVal Point As Object, ByVal Line As Object) As GeometricConstraint
+            Return Make("midpoint", ObjectTypeEnum.kMidpointConstraintObject, Point, Line, "point", "line")
+        End Function
+
+        Public Function AddConcentric(ByVal EntityOne As Object, ByVal EntityTwo As Object) As GeometricConstraint
+            Return Make("concentric", ObjectTypeEnum.kConcentricConstraintObject, EntityOne, EntityTwo, "arc circle", "arc circle")
         End Function
 
         Default Public ReadOnly Property Item(ByVal Index As Integer) As GeometricConstraint

@@ -64,6 +64,13 @@ Namespace SldWorks
             Return True
         End Function
 
+        ''' Selects an object the program holds (a feature, a sketch segment or point), as its Select methods do.
+        Friend Sub SelectObject(ByVal obj As Object, ByVal strLabel As String, ByVal blnAppend As Boolean, ByVal intMark As Integer)
+            If Not blnAppend Then ClearSelection2(True)
+            Selection.Selected.Add(obj)
+            SelectedNames.Add(If(intMark = 0, strLabel, strLabel & "(mark " & intMark & ")"))
+        End Sub
+
         Public Function SelectByID(ByVal SelID As String, ByVal SelParams As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As Boolean
             Return SelectItem(SelID, SelParams, x, y, z, False)
         End Function
@@ -226,7 +233,7 @@ Namespace SldWorks
             If ActiveSketch IsNot Nothing Then
                 ActiveSketch = Nothing
             Else
-                ActiveSketch = New Sketch With {.Name = NextName("3DSketch"), .Is3D = True}
+                ActiveSketch = New Sketch With {.Name = NextName("3DSketch"), .ThreeD = True}
                 AddFeature(ActiveSketch.Name, "sketch3d", "").SpecificFeature = ActiveSketch
             End If
         End Sub
@@ -245,21 +252,29 @@ Namespace SldWorks
             Return ActiveSketch.Segments.Count - 1
         End Function
 
+        Private Function NewPoint(ByVal x As Double, ByVal y As Double, ByVal z As Double) As SketchPoint
+            Return New SketchPoint With {.X = x, .Y = y, .Z = z, .Owner = Me}
+        End Function
+
         Public Function CreateLine2(ByVal XStart As Double, ByVal YStart As Double, ByVal ZStart As Double, ByVal XEnd As Double, ByVal YEnd As Double, ByVal ZEnd As Double) As SketchLine
             Dim i As Integer = AddSegment("line " & Fmt.P3(XStart, YStart, ZStart) & "-" & Fmt.P3(XEnd, YEnd, ZEnd))
-            Return If(i < 0, Nothing, New SketchLine(ActiveSketch, i))
+            If i < 0 Then Return Nothing
+            Return New SketchLine(ActiveSketch, i) With {.Owner = Me, .StartPoint = NewPoint(XStart, YStart, ZStart), .EndPoint = NewPoint(XEnd, YEnd, ZEnd)}
         End Function
 
         ''' Direction +1 counter-clockwise, -1 clockwise.
         Public Function Createarc2(ByVal XC As Double, ByVal YC As Double, ByVal Zc As Double, ByVal Xp1 As Double, ByVal Yp1 As Double, ByVal Zp1 As Double,
                                    ByVal Xp2 As Double, ByVal Yp2 As Double, ByVal Zp2 As Double, ByVal Direction As Short) As SketchSegment
             Dim i As Integer = AddSegment("arc center " & Fmt.P3(XC, YC, Zc) & " start " & Fmt.P3(Xp1, Yp1, Zp1) & " end " & Fmt.P3(Xp2, Yp2, Zp2) & If(Direction > 0, " ccw", " cw"))
-            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+            If i < 0 Then Return Nothing
+            Return New SketchArc(ActiveSketch, i) With {.Owner = Me, .CenterPoint = NewPoint(XC, YC, Zc), .StartPoint = NewPoint(Xp1, Yp1, Zp1), .EndPoint = NewPoint(Xp2, Yp2, Zp2)}
         End Function
 
         Public Function CreateCircleByRadius2(ByVal XC As Double, ByVal YC As Double, ByVal Zc As Double, ByVal Radius As Double) As SketchSegment
             Dim i As Integer = AddSegment("circle center " & Fmt.P3(XC, YC, Zc) & " radius " & Fmt.N(Radius))
-            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+            If i < 0 Then Return Nothing
+            Dim objStart As SketchPoint = NewPoint(XC + Radius, YC, Zc)
+            Return New SketchArc(ActiveSketch, i) With {.Owner = Me, .CenterPoint = NewPoint(XC, YC, Zc), .StartPoint = objStart, .EndPoint = objStart}
         End Function
 
         Public Function CreatePoint2(ByVal PointX As Double, ByVal PointY As Double, ByVal PointZ As Double) As SketchPoint
@@ -268,15 +283,20 @@ Namespace SldWorks
         End Function
 
         Private m_colSplinePoints As New List(Of String)
+        Private m_colSplineSketchPoints As New List(Of SketchPoint)
 
         ''' Old-style spline input: one call per point, MorePts counting down to 0 at the last point, which makes the spline.
         Public Function SketchSpline(ByVal MorePts As Integer, ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
             m_colSplinePoints.Add(Fmt.P3(X, Y, Z))
+            m_colSplineSketchPoints.Add(NewPoint(X, Y, Z))
             If MorePts > 0 Then Return Nothing
             Dim strText As String = "spline fit " & String.Join(" ", m_colSplinePoints)
+            Dim objPoints() As SketchPoint = m_colSplineSketchPoints.ToArray()
             m_colSplinePoints.Clear()
+            m_colSplineSketchPoints.Clear()
             Dim i As Integer = AddSegment(strText)
-            Return If(i < 0, Nothing, New SketchSegment(ActiveSketch, i))
+            If i < 0 Then Return Nothing
+            Return New SketchSpline(ActiveSketch, i) With {.Owner = Me, .Points = objPoints}
         End Function
 
         ''' Adds a sketch relation ("sgFIXED", "sgPERPENDICULAR" ...) to the selected items.

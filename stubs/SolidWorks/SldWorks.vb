@@ -312,6 +312,40 @@ Namespace SldWorks
             Return SpecificFeature
         End Function
 
+        Public Function [Select](ByVal Append As Boolean) As Boolean
+            Return Select2(Append, 0)
+        End Function
+
+        Public Function Select2(ByVal Append As Boolean, ByVal Mark As Integer) As Boolean
+            Owner.SelectObject(Me, Name, Append, Mark)
+            Return True
+        End Function
+
+        ''' The feature type as SolidWorks names it ("RefPlane", "ProfileFeature", "Extrusion" ...).
+        Public Function GetTypeName2() As String
+            Select Case Kind
+                Case "plane" : Return "RefPlane"
+                Case "axis" : Return "RefAxis"
+                Case "origin" : Return "OriginProfileFeature"
+                Case "sketch" : Return "ProfileFeature"
+                Case "sketch3d" : Return "3DProfileFeature"
+                Case "extrude" : Return "Extrusion"
+                Case "cut-extrude" : Return "Cut"
+                Case "revolve" : Return "Revolution"
+                Case "cut-revolve" : Return "RevCut"
+                Case "circular-pattern" : Return "CirPattern"
+                Case "linear-pattern" : Return "LPattern"
+                Case "mirror" : Return "MirrorPattern"
+                Case "sweep" : Return "Sweep"
+                Case "cut-sweep" : Return "SweepCut"
+                Case "loft" : Return "Blend"
+                Case "cut-loft" : Return "BlendCut"
+                Case "helix" : Return "Helix"
+                Case "mate" : Return "MateGroup"
+                Case Else : Return Kind
+            End Select
+        End Function
+
         Friend Function Text() As String
             Return "feature " & Name & " " & Kind & If(Detail = "", "", " " & Detail) & If(Visible, "", " hidden")
         End Function
@@ -369,6 +403,7 @@ Namespace SldWorks
     End Class
 
     Public Class SelectData
+        Public Property Mark As Integer
     End Class
 
     Public Class SelectionMgr
@@ -463,9 +498,13 @@ Namespace SldWorks
     ''' A 2D or 3D sketch and its segments.
     Public Class Sketch
         Friend Name As String
-        Friend Is3D As Boolean
+        Friend ThreeD As Boolean
         Friend ReadOnly Segments As New List(Of String)
         Friend Plane As String = ""
+
+        Public Function Is3D() As Boolean
+            Return ThreeD
+        End Function
 
         ''' Sketch coordinates here are model coordinates: the identity transform.
         Public ReadOnly Property ModelToSketchTransform As MathTransform
@@ -478,11 +517,31 @@ Namespace SldWorks
     Public Class SketchSegment
         Friend ReadOnly Sketch As Sketch
         Friend ReadOnly Index As Integer
+        Friend Owner As ModelDoc2
 
         Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
             Sketch = objSketch
             Index = intIndex
         End Sub
+
+        ''' "line3@Sketch2": the kind of segment, its place in the sketch and the sketch.
+        Friend ReadOnly Property Label As String
+            Get
+                Return Sketch.Segments(Index).Split(" "c)(0) & (Index + 1) & "@" & Sketch.Name
+            End Get
+        End Property
+
+        Public Function [Select](ByVal Append As Boolean) As Boolean
+            If Owner Is Nothing Then Return False
+            Owner.SelectObject(Me, Label, Append, 0)
+            Return True
+        End Function
+
+        Public Function Select4(ByVal Append As Boolean, ByVal Data As SelectData) As Boolean
+            If Owner Is Nothing Then Return False
+            Owner.SelectObject(Me, Label, Append, If(Data Is Nothing, 0, Data.Mark))
+            Return True
+        End Function
 
         Public Property ConstructionGeometry As Boolean
             Get
@@ -497,19 +556,75 @@ Namespace SldWorks
 
     Public Class SketchLine
         Inherits SketchSegment
+        Friend StartPoint As SketchPoint, EndPoint As SketchPoint
 
         Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
             MyBase.New(objSketch, intIndex)
         End Sub
+
+        Public Function GetStartPoint2() As Object
+            Return StartPoint
+        End Function
+
+        Public Function GetEndPoint2() As Object
+            Return EndPoint
+        End Function
+    End Class
+
+    ''' An arc or a circle (a circle is an arc whose start and end are the same point).
+    Public Class SketchArc
+        Inherits SketchSegment
+        Friend CenterPoint As SketchPoint, StartPoint As SketchPoint, EndPoint As SketchPoint
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
+            MyBase.New(objSketch, intIndex)
+        End Sub
+
+        Public Function GetCenterPoint2() As Object
+            Return CenterPoint
+        End Function
+
+        Public Function GetStartPoint2() As Object
+            Return StartPoint
+        End Function
+
+        Public Function GetEndPoint2() As Object
+            Return EndPoint
+        End Function
+    End Class
+
+    Public Class SketchSpline
+        Inherits SketchSegment
+        Friend Points As SketchPoint()
+
+        Friend Sub New(ByVal objSketch As Sketch, ByVal intIndex As Integer)
+            MyBase.New(objSketch, intIndex)
+        End Sub
+
+        ''' The fit points, first to last.
+        Public Function GetPoints2() As Object
+            Return Points
+        End Function
     End Class
 
     Public Class SketchPoint
-        Friend X As Double, Y As Double, Z As Double
+        Public Property X As Double
+        Public Property Y As Double
+        Public Property Z As Double
         Friend Owner As ModelDoc2
 
+        Friend ReadOnly Property Label As String
+            Get
+                Return "point" & Fmt.P3(X, Y, Z)
+            End Get
+        End Property
+
+        Public Function [Select](ByVal Append As Boolean) As Boolean
+            Return Select4(Append, Nothing)
+        End Function
+
         Public Function Select4(ByVal Append As Boolean, ByVal Data As SelectData) As Boolean
-            If Not Append Then Owner.Selection.Selected.Clear()
-            Owner.Selection.Selected.Add(Me)
+            Owner.SelectObject(Me, Label, Append, If(Data Is Nothing, 0, Data.Mark))
             Return True
         End Function
     End Class

@@ -491,18 +491,13 @@ Public Class Form1
         PIX.Invalidate()
     End Sub
 
-    Private Sub PIX_Resize(sender As Object, e As EventArgs) Handles PIX.Resize
+    Private Sub Form1_ResizeBegin(sender As Object, e As EventArgs) Handles Me.ResizeBegin
         Resizing = True
-        PIX.Invalidate()
     End Sub
 
     Private Sub Form1_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd
         Resizing = False
         PIX.Invalidate()
-    End Sub
-
-    Private Sub Form1_Scroll(sender As Object, e As ScrollEventArgs) Handles Me.Scroll
-        AmScrolling = e.Type <> ScrollEventType.EndScroll
     End Sub
 
 #End Region
@@ -651,7 +646,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuFileExit_Click(sender As Object, e As EventArgs) Handles mnuFileExit.Click
-        frmDalnoNex.Close()
+        objDraviRix.Close()
     End Sub
 
     Private Sub mnuToolsCreateXYExcel_Click(sender As Object, e As EventArgs) Handles mnuToolsCreateXYExcel.Click
@@ -736,9 +731,9 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' the graphics window is the main window: closing the input window ends the program
-        If e.CloseReason = CloseReason.UserClosing AndAlso Not frmDalnoNex.IsDisposed Then
+        If e.CloseReason = CloseReason.UserClosing AndAlso Not objDraviRix.IsDisposed Then
             e.Cancel = True
-            frmDalnoNex.Close()
+            objDraviRix.Close()
         End If
     End Sub
 
