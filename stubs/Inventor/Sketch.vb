@@ -851,7 +851,7 @@ Namespace Inventor
             Dim objEntity As SketchEntity = TryCast(obj, SketchEntity)
             If objEntity Is Nothing OrElse objEntity.Sketch IsNot m_objSketch OrElse objEntity.Deleted Then Throw New ArgumentException("The entity is not in this sketch.")
             Dim strKind As String = objEntity.Shape().Split(" "c)(0)
-            If Not strKinds.Split(" "c).Contains(strKind) Then Throw New ArgumentException("A " & strKind & " cannot take this constraint.")
+            If Not strKinds.Split(" "c).Contains(strKind) Then Throw New ArgumentException("This constraint cannot take a " & strKind & ".")
             Return objEntity
         End Function
 
