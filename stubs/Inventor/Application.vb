@@ -288,7 +288,19 @@ Namespace Inventor
             End Get
         End Property
 
+        Private ReadOnly m_colNotes As New List(Of String)
+
+        ''' Places a note with the text given.
+        Public Function InsertNewNote3(ByVal Text As String, ByVal NoLeader As Boolean, ByVal BalloonNote As Boolean, ByVal LeaderType As Integer,
+                                       ByVal ArrowStyle As Integer, ByVal Balloon As Integer, ByVal BalloonLen As Integer, ByVal Unused1 As Integer, ByVal Unused2 As Integer) As Object
+            m_colNotes.Add(Text)
+            Return Nothing
+        End Function
+
         Friend Overrides Sub WriteText(ByVal sb As StringBuilder)
+            For Each strNote As String In m_colNotes
+                sb.Append("note ").Append(strNote.Replace(vbCrLf, " | ")).Append(vbCrLf)
+            Next
             For Each strTable As String In ActiveSheet.CustomTables.Tables
                 sb.Append(strTable).Append(vbCrLf)
             Next
