@@ -183,7 +183,7 @@ Partial Public Class frmSizing
         TextFields(TextFields.Length - 4) = "Service Factor, Safe HP/Input HP"
         TextFields(TextFields.Length - 3) = ""
         TextFields(TextFields.Length - 2) = mySpurSizingp.ServiceFactorp
-        TextFields(TextFields.Length - 1) = mySpurSizingg.ServiceFactorp
+        TextFields(TextFields.Length - 1) = mySpurSizingg.ServiceFactorg
 
         'Adds a completely blank row
         ReDim Preserve TextFields(TextFields.Length + 3)
@@ -352,14 +352,14 @@ Partial Public Class frmSizing
         ReDim Preserve TextFields(TextFields.Length + 3)
         TextFields(TextFields.Length - 4) = "Bending Stress, PSI"
         TextFields(TextFields.Length - 3) = "st"
-        TextFields(TextFields.Length - 2) = Format(objSpurPinion.dblSF, "0.00")
-        TextFields(TextFields.Length - 1) = Format(objSpurGear.dblSF, "0.00")
+        TextFields(TextFields.Length - 2) = Format(mySpurSizingp.dblst, "0.00")
+        TextFields(TextFields.Length - 1) = Format(mySpurSizingg.dblst, "0.00")
 
         ReDim Preserve TextFields(TextFields.Length + 3)
         TextFields(TextFields.Length - 4) = "Allowable HP"
         TextFields(TextFields.Length - 3) = "Pat"
         TextFields(TextFields.Length - 2) = Format(mySpurSizingp.dblPatp, "0.000")
-        TextFields(TextFields.Length - 1) = Format(mySpurSizingg.dblPatp, "0.000")
+        TextFields(TextFields.Length - 1) = Format(mySpurSizingg.dblPatg, "0.000")
 
         ReDim Preserve TextFields(TextFields.Length + 3)
         TextFields(TextFields.Length - 4) = "Service Factor, Pat/Input HP"
@@ -684,7 +684,7 @@ Partial Public Class frmSizing
             FileOpen(intFile, strFile, OpenMode.Output)
 
             'Print the Header Information And Create Command Line Table View Output For NoteBook
-            PrintLine(1, "                        BENDING STRENGTH AND PITTING RESISTANCE")
+            PrintLine(intFile, "                        BENDING STRENGTH AND PITTING RESISTANCE")
             PrintLine(intFile)
             PrintLine(intFile, "Name: " & FileName)
             PrintLine(intFile, "Date: " & Date.Now.ToLongDateString)
