@@ -137,7 +137,7 @@ Module Default1
     End Property
     Public ReadOnly Property objEllipticalGear As Elliptical
         Get
-            Return DalleRia.DefaultGTX.objEllipticalGear
+            Return DalleRia.Default1.objEllipticalGear
         End Get
     End Property
     ''' <summary>

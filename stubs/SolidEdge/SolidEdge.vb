@@ -1,8 +1,10 @@
 ' Stand-in for the Solid Edge API (namespaces SolidEdgePart and SolidEdgeFrameworkSupport, and the SEconst constants):
 ' only the types and members the C# part 005 (005_DalnoNexSE/src/CadRoutines.cs) calls. Not the real product.
 ' It keeps what the code makes: profiles with their 2D lines and patterns, revolve axes, and the features of the
-' model (revolved and extruded protrusions and cutouts, patterns). PartDocument.ToString gives it all as plain
-' text, one line per item. Collections are 1-based; Item is a method (as in the COM API), also the default member.
+' model (revolved and extruded protrusions and cutouts, patterns), and which 2D lines are construction geometry
+' (Profile.ToggleConstruction; construction lines take no part in the closed-profile check). PartDocument.ToString
+' gives it all as plain text, one line per item. Collections are 1-based; Item is a method (as in the COM API), also
+' the default member.
 Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.Reflection
@@ -140,14 +142,23 @@ Namespace SolidEdgePart
 
     Public Class Line2d
         Friend X1 As Double, Y1 As Double, X2 As Double, Y2 As Double
+        Friend Construction As Boolean
         Public Property Name As String
+        ''' The Lines2d collection that holds the line.
+        Public Property Parent As Object
     End Class
 
     Public Class Lines2d
         Inherits ItemList(Of Line2d)
+        ''' The Profile that holds the collection.
+        Public ReadOnly Property Parent As Object
+
+        Friend Sub New(ByVal objProfile As Profile)
+            Parent = objProfile
+        End Sub
 
         Public Function AddBy2Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Line2d
-            Dim objLine As New Line2d With {.X1 = x1, .Y1 = y1, .X2 = x2, .Y2 = y2, .Name = "Line2d_" & (Items.Count + 1)}
+            Dim objLine As New Line2d With {.X1 = x1, .Y1 = y1, .X2 = x2, .Y2 = y2, .Name = "Line2d_" & (Items.Count + 1), .Parent = Me}
             Items.Add(objLine)
             Return objLine
         End Function
@@ -187,7 +198,7 @@ Namespace SolidEdgePart
     Public Class Profile
         Friend ReadOnly Plane As RefPlane
         Public Property Visible As Boolean = True
-        Public ReadOnly Property Lines2d As New Lines2d()
+        Public ReadOnly Property Lines2d As Lines2d
         Public ReadOnly Property CircularPatterns2d As New CircularPatterns2d()
         Public ReadOnly Property RectangularPatterns2d As New RectangularPatterns2d()
         Friend Axis As RefAxis
@@ -195,6 +206,14 @@ Namespace SolidEdgePart
 
         Friend Sub New(ByVal objPlane As RefPlane)
             Plane = objPlane
+            Lines2d = New Lines2d(Me)
+        End Sub
+
+        ''' Turns a 2D element of this profile from normal geometry into construction geometry, or back.
+        Public Sub ToggleConstruction(ByVal pGraphicObject As Object)
+            Dim objLine As Line2d = TryCast(pGraphicObject, Line2d)
+            If objLine Is Nothing OrElse Not Lines2d.Items.Contains(objLine) Then Throw New ArgumentException("Not a 2D element of this profile.")
+            objLine.Construction = Not objLine.Construction
         End Sub
 
         Public Function SetAxisOfRevolution(ByVal lineforaxis As Object) As RefAxis
@@ -214,6 +233,7 @@ Namespace SolidEdgePart
             Dim intLines As Integer = 0
             For Each objLine As Line2d In Lines2d.Items
                 If Axis IsNot Nothing AndAlso objLine Is Axis.Line Then Continue For
+                If objLine.Construction Then Continue For
                 intLines += 1
                 For Each strKey As String In {Fmt(Math.Round(objLine.X1, 7)) & "," & Fmt(Math.Round(objLine.Y1, 7)), Fmt(Math.Round(objLine.X2, 7)) & "," & Fmt(Math.Round(objLine.Y2, 7))}
                     colEnds(strKey) = If(colEnds.ContainsKey(strKey), colEnds(strKey), 0) + 1
@@ -230,7 +250,7 @@ Namespace SolidEdgePart
             sb.Append("profile on ").Append(Plane.Name).Append(" ").Append(Status).Append(If(Visible, "", " hidden")).Append(vbCrLf)
             For Each objLine As Line2d In Lines2d.Items
                 sb.Append("  line (").Append(Fmt(objLine.X1)).Append(",").Append(Fmt(objLine.Y1)).Append(")-(").Append(Fmt(objLine.X2)).Append(",").Append(Fmt(objLine.Y2)).Append(")")
-                sb.Append(If(Axis IsNot Nothing AndAlso Axis.Line Is objLine, " axis", "")).Append(vbCrLf)
+                sb.Append(If(objLine.Construction, " construction", "")).Append(If(Axis IsNot Nothing AndAlso Axis.Line Is objLine, " axis", "")).Append(vbCrLf)
             Next
             For Each strText As String In CircularPatterns2d.Items
                 sb.Append("  ").Append(strText).Append(vbCrLf)

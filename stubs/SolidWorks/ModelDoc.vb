@@ -104,6 +104,19 @@ Namespace SldWorks
             Return String.Join(" + ", SelectedNames)
         End Function
 
+        ''' A feature made from what is selected (an open sketch counts as selected and is closed),
+        ''' "Cut-Extrude1" ...; Nothing when nothing is selected. The selection is cleared, as SolidWorks does.
+        Friend Function AddFeatureOfSelection(ByVal strBase As String, ByVal strKind As String, ByVal strDetail As String) As Feature
+            If ActiveSketch IsNot Nothing Then
+                If SelectedNames.Count = 0 Then SelectedNames.Add(ActiveSketch.Name)
+                ActiveSketch = Nothing
+            End If
+            If SelectedNames.Count = 0 Then Return Nothing
+            Dim objFeature As Feature = AddFeature(NextName(strBase), strKind, If(strDetail = "", "", strDetail & " ") & "of " & SelectionText())
+            ClearSelection2(True)
+            Return objFeature
+        End Function
+
         ''' A named value ("D1@Sketch1"); an unknown name gives Nothing, as in SolidWorks.
         Public Function Parameter(ByVal stringIn As String) As Dimension
             Dim objDim As Dimension = Nothing
@@ -160,7 +173,13 @@ Namespace SldWorks
                     Parameters(strName) = New Dimension With {.Name = strName, .SystemValue = Double.Parse(strRest.Substring(intEq + 1), Globalization.CultureInfo.InvariantCulture)}
                 ElseIf strLine.StartsWith("feature ") Then
                     Dim strWords() As String = strLine.Split(" "c)
-                    If strWords.Length >= 3 AndAlso FindFeature(strWords(1)) Is Nothing Then AddFeature(strWords(1), strWords(2), String.Join(" ", strWords, 3, strWords.Length - 3))
+                    If strWords.Length < 3 Then Continue For
+                    ' A feature the document has already (its name may hold spaces: "Front Plane") is not added again.
+                    Dim blnHave As Boolean = False
+                    For k As Integer = 1 To strWords.Length - 2
+                        If FindFeature(String.Join(" ", strWords, 1, k)) IsNot Nothing Then blnHave = True : Exit For
+                    Next
+                    If Not blnHave Then AddFeature(strWords(1), strWords(2), String.Join(" ", strWords, 3, strWords.Length - 3))
                 End If
             Next
         End Sub
@@ -237,6 +256,47 @@ Namespace SldWorks
                 AddFeature(ActiveSketch.Name, "sketch3d", "").SpecificFeature = ActiveSketch
             End If
         End Sub
+
+        ''' Opens a 2D sketch on the selected plane, or closes the open sketch.
+        Public Sub InsertSketch2(ByVal UpdateEditRebuild As Boolean)
+            If ActiveSketch IsNot Nothing Then
+                ActiveSketch = Nothing
+                Return
+            End If
+            Dim objPlane As Feature = Nothing
+            For Each obj As Object In Selection.Selected
+                If TypeOf obj Is Feature AndAlso CType(obj, Feature).Kind = "plane" Then objPlane = obj : Exit For
+            Next
+            If objPlane Is Nothing Then Return
+            ActiveSketch = New Sketch With {.Name = NextName("Sketch"), .Plane = objPlane.Name}
+            AddFeature(ActiveSketch.Name, "sketch", "on " & objPlane.Name).SpecificFeature = ActiveSketch
+            ClearSelection2(True)
+        End Sub
+
+        ''' Mirrors the features selected with mark 1 across the plane selected with mark 2.
+        Public Function InsertMirrorFeature(ByVal BMirrorBody As Boolean, ByVal BGeometryPattern As Boolean, ByVal BMerge As Boolean, ByVal BKnit As Boolean) As Boolean
+            Return AddFeatureOfSelection("Mirror", "mirror", If(BGeometryPattern, "geometry", "")) IsNot Nothing
+        End Function
+
+        ''' A loft through the profiles selected with mark 1 along the guide curves selected with mark 2.
+        Public Function InsertProtrusionBlend(ByVal Closed As Boolean, ByVal KeepTangency As Boolean, ByVal ForceNonRational As Boolean,
+                                              ByVal TessToleranceFactor As Double, ByVal StartMatchingType As Integer, ByVal EndMatchingType As Integer) As Boolean
+            Return AddFeatureOfSelection("Loft", "loft", If(Closed, "closed", "open")) IsNot Nothing
+        End Function
+
+        Public Function InsertCutBlend(ByVal Closed As Boolean, ByVal KeepTangency As Boolean, ByVal ForceNonRational As Boolean,
+                                       ByVal TessToleranceFactor As Double, ByVal StartMatchingType As Integer, ByVal EndMatchingType As Integer) As Boolean
+            Return AddFeatureOfSelection("Cut-Loft", "cut-loft", If(Closed, "closed", "open")) IsNot Nothing
+        End Function
+
+        ''' A helix on the circle of the selected sketch (HelixDef 0 pitch and revolutions, 1 height and revolutions,
+        ''' 2 height and pitch); lengths in metres, angles in radians.
+        Public Function InsertHelix(ByVal Reversed As Boolean, ByVal Clockwised As Boolean, ByVal Tapered As Boolean, ByVal Outward As Boolean, ByVal HelixDef As Integer,
+                                    ByVal Height As Double, ByVal Pitch As Double, ByVal Revolution As Double, ByVal TaperAngle As Double, ByVal StartAngle As Double) As Boolean
+            If HelixDef = 2 AndAlso (Height <= 0 OrElse Pitch <= 0) Then Return False
+            Return AddFeatureOfSelection("Helix/Spiral", "helix", "height=" & Fmt.N(Height) & " pitch=" & Fmt.N(Pitch) & " revolutions=" & Fmt.N(Revolution) &
+                                         If(Clockwised, " clockwise", " counterclockwise") & If(Reversed, " reversed", "")) IsNot Nothing
+        End Function
 
         Public Sub SetAddToDB(ByVal Setting As Boolean)
             m_blnAddToDB = Setting

@@ -295,7 +295,29 @@ Namespace SldWorks
 
     ''' A feature of the tree: planes, axes, sketches, mates and the rest, one text line each.
     Public Class Feature
+        Private m_strName As String
+
+        ''' Renaming a sketch feature renames the sketch and its dimensions ("D1@Sketch1" becomes "D1@NewName").
         Public Property Name As String
+            Get
+                Return m_strName
+            End Get
+            Set(ByVal value As String)
+                Dim objSketch As Sketch = TryCast(SpecificFeature, Sketch)
+                If objSketch IsNot Nothing AndAlso Owner IsNot Nothing Then
+                    Dim strOld As String = "@" & objSketch.Name
+                    For Each strKey As String In New List(Of String)(Owner.Parameters.Keys)
+                        If Not strKey.EndsWith(strOld, StringComparison.OrdinalIgnoreCase) Then Continue For
+                        Dim objDim As Dimension = Owner.Parameters(strKey)
+                        Owner.Parameters.Remove(strKey)
+                        objDim.Name = strKey.Substring(0, strKey.Length - strOld.Length) & "@" & value
+                        Owner.Parameters(objDim.Name) = objDim
+                    Next
+                    objSketch.Name = value
+                End If
+                m_strName = value
+            End Set
+        End Property
         Friend Kind As String
         Friend Detail As String
         Friend Owner As ModelDoc2
@@ -447,6 +469,79 @@ Namespace SldWorks
         Public Function InsertRefPlane(ByVal FirstConstraint As Integer, ByVal FirstConstraintAngleOrDistance As Double, ByVal SecondConstraint As Integer,
                                        ByVal SecondConstraintAngleOrDistance As Double, ByVal ThirdConstraint As Integer, ByVal ThirdConstraintAngleOrDistance As Double) As Object
             Return CType(m_objDoc, ModelDoc2).AddRefPlane("distance=" & Fmt.N(FirstConstraintAngleOrDistance))
+        End Function
+
+        ''' End conditions T1/T2: 0 blind, 1 through all, 6 mid plane. Sd = one direction only.
+        Private Shared Function Extent(ByVal Sd As Boolean, ByVal Dir As Boolean, ByVal T1 As Integer, ByVal T2 As Integer, ByVal D1 As Double, ByVal D2 As Double) As String
+            Dim strText As String = "dir1=" & EndCondition(T1, D1) & If(Dir, " reversed", "")
+            If Not Sd Then strText &= " dir2=" & EndCondition(T2, D2)
+            Return strText
+        End Function
+
+        Private Shared Function EndCondition(ByVal T As Integer, ByVal D As Double) As String
+            Select Case T
+                Case 1 : Return "through-all"
+                Case 6 : Return "mid-plane:" & Fmt.N(D)
+                Case Else : Return "blind:" & Fmt.N(D)
+            End Select
+        End Function
+
+        ''' A boss extruded from the selected (or open) sketch.
+        Public Function FeatureExtrusion2(ByVal Sd As Boolean, ByVal Flip As Boolean, ByVal Dir As Boolean, ByVal T1 As Integer, ByVal T2 As Integer, ByVal D1 As Double, ByVal D2 As Double,
+                                          ByVal Dchk1 As Boolean, ByVal Dchk2 As Boolean, ByVal Ddir1 As Boolean, ByVal Ddir2 As Boolean, ByVal Dang1 As Double, ByVal Dang2 As Double,
+                                          ByVal OffsetReverse1 As Boolean, ByVal OffsetReverse2 As Boolean, ByVal TranslateSurface1 As Boolean, ByVal TranslateSurface2 As Boolean,
+                                          ByVal Merge As Boolean, ByVal UseFeatScope As Boolean, ByVal UseAutoSelect As Boolean, ByVal T0 As Integer, ByVal StartOffset As Double,
+                                          ByVal FlipStartOffset As Boolean) As Feature
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("Boss-Extrude", "extrude", Extent(Sd, Dir, T1, T2, D1, D2))
+        End Function
+
+        ''' A cut extruded from the selected (or open) sketch.
+        Public Function FeatureCut3(ByVal Sd As Boolean, ByVal Flip As Boolean, ByVal Dir As Boolean, ByVal T1 As Integer, ByVal T2 As Integer, ByVal D1 As Double, ByVal D2 As Double,
+                                    ByVal Dchk1 As Boolean, ByVal Dchk2 As Boolean, ByVal Ddir1 As Boolean, ByVal Ddir2 As Boolean, ByVal Dang1 As Double, ByVal Dang2 As Double,
+                                    ByVal OffsetReverse1 As Boolean, ByVal OffsetReverse2 As Boolean, ByVal TranslateSurface1 As Boolean, ByVal TranslateSurface2 As Boolean,
+                                    ByVal NormalCut As Boolean, ByVal UseFeatScope As Boolean, ByVal UseAutoSelect As Boolean, ByVal AssemblyFeatureScope As Boolean,
+                                    ByVal AutoSelectComponents As Boolean, ByVal PropagateFeatureToParts As Boolean, ByVal T0 As Integer, ByVal StartOffset As Double,
+                                    ByVal FlipStartOffset As Boolean, ByVal OptimizeGeometry As Boolean) As Feature
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("Cut-Extrude", "cut-extrude", Extent(Sd, Dir, T1, T2, D1, D2) & If(Flip, " flipped", ""))
+        End Function
+
+        ''' A revolve of the selected sketch about the axis selected with mark 4 (or the sketch's centreline); angles in radians.
+        Public Function FeatureRevolve2(ByVal SingleDir As Boolean, ByVal IsSolid As Boolean, ByVal IsThin As Boolean, ByVal IsCut As Boolean, ByVal ReverseDir As Boolean,
+                                        ByVal BothDirectionUpToSameEntity As Boolean, ByVal Dir1Type As Integer, ByVal Dir2Type As Integer, ByVal Dir1Angle As Double, ByVal Dir2Angle As Double,
+                                        ByVal OffsetReverse1 As Boolean, ByVal OffsetReverse2 As Boolean, ByVal OffsetDistance1 As Double, ByVal OffsetDistance2 As Double,
+                                        ByVal ThinType As Integer, ByVal ThinThickness1 As Double, ByVal ThinThickness2 As Double, ByVal Merge As Boolean,
+                                        ByVal UseFeatScope As Boolean, ByVal UseAutoSelect As Boolean) As Feature
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection(If(IsCut, "Cut-Revolve", "Revolve"), If(IsCut, "cut-revolve", "revolve"), "angle=" & Fmt.N(Dir1Angle))
+        End Function
+
+        ''' Copies the features selected with mark 4 about the axis selected with mark 1; Spacing in radians.
+        Public Function FeatureCircularPattern2(ByVal Number As Integer, ByVal Spacing As Double, ByVal FlipDirection As Boolean, ByVal DName As String, ByVal GeometryPattern As Boolean) As Feature
+            If Number < 2 Then Return Nothing
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("CirPattern", "circular-pattern", "count=" & Number & " spacing=" & Fmt.N(Spacing) & If(GeometryPattern, " geometry", ""))
+        End Function
+
+        ''' Copies the features selected with mark 4 along the direction selected with mark 1; Spacing in metres.
+        Public Function FeatureLinearPattern2(ByVal Num1 As Integer, ByVal Spacing1 As Double, ByVal Num2 As Integer, ByVal Spacing2 As Double, ByVal FlipDir1 As Boolean, ByVal FlipDir2 As Boolean,
+                                              ByVal DName1 As String, ByVal DName2 As String, ByVal GeometryPattern As Boolean) As Feature
+            If Num1 < 2 Then Return Nothing
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("LPattern", "linear-pattern", "count=" & Num1 & " spacing=" & Fmt.N(Spacing1))
+        End Function
+
+        ''' A boss swept: profile selected with mark 1 along the path selected with mark 4.
+        Public Function InsertProtrusionSwept3(ByVal Propagate As Boolean, ByVal Alignment As Boolean, ByVal TwistCtrlOption As Integer, ByVal KeepTangency As Boolean,
+                                               ByVal BAdvancedSmoothing As Boolean, ByVal StartMatchingType As Integer, ByVal EndMatchingType As Integer, ByVal IsThinBody As Boolean,
+                                               ByVal Thickness1 As Double, ByVal Thickness2 As Double, ByVal ThinType As Integer, ByVal PathAlign As Integer, ByVal Merge As Boolean,
+                                               ByVal UseFeatScope As Boolean, ByVal UseAutoSelect As Boolean, ByVal TwistAngle As Double, ByVal MergeSmoothFaces As Boolean) As Feature
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("Sweep", "sweep", "twist=" & TwistCtrlOption)
+        End Function
+
+        ''' A cut swept: profile selected with mark 1 along the path selected with mark 4.
+        Public Function InsertCutSwept4(ByVal Propagate As Boolean, ByVal Alignment As Boolean, ByVal TwistCtrlOption As Integer, ByVal KeepTangency As Boolean,
+                                        ByVal BAdvancedSmoothing As Boolean, ByVal StartMatchingType As Integer, ByVal EndMatchingType As Integer, ByVal IsThinBody As Boolean,
+                                        ByVal Thickness1 As Double, ByVal Thickness2 As Double, ByVal ThinType As Integer, ByVal PathAlign As Integer, ByVal UseFeatScope As Boolean,
+                                        ByVal UseAutoSelect As Boolean, ByVal TwistAngle As Double, ByVal MergeSmoothFaces As Boolean, ByVal AssemblyFeatureScope As Boolean,
+                                        ByVal AutoSelectComponents As Boolean, ByVal PropagateFeatureToParts As Boolean) As Feature
+            Return CType(m_objDoc, ModelDoc2).AddFeatureOfSelection("Cut-Sweep", "cut-sweep", "twist=" & TwistCtrlOption)
         End Function
     End Class
 

@@ -661,6 +661,10 @@ Public Class Form1
         objDraviRix.CreateInvoluteXYFile(FileType.CSV, Nothing, False, "")
     End Sub
 
+    Private Sub mnuToolsCreateXYZSurfaceFileText_Click(sender As Object, e As EventArgs) Handles mnuToolsCreateXYZSurfaceFileText.Click
+        objDraviRix.CreateXYZSurfaceFile()
+    End Sub
+
     Private Sub mnuToolsSizing_Click(sender As Object, e As EventArgs) Handles mnuToolsSizing.Click
         frmDalnoNex.OpenSizing()
     End Sub

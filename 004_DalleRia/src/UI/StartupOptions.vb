@@ -2,20 +2,13 @@ Imports System.IO
 Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Soap
 
-''' <summary>Start-up holder named by 001: its objDraviRix is the graphics window.</summary>
-Public NotInheritable Class Startup
-
-    Public Shared ReadOnly Property objDraviRix() As frmDalnoNex
-        Get
-            Return DefaultGTX.objDraviRix
-        End Get
-    End Property
+Friend NotInheritable Class StartupOptions
 
     ''' <summary>
     ''' Reads the saved options (SOAP, see SaveOptionsGTX) before the default designs are built,
     ''' which read objOptions. A missing or unreadable file keeps the defaults.
     ''' </summary>
-    Friend Shared Sub LoadOptions()
+    Friend Shared Sub Load()
         Dim strFile As String = Path_Options() & "\" & Form1.OptionsFileName()
         If Not File.Exists(strFile) Then Exit Sub
         frmDalnoNex.m_blnLoadingOptions = True
