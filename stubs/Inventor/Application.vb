@@ -61,9 +61,9 @@ Namespace Inventor
         End Property
     End Class
 
-    ''' The stand-in is no Inventor release: its major version is 0.
+    ''' The stand-in answers as the release whose API it copies, major version 25 (Inventor 2021).
     Public Class SoftwareVersion
-        Public ReadOnly Property Major As Integer = 0
+        Public ReadOnly Property Major As Integer = 25
         Public ReadOnly Property Minor As Integer = 0
     End Class
 
