@@ -64,7 +64,6 @@ Namespace Inventor
     ''' The stand-in answers as the release whose API it copies, major version 25 (Inventor 2021).
     Public Class SoftwareVersion
         Public ReadOnly Property Major As Integer = 25
-        Public ReadOnly Property Minor As Integer = 0
     End Class
 
     Public Class View
