@@ -712,7 +712,7 @@ Partial Public Class AssyPosition
 
             ' With ThetaRad at 0 this is half a wrap of each sprocket plus both spans. 20 teeth
             ' each, 0.5 pitch and center distance 10 give 5 + 5 + 20 = 30.
-            Return ((((180 + (2 * ThetaRad)) / 360) * intBigNumberofSprocketTeeth * objSprocket.dblChainPitch) + (((180 - (2 * ThetaRad)) / 360) * intSmallNumberofSprocketTeeth * objSprocket.dblChainPitch) + (2 * dblCenterDistanceChain * Math.Cos(ThetaRad)))
+            Return ((((Math.PI + (2 * ThetaRad)) / (2 * Math.PI)) * intBigNumberofSprocketTeeth * objSprocket.dblChainPitch) + (((Math.PI - (2 * ThetaRad)) / (2 * Math.PI)) * intSmallNumberofSprocketTeeth * objSprocket.dblChainPitch) + (2 * dblCenterDistanceChain * Math.Cos(ThetaRad)))
 
         End Get
         Set(ByVal value As Double)

@@ -8,6 +8,19 @@ Namespace Excel
 
     <System.Runtime.InteropServices.ProgId("Excel.Application")>
     Public Class Application
+        Private Shared s_objRunning As Application
+
+        Public Sub New()
+            s_objRunning = Me
+        End Sub
+
+        ''' The instance started last: the running Excel, which a run can read back (Nothing before any start).
+        Public Shared ReadOnly Property Running As Application
+            Get
+                Return s_objRunning
+            End Get
+        End Property
+
         Public Property Visible As Boolean
         Public ReadOnly Property Workbooks As New Workbooks(Me)
         Friend ActiveWorkbookItem As Workbook

@@ -6,8 +6,8 @@ Imports System.Math
 ''' Tooth outline generators for Spur, SplineInternal and SplineExternal. An outline is a flat
 ''' x, y list of one tooth space centred on the +X axis: it starts at the tip circle on the +Y
 ''' flank, runs down that flank and its root fillet to the middle of the root (the middle point of
-''' the list, y = 0) and back up the mirrored flank to the tip circle on −Y. The point count is
-''' therefore odd. Racks and face gears get the five-point rack layout instead (root corner,
+''' the list, y = 0) and back up the mirrored flank to the tip circle on −Y (the sizing outline,
+''' blnDense, runs the other way round). The point count is therefore odd. Racks and face gears get the five-point rack layout instead (root corner,
 ''' pitch point, tip-round centre, tip-round start, tip corner; pitch line at x = 0, tip towards −x).
 ''' </summary>
 Public Module ToothGeometry
@@ -47,7 +47,8 @@ Public Module ToothGeometry
     ''' <summary>
     ''' Fills db with the outline of one tooth space of obj (Spur, SplineInternal or SplineExternal;
     ''' anything else gives an empty array).
-    ''' blnDense asks for a fine fillet (sizing), sngRotate turns the result by that many degrees,
+    ''' blnDense asks for a fine fillet and the reversed order SpurSizing reads (sizing), sngRotate
+    ''' turns the result by that many degrees,
     ''' dblFlankOffset thins every flank by that arc length (crowning sections), blnMinimum uses the
     ''' minimum tooth thickness, blnGenerated makes the root fillet the trochoid a rack cutter leaves
     ''' (otherwise a circular fillet), blnPreview keeps the point count low for the screen.
@@ -129,15 +130,19 @@ Public Module ToothGeometry
 
         ' half runs from the root middle to the tip on the +x side of a space centred on +Y.
         ' Turned by −90° (x, y) → (y, −x) it is the −Y flank of a space centred on +X.
+        ' blnDense (sizing) lists the outline the other way round, from the tip on −Y: SpurSizing
+        ' turns it half a pitch clockwise and reads the second half as the flank of the tooth
+        ' then centred on +X, which is the +Y flank.
+        Dim sgn As Double = If(blnDense, -1.0#, 1.0#)
         Dim n As Integer = half.Count
         ReDim db((2 * n - 1) * 2 - 1)
         Dim k As Integer = 0
         For i As Integer = n - 1 To 1 Step -1
-            db(k) = half(i)(1) : db(k + 1) = half(i)(0)
+            db(k) = half(i)(1) : db(k + 1) = sgn * half(i)(0)
             k += 2
         Next
         For i As Integer = 0 To n - 1
-            db(k) = half(i)(1) : db(k + 1) = -half(i)(0)
+            db(k) = half(i)(1) : db(k + 1) = -sgn * half(i)(0)
             k += 2
         Next
         RotateArray(db, sngRotate)

@@ -1,0 +1,236 @@
+Imports System.Math
+Imports Xunit
+Imports DalleRia
+Imports DraviRixSE
+
+''' <summary>
+''' The design rules the jobs rest on, checked on the default designs that CreateAssemblies builds,
+''' with the inputs set the way the input window sets them. Each test puts back what it changed.
+''' </summary>
+<Collection("Default designs")>
+Public Class ModelTests
+
+    Private Const Deg As Double = PI / 180
+
+    Public Sub New()
+        If DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DefaultGTX.CreateAssemblies()
+    End Sub
+
+    Private Shared Function Inv(ByVal a As Double) As Double
+        Return Tan(a) - a
+    End Function
+
+    <Fact>
+    Public Sub SpurPairDiametersAndCentreDistanceFollowTeethModuleAndProfileShift()
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2
+        Dim u1 = g1.Units, u2 = g2.Units, p1 = g1.dblDiametralPitch, p2 = g2.dblDiametralPitch
+        Dim x1 = g1.dblAddModCoef, x2 = g2.dblAddModCoef, z1 = g1.intNumberOfTeeth, z2 = g2.intNumberOfTeeth
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+        Try
+            g1.Units = ciUnits.Metric : g2.Units = ciUnits.Metric
+            g1.Number_of_teeth = "18" : g2.Number_of_teeth = "28"
+            g1.Modular = "2" : g2.Modular = "2"
+            g1.Addendum_Modification_Coefficient = "0.3" : g2.Addendum_Modification_Coefficient = "0"
+
+            ' 18 and 28 teeth, m = 2, x1 = 0.3, x2 = 0, 20° full depth (ha* = 1, c* = 0.25).
+            Assert.Equal(18 * 2.0, g1.dblPitchDiameter, 9)
+            Assert.Equal(36 + 2 * 2 * (1 + 0.3), g1.dblMajorDiameter, 9)
+            Assert.Equal(36 - 2 * 2 * (1.25 - 0.3), g1.dblMinorDiameter, 9)
+            Assert.Equal(56 + 2 * 2 * 1.0, g2.dblMajorDiameter, 9)
+            Assert.Equal(36 * Cos(20 * Deg), g1.dblBaseDiameter, 9)
+
+            ' inv αw = inv α + 2 tan α (x1 + x2) / (z1 + z2); a = (z1 + z2) m / 2 · cos α / cos αw.
+            Dim target As Double = Inv(20 * Deg) + 2 * Tan(20 * Deg) * 0.3 / 46
+            Dim lo As Double = 0, hi As Double = 1.2
+            For i As Integer = 1 To 100
+                If Inv((lo + hi) / 2) < target Then lo = (lo + hi) / 2 Else hi = (lo + hi) / 2
+            Next
+            Dim aw As Double = 46 * 2 / 2 * Cos(20 * Deg) / Cos(lo)
+            Assert.Equal(aw, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)   ' 46.574 mm
+        Finally
+            g1.dblAddModCoef = x1 : g2.dblAddModCoef = x2
+            g1.intNumberOfTeeth = z1 : g2.intNumberOfTeeth = z2
+            g1.Units = u1 : g2.Units = u2
+            g1.dblDiametralPitch = p1 : g2.dblDiametralPitch = p2
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SpurToothOutlineFlankIsTheInvoluteOfTheBaseCircle()
+        Dim g As Spur = DefaultGTX.objSpurGear1
+        Dim u = g.Units, p = g.dblDiametralPitch, x = g.dblAddModCoef, z = g.intNumberOfTeeth
+        Try
+            g.Units = ciUnits.Metric
+            g.Number_of_teeth = "18"
+            g.Modular = "2"
+            g.Addendum_Modification_Coefficient = "0.3"
+            Dim db() As Double = g.myDB
+
+            ' One tooth space centred on +X; the list starts on the tip circle, on the +Y flank.
+            Dim rb As Double = 18 * 2 / 2 * Cos(20 * Deg)
+            Dim s As Double = (PI / 2 + 2 * 0.3 * Tan(20 * Deg)) * 2
+            Dim theta0 As Double = PI / 18 - s / 36 - Inv(20 * Deg)   ' half the space, on the base circle
+            Assert.Equal(41.2 / 2, Sqrt(db(0) ^ 2 + db(1) ^ 2), 6)
+            Dim n As Integer = 0
+            For k As Integer = 0 To db.Length \ 2 - 1 Step 2
+                Dim r As Double = Sqrt(db(k) ^ 2 + db(k + 1) ^ 2)
+                If r < g.dblFormDiameter / 2 - 0.000001 Then Exit For
+                ' x = rb(cos t + t sin t), y = rb(sin t − t cos t), turned by theta0.
+                Dim t As Double = Sqrt((r / rb) ^ 2 - 1)
+                Dim xi As Double = rb * (Cos(t) + t * Sin(t)), yi As Double = rb * (Sin(t) - t * Cos(t))
+                Assert.Equal(xi * Cos(theta0) - yi * Sin(theta0), db(k), 5)
+                Assert.Equal(xi * Sin(theta0) + yi * Cos(theta0), db(k + 1), 5)
+                n += 1
+            Next
+            Assert.True(n >= 8, "flank points above the form circle: " & n)
+        Finally
+            g.dblAddModCoef = x
+            g.intNumberOfTeeth = z
+            g.Units = u
+            g.dblDiametralPitch = p
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BevelPitchAnglesSplitTheShaftAngleByTheToothRatio()
+        Dim b1 As Bevel = DefaultGTX.objBevel01, b2 As Bevel = DefaultGTX.objBevel02
+        Dim ap2 As AssyPosition = DefaultGTX.objAPBevel02
+        Dim z1 = b1.intNumberOfTeeth, z2 = b2.intNumberOfTeeth
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = DefaultGTX.objBevelAssy
+        Try
+            b1.intNumberOfTeeth = 40
+            b2.intNumberOfTeeth = 30
+            ' tan δ2 = sin Σ / (z1/z2 + cos Σ), δ1 = Σ − δ2, for a right, an acute and an obtuse shaft angle.
+            For Each sigma As Double In {90.0, 60.0, 120.0}
+                ap2.Sum_of_Pitch_Angles = sigma.ToString(Globalization.CultureInfo.InvariantCulture)
+                Assert.Equal(sigma, ap2.dblSumofPitchAngles, 9)
+                Dim d2 As Double = Atan2(Sin(sigma * Deg), 40 / 30 + Cos(sigma * Deg)) / Deg
+                Assert.Equal(d2, b2.dblPitchAngle, 6)
+                Assert.Equal(sigma - d2, b1.dblPitchAngle, 6)
+            Next
+        Finally
+            ap2.Sum_of_Pitch_Angles = "90"
+            b1.intNumberOfTeeth = z1 : b2.intNumberOfTeeth = z2
+            ap2.SetBevelPair()
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WormLeadAngleIsLeadOverPitchCircumference()
+        Dim w As WormGearSet = DefaultGTX.objWorm01
+        Dim dw0 As Double = w.dblWormPitchDiameter
+        Try
+            ' The default set: 60 teeth, 2 threads, P = 8 (inch); worm diameter by the AGMA proportion
+            ' d = C^0.875 / 2.2 with C = (d + 60/8) / 2.
+            Assert.Equal(dw0, ((dw0 + 7.5) / 2) ^ 0.875 / 2.2, 6)
+            Assert.Equal(2 * PI / 8, w.dblWormLead, 9)
+            Assert.Equal(Atan(2 * PI / 8 / (PI * dw0)) / Deg, w.dblWormHelixAngle, 9)
+
+            ' A typed worm diameter: tan γ = (2 · π/8) / (π · 1.5) = 1/6.
+            w.Diameter_Pitch_Worm = "1.5"
+            Assert.Equal(Atan(1 / 6.0) / Deg, w.dblWormHelixAngle, 9)
+        Finally
+            w.Diameter_Pitch_Worm = dw0.ToString("R", Globalization.CultureInfo.InvariantCulture)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnsiB92FlatRootSideFitSplineDiameters()
+        Dim se As SplineExternal = DefaultGTX.objSplineEXT, si As SplineInternal = DefaultGTX.objSplineINT
+        Dim pe = se.dblDiametralPitch, zE = se.intNumberOfTeeth, zI = si.intNumberOfTeeth
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = DefaultGTX.objSplineAssy
+        Try
+            Assert.Equal(SplineInherit.InternationalStandard.ANSI_Diametral_B92_1_1996, se.Standard)
+            Assert.Equal(SplineInherit.RootAndFit.Flat_Root_Side_Fit, se.Root_and_Fit)
+            se.Number_of_teeth = 24
+            si.Number_of_teeth = 24
+            se.Pitch_Diametral = "12"      ' the joint's pitch goes to the mating hub too
+            Assert.Equal(12.0, si.dblDiametralPitch, 9)
+
+            ' ANSI B92.1, 30°, flat root side fit, N = 24, P = 12.
+            Assert.Equal(24 / 12.0, se.dblPitchDiameter, 9)
+            Assert.Equal((24 + 1) / 12.0, se.dblMajorDiameterMax, 9)      ' Do = (N + 1)/P
+            Assert.Equal((24 - 1.35) / 12.0, se.dblMinorDiameterMax, 9)   ' Dre = (N − 1.35)/P
+            Assert.Equal((24 - 1) / 12.0, si.dblMinorDiameterMin, 9)      ' Di = (N − 1)/P
+        Finally
+            se.Pitch_Diametral = pe.ToString(Globalization.CultureInfo.InvariantCulture)
+            se.Number_of_teeth = zE
+            si.Number_of_teeth = zI
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChainSprocketPitchDiameterIsThePitchOverTheSineOfHalfTheToothAngle()
+        Dim sp As Sprocket = DefaultGTX.objSprocket01
+        Dim chain = sp.Chain_Number, z = sp.Number_of_Teeth, oneDuty = sp.Double_Pitch_Single_Duty
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = DefaultGTX.objSprocketAssy
+        Try
+            sp.Chain_Number = Sprocket.ChainNumber.ANSI_40__ISO_08A_Chain
+            sp.Number_of_Teeth = 21
+            Assert.Equal(0.5 / Sin(180 / 21 * Deg), sp.dblPitchDiameter, 9)
+
+            ' Double-pitch chain (p = 1 in): a single-duty sprocket has one tooth a pitch, a
+            ' double-duty one two, so 30 teeth span 15 pitches.
+            sp.Chain_Number = Sprocket.ChainNumber.ANSI_2040_C2040_Double_Pitch_Chain
+            sp.Number_of_Teeth = 30
+            sp.Double_Pitch_Single_Duty = True
+            Assert.Equal(1.0 / Sin(180 / 30 * Deg), sp.dblPitchDiameter, 9)
+            sp.Double_Pitch_Single_Duty = False
+            Assert.Equal(1.0 / Sin(180 / 15 * Deg), sp.dblPitchDiameter, 9)
+        Finally
+            sp.Chain_Number = chain
+            sp.Number_of_Teeth = z
+            sp.Double_Pitch_Single_Duty = oneDuty
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TimingBeltPitchLengthOfAnOpenDrive()
+        Dim assy As AssemblyGTX = DefaultGTX.objGearBeltAssy
+        Dim p1 As GearBelt = DefaultGTX.objGearBelt01
+        Dim z1 = p1.Number_of_Teeth
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = assy
+        Dim p2 As New GearBelt("GearBeltTest02")
+        Default1.colGears.Add(p2)
+        assy.colAssyComponents.Add(p2)
+        Dim ap2 As New AssyPosition("apGearBeltTest02")
+        ap2.strComponentName = p2.strName
+        ap2.Mate_Type = MateType.Belt_or_Chain
+        ap2.strMate = DefaultGTX.objAPGearBelt01.strName
+        assy.colAssyPositions.Add(ap2)
+        Try
+            p1.Number_of_Teeth = 20
+            p2.Number_of_Teeth = 40
+            ' XL belt, p = 0.2 in: pitch diameters z·p/π.
+            Dim d As Double = 20 * 0.2 / PI, dd As Double = 40 * 0.2 / PI
+            Assert.Equal(d, p1.dblPitchDiameter, 9)
+            Assert.Equal(dd, p2.dblPitchDiameter, 9)
+
+            ' L = 2C + π(D + d)/2 + (D − d)²/4C, with C = 10 in: 26.04 in (shown to two decimals).
+            ap2.Center_Distance_GearBelt = "10"
+            Dim L As Double = 2 * 10 + PI * (dd + d) / 2 + (dd - d) ^ 2 / (4 * 10)
+            Assert.Equal(L, Val(ap2.Gear_Belt_Length), 2)
+
+            ' A typed belt length gives back the centre distance that solves the same formula.
+            ap2.Gear_Belt_Length = "30"
+            Dim c As Double = ap2.dblCenterDistanceGearBelt
+            Assert.Equal(30.0, 2 * c + PI * (dd + d) / 2 + (dd - d) ^ 2 / (4 * c), 6)
+        Finally
+            assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
+            assy.colAssyComponents.Remove(assy.colAssyComponents.Count)
+            Default1.colGears.Remove(Default1.colGears.Count)
+            p1.Number_of_Teeth = z1
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
+End Class
