@@ -129,7 +129,7 @@ Namespace SldWorks
             File.WriteAllText(NewName, Text(NewName))
             If Not SaveAsCopy Then
                 FilePath = NewName
-                Title = Path.GetFileNameWithoutExtension(NewName)
+                Title = Fmt.BaseName(NewName)
             End If
             Return 0
         End Function
@@ -365,12 +365,92 @@ Namespace SldWorks
             ActiveSketch.Segments.Add("relation " & IdStr & " on " & SelectionText())
         End Sub
 
+        ''' A new dimension takes the size of what is selected, as SolidWorks measures it (metres, radians).
         Private Function AddDimensionKind(ByVal strKind As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As Object
             If ActiveSketch Is Nothing OrElse SelectedNames.Count = 0 Then Return Nothing
-            Dim objDim As New Dimension With {.Name = NextName("D") & "@" & ActiveSketch.Name}
+            Dim objDim As New Dimension With {.Name = NextName("D") & "@" & ActiveSketch.Name, .SystemValue = Measure(strKind)}
             Parameters(objDim.Name) = objDim
             ActiveSketch.Segments.Add("dimension " & strKind & " " & objDim.Name & " on " & SelectionText() & " at " & Fmt.P3(x, y, z))
             Return New DisplayDimension(New Annotation(Me, objDim))
+        End Function
+
+        ''' The reference point of a selected item: a line's midpoint, an arc's centre, a point, the origin.
+        Private Shared Function RefPoint(ByVal obj As Object) As Double()
+            If TypeOf obj Is SketchLine Then
+                Dim l As SketchLine = obj
+                Return {(l.StartPoint.X + l.EndPoint.X) / 2, (l.StartPoint.Y + l.EndPoint.Y) / 2}
+            ElseIf TypeOf obj Is SketchArc Then
+                Return {CType(obj, SketchArc).CenterPoint.X, CType(obj, SketchArc).CenterPoint.Y}
+            ElseIf TypeOf obj Is SketchPoint Then
+                Return {CType(obj, SketchPoint).X, CType(obj, SketchPoint).Y}
+            ElseIf TypeOf obj Is Feature AndAlso CType(obj, Feature).Kind = "origin" Then
+                Return {0.0, 0.0}
+            End If
+            Return Nothing
+        End Function
+
+        ''' Distance from point p to the line through a and b.
+        Private Shared Function DistanceToLine(ByVal p() As Double, ByVal a As SketchPoint, ByVal b As SketchPoint) As Double
+            Dim dx As Double = b.X - a.X, dy As Double = b.Y - a.Y
+            Dim dblLength As Double = Math.Sqrt(dx * dx + dy * dy)
+            If dblLength = 0 Then Return Math.Sqrt((p(0) - a.X) ^ 2 + (p(1) - a.Y) ^ 2)
+            Return Math.Abs(dx * (a.Y - p(1)) - dy * (a.X - p(0))) / dblLength
+        End Function
+
+        ''' The axis a diameter of a line is measured from: the sketch's first construction line, else the X axis.
+        Private Function SketchAxis() As SketchPoint()
+            For Each strSegment As String In ActiveSketch.Segments
+                If Not (strSegment.StartsWith("line (") AndAlso strSegment.EndsWith(" construction")) Then Continue For
+                Dim n() As String = strSegment.Substring(5).Replace(" construction", "").Replace(")-(", ",").Trim("("c, ")"c).Split(","c)
+                Dim c As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+                Return {NewPoint(Double.Parse(n(0), c), Double.Parse(n(1), c), 0), NewPoint(Double.Parse(n(3), c), Double.Parse(n(4), c), 0)}
+            Next
+            Return {NewPoint(0, 0, 0), NewPoint(1, 0, 0)}
+        End Function
+
+        Private Function Measure(ByVal strKind As String) As Double
+            Dim colItems As New List(Of Object)(Selection.Selected)
+            If colItems.Count = 0 Then Return 0
+            Dim obj1 As Object = colItems(0)
+            Dim obj2 As Object = If(colItems.Count > 1, colItems(1), Nothing)
+            Dim l1 As SketchLine = TryCast(obj1, SketchLine)
+            Dim a1 As SketchArc = TryCast(obj1, SketchArc)
+            Select Case strKind
+                Case "diameter"
+                    If a1 IsNot Nothing Then Return 2 * Math.Sqrt((a1.StartPoint.X - a1.CenterPoint.X) ^ 2 + (a1.StartPoint.Y - a1.CenterPoint.Y) ^ 2)
+                    If l1 IsNot Nothing Then
+                        Dim objAxis() As SketchPoint = SketchAxis()
+                        Return 2 * DistanceToLine(RefPoint(l1), objAxis(0), objAxis(1))
+                    End If
+                Case "horizontal", "vertical"
+                    Dim k As Integer = If(strKind = "horizontal", 0, 1)
+                    If obj2 Is Nothing Then
+                        If l1 IsNot Nothing Then Return Math.Abs(If(k = 0, l1.EndPoint.X - l1.StartPoint.X, l1.EndPoint.Y - l1.StartPoint.Y))
+                    Else
+                        Dim p1() As Double = RefPoint(obj1), p2() As Double = RefPoint(obj2)
+                        If p1 IsNot Nothing AndAlso p2 IsNot Nothing Then Return Math.Abs(p1(k) - p2(k))
+                    End If
+                Case Else
+                    Dim l2 As SketchLine = TryCast(obj2, SketchLine)
+                    If obj2 Is Nothing Then
+                        If l1 IsNot Nothing Then Return Math.Sqrt((l1.EndPoint.X - l1.StartPoint.X) ^ 2 + (l1.EndPoint.Y - l1.StartPoint.Y) ^ 2)
+                        If a1 IsNot Nothing Then Return Math.Sqrt((a1.StartPoint.X - a1.CenterPoint.X) ^ 2 + (a1.StartPoint.Y - a1.CenterPoint.Y) ^ 2)
+                    ElseIf l1 IsNot Nothing AndAlso l2 IsNot Nothing Then
+                        Dim dblAngle As Double = Math.Abs(Math.Atan2(l1.EndPoint.Y - l1.StartPoint.Y, l1.EndPoint.X - l1.StartPoint.X) -
+                                                          Math.Atan2(l2.EndPoint.Y - l2.StartPoint.Y, l2.EndPoint.X - l2.StartPoint.X)) Mod Math.PI
+                        dblAngle = Math.Min(dblAngle, Math.PI - dblAngle)
+                        ' Parallel lines give the distance between them, others the angle.
+                        If dblAngle < 0.000000001 Then Return DistanceToLine(RefPoint(l2), l1.StartPoint, l1.EndPoint)
+                        Return dblAngle
+                    ElseIf l1 IsNot Nothing OrElse l2 IsNot Nothing Then
+                        Dim l As SketchLine = If(l1, l2)
+                        Return DistanceToLine(RefPoint(If(l1 Is Nothing, obj1, obj2)), l.StartPoint, l.EndPoint)
+                    Else
+                        Dim p1() As Double = RefPoint(obj1), p2() As Double = RefPoint(obj2)
+                        If p1 IsNot Nothing AndAlso p2 IsNot Nothing Then Return Math.Sqrt((p1(0) - p2(0)) ^ 2 + (p1(1) - p2(1)) ^ 2)
+                    End If
+            End Select
+            Return 0
         End Function
 
         Public Function AddDimension2(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Object
@@ -485,6 +565,7 @@ Namespace SldWorks
     Public Class AssemblyDoc
         Inherits ModelDoc2
         Private ReadOnly m_colComponents As New List(Of String)
+        Private ReadOnly m_colFiles As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
         Friend Sub New(ByVal objApp As SldWorks, ByVal strTitle As String)
             MyBase.New(objApp, strTitle)
@@ -521,12 +602,13 @@ Namespace SldWorks
             For i As Integer = 0 To strNames.Length - 1
                 Dim strFile As String = CStr(strNames.GetValue(i))
                 If Not File.Exists(strFile) Then Return Nothing
-                Dim strBase As String = Path.GetFileNameWithoutExtension(strFile)
+                Dim strBase As String = Fmt.BaseName(strFile)
                 Dim n As Integer = 1
                 While m_colComponents.Contains(strBase & "-" & n)
                     n += 1
                 End While
                 m_colComponents.Add(strBase & "-" & n)
+                m_colFiles(strBase & "-" & n) = strFile
                 Dim colNumbers As New List(Of String)
                 If dblTransforms IsNot Nothing Then
                     For j As Integer = i * 16 To Math.Min(i * 16 + 15, dblTransforms.Length - 1)
@@ -579,8 +661,13 @@ Namespace SldWorks
             Return 0
         End Function
 
-        ''' Cuts the selected components out of the part being edited.
+        ''' Cuts the selected components out of the part being edited: the cavity is a feature of that part (when it is open,
+        ''' as a component's part is), and the assembly notes it too.
         Public Sub InsertCavity4(ByVal ScaleFactor_x As Double, ByVal ScaleFactor_y As Double, ByVal ScaleFactor_z As Double, ByVal IsUniform As Boolean, ByVal ScaleType As Integer, ByVal KeepPieceIndex As Integer)
+            Dim strFile As String = Nothing
+            Dim objPart As ModelDoc2 = Nothing
+            If m_colFiles.TryGetValue(m_strEditing.Split("@"c)(0), strFile) Then objPart = App.FindDoc(strFile)
+            If objPart IsNot Nothing AndAlso objPart IsNot Me Then objPart.AddFeature(objPart.NextName("Cavity"), "cavity", "of " & SelectionText())
             AddFeature(NextName("Cavity"), "cavity", "in " & m_strEditing & " of " & SelectionText())
         End Sub
 

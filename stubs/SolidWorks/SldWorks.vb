@@ -88,23 +88,36 @@ Namespace SldWorks
         Public Sub DocumentVisible(ByVal Visible As Boolean, ByVal Type As Integer)
         End Sub
 
-        ''' The stand-in's templates are named by kind: "part template", "assembly template", "drawing template".
+        ''' The full path of the default template of a kind (1 part, 2 assembly, 3 drawing), as SolidWorks gives it: the
+        ''' stand-in keeps its templates as files (Part.prtdot, Assembly.asmdot, Drawing.drwdot) in a "templates" folder
+        ''' beside itself, written when first asked for.
         Public Function GetDocumentTemplate(ByVal Mode As Integer, ByVal TemplateName As String, ByVal PaperSize As Integer, ByVal Width As Double, ByVal Height As Double) As String
             If TemplateName <> "" Then Return TemplateName
+            Dim strKind As String
+            Dim strFile As String
             Select Case Mode
-                Case 2 : Return "assembly template"
-                Case 3 : Return "drawing template"
-                Case Else : Return "part template"
+                Case 2 : strKind = "assembly" : strFile = "Assembly.asmdot"
+                Case 3 : strKind = "drawing" : strFile = "Drawing.drwdot"
+                Case Else : strKind = "part" : strFile = "Part.prtdot"
             End Select
+            Dim strFolder As String = Path.Combine(Path.GetDirectoryName(GetType(SldWorks).Assembly.Location), "templates")
+            Dim strPath As String = Path.Combine(strFolder, strFile)
+            If Not File.Exists(strPath) Then
+                Directory.CreateDirectory(strFolder)
+                File.WriteAllText(strPath, "document " & strKind & " template" & vbCrLf)
+            End If
+            Return strPath
         End Function
 
+        ''' The kind of document follows the template's file name ("...assembly..." or .asmdot, "...drawing..." or .drwdot).
         Public Function NewDocument(ByVal TemplateName As String, ByVal PaperSize As Integer, ByVal Width As Double, ByVal Height As Double) As Object
             m_intMade += 1
             Dim objDoc As ModelDoc2
+            Dim strTemplate As String = Path.GetFileName(TemplateName.Replace("\"c, "/"c)).ToLowerInvariant()
             Select Case True
-                Case TemplateName.ToLowerInvariant().Contains("assembly") OrElse TemplateName.ToLowerInvariant().EndsWith(".asmdot")
+                Case strTemplate.Contains("assembly") OrElse strTemplate.EndsWith(".asmdot")
                     objDoc = New AssemblyDoc(Me, "Assem" & m_intMade)
-                Case TemplateName.ToLowerInvariant().Contains("drawing") OrElse TemplateName.ToLowerInvariant().EndsWith(".drwdot")
+                Case strTemplate.Contains("drawing") OrElse strTemplate.EndsWith(".drwdot")
                     objDoc = New DrawingDoc(Me, "Draw" & m_intMade)
                 Case Else
                     objDoc = New PartDoc(Me, "Part" & m_intMade)
@@ -121,9 +134,9 @@ Namespace SldWorks
             If objDoc Is Nothing Then
                 If Not File.Exists(FileName) Then Errors = 2 : Return Nothing
                 Select Case Type
-                    Case SwConst.swDocumentTypes_e.swDocASSEMBLY : objDoc = New AssemblyDoc(Me, Path.GetFileNameWithoutExtension(FileName))
-                    Case SwConst.swDocumentTypes_e.swDocDRAWING : objDoc = New DrawingDoc(Me, Path.GetFileNameWithoutExtension(FileName))
-                    Case Else : objDoc = New PartDoc(Me, Path.GetFileNameWithoutExtension(FileName))
+                    Case SwConst.swDocumentTypes_e.swDocASSEMBLY : objDoc = New AssemblyDoc(Me, Fmt.BaseName(FileName))
+                    Case SwConst.swDocumentTypes_e.swDocDRAWING : objDoc = New DrawingDoc(Me, Fmt.BaseName(FileName))
+                    Case Else : objDoc = New PartDoc(Me, Fmt.BaseName(FileName))
                 End Select
                 objDoc.FilePath = FileName
                 objDoc.ReadText(File.ReadAllLines(FileName))
@@ -161,11 +174,15 @@ Namespace SldWorks
             If Active Is objDoc Then Active = If(Docs.Count > 0, Docs(Docs.Count - 1), Nothing)
         End Sub
 
+        Friend Function FindDoc(ByVal strName As String) As ModelDoc2
+            Return Find(strName)
+        End Function
+
         Private Function Find(ByVal strName As String) As ModelDoc2
             For Each objDoc As ModelDoc2 In Docs
                 If String.Equals(objDoc.FilePath, strName, StringComparison.OrdinalIgnoreCase) OrElse
                    String.Equals(objDoc.Title, strName, StringComparison.OrdinalIgnoreCase) OrElse
-                   String.Equals(objDoc.Title, Path.GetFileNameWithoutExtension(strName), StringComparison.OrdinalIgnoreCase) Then Return objDoc
+                   String.Equals(objDoc.Title, Fmt.BaseName(strName), StringComparison.OrdinalIgnoreCase) Then Return objDoc
             Next
             Return Nothing
         End Function
@@ -762,6 +779,11 @@ Namespace SldWorks
     Friend Module Fmt
         Friend Function N(ByVal dbl As Double) As String
             Return Math.Round(dbl, 9).ToString("0.#########", CultureInfo.InvariantCulture)
+        End Function
+
+        ''' A file's name without folder and extension; the program's paths are Windows paths, so "\" separates too.
+        Friend Function BaseName(ByVal strFile As String) As String
+            Return Path.GetFileNameWithoutExtension(strFile.Replace("\"c, "/"c))
         End Function
 
         Friend Function P3(ByVal x As Double, ByVal y As Double, ByVal z As Double) As String

@@ -13,6 +13,7 @@ Imports DalleRia.OrderedPropertyGrid
 <Serializable>
 <TypeConverter(GetType(PropertySorter))>
 Partial Public Class ACMEScrewThreadSet
+    Inherits ComponentBase
 
     Public Enum ACMEStandard
         General_Purpose
@@ -33,15 +34,7 @@ Partial Public Class ACMEScrewThreadSet
     Private Const Rad As Double = 0.017453292519943295
     Private Const dblHalfAngle As Double = 14.5
 
-    Private m_strName As String = ""
-    Private m_strPath As String = ""
-    Private m_strInternalID As String = Guid.NewGuid.ToString
-    Private m_intUnits As ciUnits = ciUnits.Inches
-    Private m_blnLocked As Boolean
-    Private m_blnIsDirty As Boolean
     Private m_blnRecalculate As Boolean = True
-    Private m_colorPart As Color = Color.DarkGreen
-    Private m_strAlert(109) As String
     Private m_intStandard As ACMEStandard = ACMEStandard.General_Purpose
     Private m_intClass As ACMEClass = ACMEClass.Class_2G
     Private m_intHand As HandDirection = HandDirection.Right_Hand
@@ -54,62 +47,12 @@ Partial Public Class ACMEScrewThreadSet
     Private m_Annotation As AnnotationACME
 
     Public Sub New(ByVal Name As String)
+        MyBase.New(Color.DarkGreen)
         m_strName = Name
         m_Annotation = New AnnotationACME
     End Sub
 
 #Region "Common component members"
-
-    <Browsable(False)>
-    Public Property strName() As String
-        Get
-            Return m_strName
-        End Get
-        Set(ByVal value As String)
-            m_strName = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strPath() As String
-        Get
-            Return m_strPath
-        End Get
-        Set(ByVal value As String)
-            m_strPath = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strInternalID() As String
-        Get
-            If m_strInternalID = Nothing Then m_strInternalID = Guid.NewGuid.ToString
-            Return m_strInternalID
-        End Get
-        Set(ByVal value As String)
-            m_strInternalID = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property blnLocked() As Boolean
-        Get
-            Return m_blnLocked
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnLocked = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property IsDirty() As Boolean
-        Get
-            Return m_blnIsDirty
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnIsDirty = value
-        End Set
-    End Property
 
     <Browsable(False)>
     Public Property Recalculate() As Boolean
@@ -118,16 +61,6 @@ Partial Public Class ACMEScrewThreadSet
         End Get
         Set(ByVal value As Boolean)
             m_blnRecalculate = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property Part_Color() As Color
-        Get
-            Return m_colorPart
-        End Get
-        Set(ByVal value As Color)
-            m_colorPart = value
         End Set
     End Property
 
@@ -145,7 +78,7 @@ Partial Public Class ACMEScrewThreadSet
     ''' <summary>Switching units rescales every stored length.</summary>
     <Category("b Part Modeling"), PropertyOrder(319)>
     <Description("Sets the units for the component, select inches or mm.")>
-    Public Property Units() As ciUnits
+    Public Overrides Property Units() As ciUnits
         Get
             Return m_intUnits
         End Get
@@ -162,38 +95,6 @@ Partial Public Class ACMEScrewThreadSet
                 m_blnIsDirty = True
             End If
         End Set
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property Inch() As Double
-        Get
-            If m_intUnits = ciUnits.Metric Then Return 25.4
-            Return 1
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property LengthUnits() As String
-        Get
-            If Inch = 1 Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strDecimals() As String
-        Get
-            Return HubBore.FormatDecimals(Inch)
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strAlert(ByVal i As Short) As String
-        Get
-            If m_strAlert Is Nothing Then ReDim m_strAlert(109)
-            If i < 0 Or i > m_strAlert.GetUpperBound(0) Then Return ""
-            Return m_strAlert(i)
-        End Get
     End Property
 
     Private Sub SetAlert(ByVal i As Short, ByVal strText As String)

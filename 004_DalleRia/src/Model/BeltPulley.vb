@@ -280,7 +280,7 @@ Partial Public Class BeltPulley
             If value = ciUnits.Metric Then dblFactor = 25.4 Else dblFactor = 1 / 25.4
             m_intUnits = value
             m_dblPitchDiameter *= dblFactor
-            GearBelt.ScaleHub(Me, dblFactor)
+            ScaleHub(Me, dblFactor)
             Recalculate = True
         End Set
     End Property

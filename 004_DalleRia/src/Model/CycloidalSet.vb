@@ -14,6 +14,7 @@ Imports DalleRia.OrderedPropertyGrid
 <Serializable>
 <TypeConverter(GetType(PropertySorter))>
 Public Class CycloidalSet
+    Inherits ComponentBase
 
     Public Enum TypeOfSet
         Regular = 0
@@ -26,14 +27,7 @@ Public Class CycloidalSet
         With_Clearance = 1
     End Enum
 
-    Private m_strName As String = ""
-    Private m_strPath As String = ""
-    Private m_strInternalID As String = Guid.NewGuid.ToString
-    Private m_intUnits As ciUnits = ciUnits.Inches
-    Private m_blnLocked As Boolean
-    Private m_blnIsDirty As Boolean
     Private m_blnRecalculate As Boolean = True
-    Private m_colorPart As Color = Color.DarkBlue
     Private m_intLobes As Integer = 10
     Private m_intPointsPerLobe As Integer = 40
     Private m_dblPitchDiameter As Double = 4
@@ -45,7 +39,6 @@ Public Class CycloidalSet
     Private m_intTangency As LobeTangency = LobeTangency.Tangent_To_Pins
     Private m_intTypeOfSet As TypeOfSet = TypeOfSet.Regular
     Private m_intCreate As CycloidalCreation = CycloidalCreation.All_Models
-    Private m_strAlert(109) As String
     <NonSerialized>
     Private m_dblDB As Double()
     <NonSerialized>
@@ -54,61 +47,11 @@ Public Class CycloidalSet
     Public Annotation As New AnnotationCycloidal
 
     Public Sub New(ByVal Name As String)
+        MyBase.New(Color.DarkBlue)
         m_strName = Name
     End Sub
 
 #Region "Common members"
-
-    <Browsable(False)>
-    Public Property strName() As String
-        Get
-            Return m_strName
-        End Get
-        Set(ByVal value As String)
-            m_strName = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strPath() As String
-        Get
-            Return m_strPath
-        End Get
-        Set(ByVal value As String)
-            m_strPath = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strInternalID() As String
-        Get
-            If m_strInternalID = Nothing Then m_strInternalID = Guid.NewGuid.ToString
-            Return m_strInternalID
-        End Get
-        Set(ByVal value As String)
-            m_strInternalID = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property blnLocked() As Boolean
-        Get
-            Return m_blnLocked
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnLocked = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property IsDirty() As Boolean
-        Get
-            Return m_blnIsDirty
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnIsDirty = value
-        End Set
-    End Property
 
     <Browsable(False)>
     Public Property Recalculate() As Boolean
@@ -120,26 +63,8 @@ Public Class CycloidalSet
         End Set
     End Property
 
-    <Browsable(False)>
-    Public Property Part_Color() As Color
-        Get
-            Return m_colorPart
-        End Get
-        Set(ByVal value As Color)
-            m_colorPart = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strAlert(ByVal i As Short) As String
-        Get
-            If i < 0 Or i > 109 Then Return ""
-            Return m_strAlert(i)
-        End Get
-    End Property
-
     <Category("b Part Modeling"), PropertyOrder(319), Description("Sets the units for the component, select inches or mm.")>
-    Public Property Units() As ciUnits
+    Public Overrides Property Units() As ciUnits
         Get
             Return m_intUnits
         End Get
@@ -157,36 +82,6 @@ Public Class CycloidalSet
             Recalculate = True
         End Set
     End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property Inch() As Double
-        Get
-            If m_intUnits = ciUnits.Metric Then Return 25.4
-            Return 1
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property LengthUnits() As String
-        Get
-            If Inch = 1 Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strDecimals() As String
-        Get
-            Return HubBore.FormatDecimals(Inch)
-        End Get
-    End Property
-
-    Private Function ParseLength(ByVal value As String, ByRef dblValue As Double) As Boolean
-        If blnLocked Then Return False
-        Dim blnOK As Boolean
-        Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnOK)
-        Return blnOK
-    End Function
 
 #End Region
 

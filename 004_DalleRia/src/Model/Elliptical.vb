@@ -51,23 +51,10 @@ Public Class Elliptical
             m_dblB *= f
             m_dblBacklash *= f
             m_dblThickness *= f
-            dblBore(Me) = dblBore(Me) * f
-            dblBoreChamfer = dblBoreChamfer * f
-            For i As Integer = 1 To 2
-                dblHubDiameterSide(i) = dblHubDiameterSide(i) * f
-                dblHubFilletSide(i) = dblHubFilletSide(i) * f
-                dblHubProjectionSide(i) = dblHubProjectionSide(i) * f
-            Next
+            ScaleHub(Me, f)
             Recalculate = True
         End Set
     End Property
-
-    Private Function ParseLength(ByVal value As String, ByRef dblValue As Double) As Boolean
-        If blnLocked Then Return False
-        Dim blnOK As Boolean
-        Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnOK)
-        Return blnOK
-    End Function
 
 #End Region
 

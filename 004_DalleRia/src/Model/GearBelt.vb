@@ -370,17 +370,6 @@ Partial Public Class GearBelt
         End Set
     End Property
 
-    ''' <summary>Rescales the bore and hub values of a hub-carrying part by dblFactor.</summary>
-    Friend Shared Sub ScaleHub(ByVal obj As HubBore, ByVal dblFactor As Double)
-        obj.dblBore(obj) = obj.dblBore(obj) * dblFactor
-        obj.dblBoreChamfer = obj.dblBoreChamfer * dblFactor
-        For i As Integer = 1 To 2
-            obj.dblHubDiameterSide(i) = obj.dblHubDiameterSide(i) * dblFactor
-            obj.dblHubFilletSide(i) = obj.dblHubFilletSide(i) * dblFactor
-            obj.dblHubProjectionSide(i) = obj.dblHubProjectionSide(i) * dblFactor
-        Next
-    End Sub
-
     Private Sub CheckTeeth()
         If m_intNumberOfTeeth < intMinimumTeeth Then
             MyBase.Item(60) = "The belt section " & m_enmBeltPitch.ToString.Replace("_", ".") & " needs at least " & intMinimumTeeth.ToString & " teeth."

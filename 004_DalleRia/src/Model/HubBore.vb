@@ -12,6 +12,7 @@ Imports DalleRia.OrderedPropertyGrid
 <Serializable>
 <TypeConverter(GetType(PropertySorter))>
 Public Class HubBore
+    Inherits ComponentBase
 
     ''' <summary>
     ''' Standard sizes the keyway from the bore (ANSI B17.1 square keys in inches, DIN 6885 in mm).
@@ -29,14 +30,7 @@ Public Class HubBore
         Side_2 = 2
     End Enum
 
-    Protected m_intUnits As ciUnits = ciUnits.Inches
-    Protected m_strName As String = ""
-    Private m_strPath As String = ""
-    Private m_strInternalID As String = Guid.NewGuid.ToString
-    Private m_blnLocked As Boolean
-    Private m_blnIsDirty As Boolean
     Private m_blnRecalculate As Boolean = True
-    Private m_colorPart As Color = Color.SteelBlue
     Private m_intKeyway As BoreKeyway = BoreKeyway.Standard
     Private m_BushingSide As BushingSide = BushingSide.None
     Private m_dblBore As Double
@@ -46,67 +40,17 @@ Public Class HubBore
     Private m_dblHubFillet(2) As Double
     Private m_dblKeyWidth As Double
     Private m_dblKeyDepth As Double
-    Private m_strAlert(109) As String
 
     Public Sub New()
+        MyBase.New(Color.SteelBlue)
     End Sub
 
     Public Sub New(ByVal Name As String)
+        MyBase.New(Color.SteelBlue)
         m_strName = Name
     End Sub
 
 #Region "Common members"
-
-    <Browsable(False)>
-    Public Property strName() As String
-        Get
-            Return m_strName
-        End Get
-        Set(ByVal value As String)
-            m_strName = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strPath() As String
-        Get
-            Return m_strPath
-        End Get
-        Set(ByVal value As String)
-            m_strPath = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strInternalID() As String
-        Get
-            If m_strInternalID = Nothing Then m_strInternalID = Guid.NewGuid.ToString
-            Return m_strInternalID
-        End Get
-        Set(ByVal value As String)
-            m_strInternalID = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property blnLocked() As Boolean
-        Get
-            Return m_blnLocked
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnLocked = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property IsDirty() As Boolean
-        Get
-            Return m_blnIsDirty
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnIsDirty = value
-        End Set
-    End Property
 
     <Browsable(False)>
     Public Property Recalculate() As Boolean
@@ -118,18 +62,8 @@ Public Class HubBore
         End Set
     End Property
 
-    <Browsable(False)>
-    Public Property Part_Color() As Color
-        Get
-            Return m_colorPart
-        End Get
-        Set(ByVal value As Color)
-            m_colorPart = value
-        End Set
-    End Property
-
     <Category("b Part Modeling"), PropertyOrder(319), Description("Sets the units for the component, select inches or mm.")>
-    Public Overridable Property Units() As ciUnits
+    Public Overrides Property Units() As ciUnits
         Get
             Return m_intUnits
         End Get
@@ -138,55 +72,16 @@ Public Class HubBore
         End Set
     End Property
 
-    ''' <summary>Part units per inch: 1 for inch parts, 25.4 for metric parts.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property Inch() As Double
-        Get
-            If Units = ciUnits.Metric Then Return 25.4
-            Return 1
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property LengthUnits() As String
-        Get
-            If Inch = 1 Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strDecimals() As String
-        Get
-            Return FormatDecimals(Inch)
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Numeric format for lengths: three places for inches and two for mm at the normal setting,
-    ''' each step of Options.Decimal_Places adds one.
-    ''' </summary>
-    Friend Shared Function FormatDecimals(ByVal dblInch As Double) As String
-        Dim intPlaces As Integer
-        If dblInch = 1 Then intPlaces = 3 Else intPlaces = 2
-        Try
-            intPlaces += CInt(Default1.objOptions.Decimal_Places)
-        Catch ex As Exception
-        End Try
-        If intPlaces < 0 Then intPlaces = 0
-        If intPlaces = 0 Then Return "0"
-        Return "0." & New String("0"c, intPlaces)
-    End Function
-
-    ''' <summary>Message slot i (1 to 109); empty when there is nothing to report.</summary>
-    <Browsable(False)>
-    Public ReadOnly Property strAlert(ByVal i As Short) As String
-        Get
-            If m_strAlert Is Nothing Then ReDim m_strAlert(109)
-            If i < 0 Or i > m_strAlert.GetUpperBound(0) Then Return ""
-            Return m_strAlert(i)
-        End Get
-    End Property
+    ''' <summary>Rescales the bore and hub values of a hub-carrying part by dblFactor.</summary>
+    Friend Shared Sub ScaleHub(ByVal obj As HubBore, ByVal dblFactor As Double)
+        obj.dblBore(obj) = obj.dblBore(obj) * dblFactor
+        obj.dblBoreChamfer = obj.dblBoreChamfer * dblFactor
+        For i As Integer = 1 To 2
+            obj.dblHubDiameterSide(i) = obj.dblHubDiameterSide(i) * dblFactor
+            obj.dblHubFilletSide(i) = obj.dblHubFilletSide(i) * dblFactor
+            obj.dblHubProjectionSide(i) = obj.dblHubProjectionSide(i) * dblFactor
+        Next
+    End Sub
 
     ''' <summary>
     ''' Slots 1 and 2 are the hub projections of side 1 and side 2 (they scale with the units);

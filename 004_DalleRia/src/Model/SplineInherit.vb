@@ -12,6 +12,7 @@ Imports DalleRia.OrderedPropertyGrid
 <Serializable>
 <TypeConverter(GetType(PropertySorter))>
 Public MustInherit Class SplineInherit
+    Inherits ComponentBase
 
     ''' <summary>
     ''' The inch standard ANSI B92.1 is value 0 under every name the code uses for it, so that the
@@ -65,7 +66,6 @@ Public MustInherit Class SplineInherit
     Protected m_intFit As Integer = RootAndFit.Flat_Root_Side_Fit
     Protected m_strFit As String = CStr(CInt(RootAndFit.Flat_Root_Side_Fit))
     Protected m_strStandard As InternationalStandard = InternationalStandard.ANSI_Diametral_B92_1_1996
-    Protected m_intUnits As ciUnits = ciUnits.Inches
     Protected m_dblDiametralPitch As Double = 16
     Protected m_dblStubPitch As Double = 32
     Protected m_dblAddendumCoef As Double = 0.5
@@ -81,117 +81,21 @@ Public MustInherit Class SplineInherit
     Protected m_shtClassJIS As Short = 5
     Protected m_dblFaceWidth As Double = 1
     Private m_intTeethToPattern As TeethToPattern = TeethToPattern.All
-    Private m_strName As String = ""
-    Private m_strPath As String = ""
-    Private m_strInternalID As String = Guid.NewGuid.ToString
-    Private m_blnLocked As Boolean
-    Private m_blnIsDirty As Boolean
-    Private m_colorPart As Color = Color.DarkGreen
-    Private m_strAlert(109) As String
+
+    Protected Sub New()
+        MyBase.New(Color.DarkGreen)
+    End Sub
 
 #Region "Common members"
 
     <Browsable(False)>
-    Public Property strName() As String
-        Get
-            Return m_strName
-        End Get
-        Set(ByVal value As String)
-            m_strName = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strPath() As String
-        Get
-            Return m_strPath
-        End Get
-        Set(ByVal value As String)
-            m_strPath = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property strInternalID() As String
-        Get
-            If m_strInternalID = Nothing Then m_strInternalID = Guid.NewGuid.ToString
-            Return m_strInternalID
-        End Get
-        Set(ByVal value As String)
-            m_strInternalID = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property blnLocked() As Boolean
-        Get
-            Return m_blnLocked
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnLocked = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property IsDirty() As Boolean
-        Get
-            Return m_blnIsDirty
-        End Get
-        Set(ByVal value As Boolean)
-            m_blnIsDirty = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Property Part_Color() As Color
-        Get
-            Return m_colorPart
-        End Get
-        Set(ByVal value As Color)
-            m_colorPart = value
-        End Set
-    End Property
-
-    <Browsable(False)>
-    Public Overridable Property Units() As ciUnits
+    Public Overrides Property Units() As ciUnits
         Get
             Return m_intUnits
         End Get
         Set(ByVal value As ciUnits)
             m_intUnits = value
         End Set
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property Inch() As Double
-        Get
-            If Units = ciUnits.Metric Then Return 25.4
-            Return 1
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property LengthUnits() As String
-        Get
-            If Inch = 1 Then Return "in"
-            Return "mm"
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strDecimals() As String
-        Get
-            Return HubBore.FormatDecimals(Inch)
-        End Get
-    End Property
-
-    <Browsable(False)>
-    Public ReadOnly Property strAlert(ByVal i As Short) As String
-        Get
-            If m_strAlert Is Nothing Then ReDim m_strAlert(109)
-            If i < 0 Or i > m_strAlert.GetUpperBound(0) Then Return ""
-            Return m_strAlert(i)
-        End Get
     End Property
 
     ''' <summary>Writes message slot i; "" clears it.</summary>

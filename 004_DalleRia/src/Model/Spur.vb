@@ -256,13 +256,7 @@ Partial Public Class Spur
         m_dblAPLLength *= f
         m_dblBPLAmount *= f
         m_dblBPLLength *= f
-        dblBore(Me) = dblBore(Me) * f
-        dblBoreChamfer = dblBoreChamfer * f
-        For i As Integer = 1 To 2
-            dblHubDiameterSide(i) = dblHubDiameterSide(i) * f
-            dblHubFilletSide(i) = dblHubFilletSide(i) * f
-            dblHubProjectionSide(i) = dblHubProjectionSide(i) * f
-        Next
+        ScaleHub(Me, f)
         Recalculate = True
         m_blnRecalculateMTT = True
     End Sub

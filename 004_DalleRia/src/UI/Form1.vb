@@ -543,7 +543,8 @@ Public Class Form1
             If Not colGears.Contains(c) Then colGears.Add(c)
         Next
         m_strAssyFile = strFile
-        assy.strAssyPath = strFile
+        assy.strAssyPath = Path.GetDirectoryName(strFile)
+        assy.strFullAssyName = strFile
         SelectTab(intTab)
     End Sub
 
@@ -605,8 +606,12 @@ Public Class Form1
                 sf.Serialize(fs, objAssemblyDraviRix)
             End Using
             m_strAssyFile = strFile
-            objAssemblyDraviRix.strAssyPath = strFile
+            objAssemblyDraviRix.strAssyPath = Path.GetDirectoryName(strFile)
             objAssemblyDraviRix.strFullAssyName = strFile
+            ' Its components are saved with it.
+            For Each objComponent As Object In objAssemblyDraviRix.colAssyComponents
+                objComponent.IsDirty = False
+            Next
         Catch ex As Exception
             MessageBox.Show("Could not save " & strFile & vbCrLf & ex.Message, "DalleRia", MessageBoxButtons.OK)
         End Try

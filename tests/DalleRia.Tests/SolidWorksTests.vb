@@ -1,0 +1,245 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports DalleRia
+Imports DraviRix
+
+''' <summary>
+''' Issue 8: 001's frmCreateModels and CadRoutines build the default designs in the SolidWorks stand-in.
+''' The dialog's Load refuses without a licence, so its job routines are called directly, as its buttons call them.
+''' Message boxes the jobs show are closed and their texts kept (m_colMessages), so a test fails instead of waiting.
+''' </summary>
+Public Class SolidWorksTests
+    Implements IDisposable
+
+    Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "swtest" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly m_colMessages As New List(Of String)
+    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        If DalleRia.Default1.colGears.Count = 0 Then DalleRia.DefaultGTX.CreateAssemblies()
+        Directory.CreateDirectory(m_strDir)
+        m_tmrMessages.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmrMessages.Dispose()
+        With DalleRia.DefaultGTX.objSpurAssy
+            .strFullAssyName = "SpurAssembly01"
+            .strAssyPath = ""
+        End With
+        Directory.Delete(m_strDir, True)
+    End Sub
+
+    ''' <summary>Closes an open message box (they run their own message loop), keeping its text.</summary>
+    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name <> "MessageBoxForm" Then Continue For
+            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            m_colMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+            f.Close()
+        Next
+    End Sub
+
+    ''' <summary>Makes objC the active component as the input window does, and opens the dialog (not shown).</summary>
+    Private Shared Function Dialog(ByVal objC As Object, ByVal ap As DraviRixSE.AssyPosition) As DraviRix.frmCreateModels
+        DalleRia.Default1.objActiveComponent = objC
+        DalleRia.Default1.objActivePosition = ap
+        DalleRia.DefaultGTX.objDraviRix.grdData.SelectedObject = objC
+        Return New DraviRix.frmCreateModels
+    End Function
+
+    Private Shared Sub ClickCreate(ByVal frm As DraviRix.frmCreateModels)
+        GetType(DraviRix.frmCreateModels).GetMethod("OK_Button_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.btnOK, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function CAD() As SldWorks.SldWorks
+        Return DraviRix.CadRoutines.GetCAD()
+    End Function
+
+    ''' <summary>The text the stand-in writes for its active document.</summary>
+    Private Function ActiveText(ByVal strName As String) As String
+        Dim strFile As String = Path.Combine(m_strDir, strName)
+        CAD().ActiveDoc.SaveAs2(strFile, 0, False, True)
+        Return File.ReadAllText(strFile)
+    End Function
+
+    ''' <summary>Value of "parameter NAME=VALUE" in a stand-in text.</summary>
+    Private Shared Function Parameter(ByVal strText As String, ByVal strName As String) As Double
+        For Each strLine As String In strText.Split({vbCrLf}, StringSplitOptions.None)
+            If strLine.StartsWith("parameter " & strName & "=") Then Return Double.Parse(strLine.Substring(strLine.IndexOf("="c) + 1), Globalization.CultureInfo.InvariantCulture)
+        Next
+        Throw New Xunit.Sdk.XunitException("no parameter " & strName)
+    End Function
+
+    ''' <summary>Saves the spur design through the input window's save; 001 wants a "\" in the design's name.</summary>
+    Private Sub SaveSpurDesign()
+        DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSpurAssy
+        Dim f1 As Form1 = DalleRia.My.MyProject.Forms.Form1
+        GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f1, {m_strDir & "/\SpurAssembly01.gtx"})
+    End Sub
+
+    ''' <summary>Runs the dialog's create-all with the assembly (existing parts rebuilt); parts go to folder & "\" & name.</summary>
+    Private Sub CreateSpurAssembly()
+        DalleRia.DefaultGTX.objSpurGear1.strPath = m_strDir & "/"
+        DalleRia.DefaultGTX.objSpurGear2.strPath = m_strDir & "/"
+        Try
+            Dim frm As DraviRix.frmCreateModels = Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
+            frm.optCreateAll.Checked = True
+            frm.cboModelCreate.SelectedIndex = 1
+            ClickCreate(frm)
+        Finally
+            DalleRia.DefaultGTX.objSpurGear1.strPath = ""
+            DalleRia.DefaultGTX.objSpurGear2.strPath = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ActiveComponentBuildsTheSpurPart()
+        Dim sp As Spur = DalleRia.DefaultGTX.objSpurGear1
+        Dim frm As DraviRix.frmCreateModels = Dialog(sp, DalleRia.DefaultGTX.objAPSpurGear1)
+
+        ' Nothing is made while the grid holds no component.
+        DalleRia.DefaultGTX.objDraviRix.grdData.SelectedObject = DalleRia.Default1.objOptions
+        Assert.False(frm.CreateActiveComponent(sp, DalleRia.DefaultGTX.objAPSpurGear1, ""))
+
+        DalleRia.DefaultGTX.objDraviRix.grdData.SelectedObject = sp
+        Assert.True(frm.CreateActiveComponent(sp, DalleRia.DefaultGTX.objAPSpurGear1, ""))
+        Assert.Empty(m_colMessages)
+        Dim strText As String = ActiveText("active.SLDPRT")
+        ' 18 teeth of diametral pitch 10: major diameter (18 + 2) / 10 = 2 in, teeth 360/18 = 20 degrees apart.
+        Assert.Contains("feature SpurGear1 revolve ", strText)
+        Assert.Contains("circular-pattern count=18 spacing=0.34906585 ", strText)
+        Assert.Equal(2 * 0.0254, Parameter(strText, "MajorDiameter@SketchRevolveSpurGear1"), 9)
+        Assert.Equal(0.5 / 2 * 0.0254, Parameter(strText, "BoreRadius@BoreRevolveSketch"), 9)
+        Assert.Contains("configuration SpurGear1 ", strText)
+        Assert.Contains("  property Number of Teeth=18", strText)
+    End Sub
+
+    <Fact>
+    Public Sub CreateAllModelsBuildsAPartPerComponent()
+        DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSpurAssy
+        Dim frm As DraviRix.frmCreateModels = Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
+        frm.optCreateAllModels.Checked = True
+        ClickCreate(frm)
+        Assert.Empty(m_colMessages)
+
+        ' Parts are left open, the last one active: the 28-tooth gear, then the 18-tooth pinion.
+        Dim strGear As String = ActiveText("gear.SLDPRT")
+        Assert.Contains("configuration SpurGear2 ", strGear)
+        Assert.Contains("circular-pattern count=28 ", strGear)
+        CAD().CloseDoc(Path.Combine(m_strDir, "gear.SLDPRT"))
+        Dim strPinion As String = ActiveText("pinion.SLDPRT")
+        Assert.Contains("configuration SpurGear1 ", strPinion)
+        Assert.Contains("circular-pattern count=18 ", strPinion)
+    End Sub
+
+    <Fact>
+    Public Sub CreateAllBuildsTheAssemblyWithMates()
+        SaveSpurDesign()
+        ' The other default designs count as saved too.
+        For Each c As Object In DalleRia.Default1.colGears
+            If c IsNot DalleRia.DefaultGTX.objSpurGear1 AndAlso c IsNot DalleRia.DefaultGTX.objSpurGear2 Then c.IsDirty = False
+        Next
+        CreateSpurAssembly()
+        Assert.Empty(m_colMessages)
+
+        Assert.Contains("circular-pattern count=18 ", File.ReadAllText(m_strDir & "/\SpurGear1.SLDPRT"))
+        ' 28 teeth: major diameter (28 + 2) / 10 = 3 in.
+        Assert.Equal(3 * 0.0254, Parameter(File.ReadAllText(m_strDir & "/\SpurGear2.SLDPRT"), "MajorDiameter@SketchRevolveSpurGear2"), 9)
+        Dim strAssy As String = File.ReadAllText(m_strDir & "/\SpurAssembly01.SLDASM")
+        Assert.Contains("feature SpurGear1-1 component ", strAssy)
+        Assert.Contains("feature SpurGear2-1 component ", strAssy)
+        ' The gear sits at the centre distance (18 + 28) / (2 x 10) = 2.3 in and turns 18:28 against the pinion.
+        Assert.Contains("swMateDISTANCE align=0 distance=0.05842 ", strAssy)
+        Assert.Matches("swMateGEAR .* ratio=0\.028:0\.018 .*between Axis1@SpurGear2-1@SpurAssembly01 \+ Axis1@SpurGear1-1@SpurAssembly01", strAssy)
+    End Sub
+
+    <Fact>
+    Public Sub CreateAllNeedsASavedDesign()
+        Dim assy As AssemblyGTX = DalleRia.DefaultGTX.objSpurAssy
+        ' A changed component: the user is asked to save, nothing is built.
+        SaveSpurDesign()
+        For Each c As Object In DalleRia.Default1.colGears
+            c.IsDirty = False
+        Next
+        DalleRia.DefaultGTX.objSpurGear2.IsDirty = True
+        CreateSpurAssembly()
+        Assert.Equal(1, m_colMessages.Count)
+        Assert.Contains("need to be saved", m_colMessages(0))
+        Assert.False(File.Exists(m_strDir & "/\SpurGear1.SLDPRT"))
+
+        ' A design never saved to a folder.
+        m_colMessages.Clear()
+        DalleRia.DefaultGTX.objSpurGear2.IsDirty = False
+        assy.strFullAssyName = "SpurAssembly01"
+        CreateSpurAssembly()
+        Assert.Equal({"Please save the DraviRix assembly before modeling in CAD."}, m_colMessages)
+        Assert.Empty(Directory.GetFiles(m_strDir, "*.SLD*"))
+    End Sub
+
+    <Fact>
+    Public Sub AssemblyStartsFromTheOptionsTemplateOrTheDefault()
+        Dim objOptions As Options = DalleRia.Default1.objOptions
+        Dim strOld As String = objOptions.strTemplateFileAssembly
+        Try
+            ' No template in the options: SolidWorks' default one.
+            objOptions.strTemplateFileAssembly = ""
+            Assert.IsType(Of SldWorks.AssemblyDoc)(DraviRix.CadRoutines.StartNewAssembly(CAD(), "in"))
+            Assert.Empty(m_colMessages)
+            ' The user's template file.
+            objOptions.strTemplateFileAssembly = Path.Combine(m_strDir, "Gears.asmdot")
+            File.WriteAllText(objOptions.strTemplateFileAssembly, "")
+            Assert.IsType(Of SldWorks.AssemblyDoc)(DraviRix.CadRoutines.StartNewAssembly(CAD(), "in"))
+            Assert.Empty(m_colMessages)
+            ' A template file that is gone: the user is told, and the default one is used.
+            objOptions.strTemplateFileAssembly = Path.Combine(m_strDir, "Gone.asmdot")
+            Assert.IsType(Of SldWorks.AssemblyDoc)(DraviRix.CadRoutines.StartNewAssembly(CAD(), "in"))
+            Assert.Equal({"Can not find user specified template, attempting to use default template."}, m_colMessages)
+        Finally
+            objOptions.strTemplateFileAssembly = strOld
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ToothEntitiesGoIntoTheOpenSketch()
+        Dim frm As DraviRix.frmCreateModels = Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
+        Dim sw As SldWorks.SldWorks = CAD()
+        Dim doc As SldWorks.PartDoc = sw.NewDocument(sw.GetDocumentTemplate(1, "", 0, 0, 0), 0, 0, 0)
+        ' The cmdSketch button's routine, with the text Load gives the button.
+        frm.CreateToothOnly("Insert Tooth Cut Entities")
+        doc.SelectByID("Front Plane", "PLANE", 0, 0, 0)
+        doc.InsertSketch2(True)
+        frm.CreateToothOnly("Insert Tooth Cut Entities")
+        ' A second time the component's configuration is there already.
+        frm.CreateToothOnly("Insert Tooth Cut Entities")
+        Assert.Equal({"The CAD document must have an active sketch to create the tooth cut entities.",
+                      "The tooth cut entities were created.",
+                      "The CAD document has a configuration with the DraviRix component name.  Delete the configuration or rename the component."}, m_colMessages)
+
+        Dim strText As String = ActiveText("tooth.SLDPRT")
+        Assert.Contains("feature SketchToothSpurGear1 sketch on Front Plane", strText)
+        Assert.Contains(vbCrLf & "  arc center ", strText)
+        Assert.Contains("configuration SpurGear1 ", strText)
+    End Sub
+
+    <Fact>
+    Public Sub WormWheelCavityIsCutByTheHob()
+        Dim ws As WormGearSet = DalleRia.DefaultGTX.objWorm01
+        Dialog(ws, DalleRia.DefaultGTX.objAPWorm01)
+        Dim enmOld As WormGearSet.CutMethod = ws.Wheel_Cut_Method
+        ws.Wheel_Cut_Method = WormGearSet.CutMethod.Cavity
+        Try
+            Assert.True(DraviRix.CadRoutines.CreateAdvanceWormGearRev1(ws, DalleRia.DefaultGTX.objAPWorm01, "", m_strDir & "/"))
+        Finally
+            ws.Wheel_Cut_Method = enmOld
+        End Try
+        Assert.Empty(m_colMessages)
+        Assert.Contains("feature WormHelix_hob helix ", File.ReadAllText(m_strDir & "/\Cutter.SLDPRT"))
+        ' The wheel is left active; its cavity is cut by 20 copies of the cutter (High precision).
+        Dim strWheel As String = ActiveText("wheel.SLDPRT")
+        Assert.Contains("feature Worm01_wheel revolve ", strWheel)
+        Assert.Matches("feature HobSide1 cavity of Cutter-1@InterimAssy( \+ Cutter-\d+@InterimAssy){19}" & vbCrLf, strWheel)
+    End Sub
+End Class
