@@ -8,17 +8,6 @@ Partial Public Class ACMEScrewThreadSet
 
 #Region "CAD"
 
-    Private Shared Function NewLineCI(ByVal colE As Collection, ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double, ByVal r As EntitiesCI.Restraints) As LineCI
-        Dim L As New LineCI
-        L.Xs = xs
-        L.Ys = ys
-        L.Xe = xe
-        L.Ye = ye
-        L.Restraint(0) = r
-        colE.Add(L)
-        Return L
-    End Function
-
     ''' <summary>
     ''' Screw recipe: a cylinder of the maximum major diameter revolved about X, with the thread
     ''' space cut by a helical sweep (one per start) down to the maximum minor diameter.
@@ -106,13 +95,7 @@ Partial Public Class ACMEScrewThreadSet
         Dim F As New PartFeaturesALL
         F.Units = Me.Inch
         F.PartName = strPart
-        Dim lineAxis As New LineCI
-        lineAxis.Xs = 0
-        lineAxis.Ys = 0
-        lineAxis.Xe = 1
-        lineAxis.Ye = 0
-        lineAxis.Restraint(0) = EntitiesCI.Restraints.Fixed
-        lineAxis.Construction = True
+        Dim lineAxis As LineCI = NewRevolveAxis()
         F.SketchRevolveBase.Axis = lineAxis
         F.SketchRevolveBase.Name = strPart
         F.SketchRevolveBase.Degrees = 360

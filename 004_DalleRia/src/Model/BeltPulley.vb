@@ -347,43 +347,7 @@ Partial Public Class BeltPulley
                 .SketchCI.Entities = colRevolveEntities()
             End With
 
-            With m_CADFeatures.HubRevolve1
-                .SketchCI.Entities = Me.colHubRevolveEntities(1, Me.dblMidPlane)
-                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-                .SketchCI.SketchName = "HubSketchSide1"
-                .Name = "HubRevolve1"
-                .Degrees = sngDegrees
-                .Axis = lineAxis
-                .IsCut = Me.Length(1) <= 0
-            End With
-            With m_CADFeatures.HubRevolve2
-                .SketchCI.Entities = Me.colHubRevolveEntities(2, Me.dblMidPlane)
-                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-                .SketchCI.SketchName = "HubSketchSide2"
-                .Name = "HubRevolve2"
-                .Degrees = sngDegrees
-                .Axis = lineAxis
-                .IsCut = Me.Length(2) <= 0
-            End With
-
-            With m_CADFeatures.TaperBoreRevolve
-                .SketchCI.Entities = colBoreCutRevolveEntities(Me, 0)
-                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-                .SketchCI.SketchName = "BoreRevolveSketch"
-                .Axis = lineAxis
-                .Degrees = sngDegrees
-                .IsCut = True
-                .Name = "BoreRevolveCut"
-            End With
-            m_CADFeatures.objBore = GetChildBoreObject(Me)
-
-            With m_CADFeatures.Keyway
-                .SketchCI.Entities = colKeyway(Me, 0)
-                .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
-                .SketchCI.SketchName = "KeywaySketch"
-                .Name = "Keyway"
-                .IsCut = True
-            End With
+            AddHubsBoreAndKeyway(m_CADFeatures, lineAxis, sngDegrees, dblMidPlane)
 
             Return m_CADFeatures
         End Get

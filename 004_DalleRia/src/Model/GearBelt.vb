@@ -294,13 +294,6 @@ Partial Public Class GearBelt
         End Get
     End Property
 
-    <Browsable(False)>
-    Public ReadOnly Property dblBeltWidth As Double
-        Get
-            Return m_dblBeltWidth
-        End Get
-    End Property
-
     ''' <summary>
     ''' Width of the toothed face: the belt width plus running clearance, 1 mm with flanges and a
     ''' further tenth of the belt width without them.

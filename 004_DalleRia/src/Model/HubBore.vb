@@ -436,6 +436,82 @@ Public Class HubBore
 
 #Region "CAD profiles"
 
+    ''' <summary>Hub revolves of both sides about lineAxis, the bore cut, the bore object and the keyway.</summary>
+    Protected Sub AddHubsBoreAndKeyway(ByVal F As PartFeaturesALL, ByVal lineAxis As LineCI, ByVal sngDegrees As Single, ByVal dblMidPlane As Double)
+        With F.HubRevolve1
+            .SketchCI.Entities = Me.colHubRevolveEntities(1, dblMidPlane)
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+            .SketchCI.SketchName = "HubSketchSide1"
+            .Name = "HubRevolve1"
+            .Degrees = sngDegrees
+            .Axis = lineAxis
+            .IsCut = Me.Length(1) <= 0
+        End With
+        With F.HubRevolve2
+            .SketchCI.Entities = Me.colHubRevolveEntities(2, dblMidPlane)
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+            .SketchCI.SketchName = "HubSketchSide2"
+            .Name = "HubRevolve2"
+            .Degrees = sngDegrees
+            .Axis = lineAxis
+            .IsCut = Me.Length(2) <= 0
+        End With
+
+        With F.TaperBoreRevolve
+            .SketchCI.Entities = colBoreCutRevolveEntities(Me, 0)
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+            .SketchCI.SketchName = "BoreRevolveSketch"
+            .Axis = lineAxis
+            .Degrees = sngDegrees
+            .IsCut = True
+            .Name = "BoreRevolveCut"
+        End With
+        F.objBore = GetChildBoreObject(Me)
+
+        With F.Keyway
+            .SketchCI.Entities = colKeyway(Me, 0)
+            .SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+            .SketchCI.SketchName = "KeywaySketch"
+            .Name = "Keyway"
+            .IsCut = True
+        End With
+    End Sub
+
+    ''' <summary>Hub revolves of both sides, the bore cut and bore object, and the keyway cut through both hubs (gear parts).</summary>
+    Protected Sub AddGearHubsBoreAndKeyway(ByVal F As PartFeaturesALL, ByVal lineAxis As LineCI, ByVal sngDegrees As Single, ByVal dblMidPlane As Double)
+        F.HubRevolve1.SketchCI.Entities = Me.colHubRevolveEntities(1, dblMidPlane)
+        F.HubRevolve1.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+        F.HubRevolve1.SketchCI.SketchName = "HubSketchSide1"
+        F.HubRevolve1.Name = "HubRevolve1"
+        F.HubRevolve1.Degrees = sngDegrees
+        F.HubRevolve1.IsCut = Not (Me.Length(1) > 0)
+
+        F.HubRevolve2.SketchCI.Entities = Me.colHubRevolveEntities(2, dblMidPlane)
+        F.HubRevolve2.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+        F.HubRevolve2.SketchCI.SketchName = "HubSketchSide2"
+        F.HubRevolve2.Name = "HubRevolve2"
+        F.HubRevolve2.Degrees = sngDegrees
+        F.HubRevolve2.IsCut = Not (Me.Length(2) > 0)
+
+        F.TaperBoreRevolve.SketchCI.Entities = colBoreCutRevolveEntities(Me, 0)
+        F.TaperBoreRevolve.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
+        F.TaperBoreRevolve.SketchCI.SketchName = "BoreRevolveSketch"
+        F.TaperBoreRevolve.Axis = lineAxis
+        F.TaperBoreRevolve.Degrees = sngDegrees
+        F.TaperBoreRevolve.IsCut = True
+        F.TaperBoreRevolve.Name = "BoreRevolveCut"
+        F.objBore = GetChildBoreObject(Me)
+
+        F.Keyway.SketchCI.Entities = colKeyway(Me, 0)
+        F.Keyway.SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
+        F.Keyway.SketchCI.SketchName = "KeywaySketch"
+        F.Keyway.Name = "Keyway"
+        F.Keyway.IsCut = True
+        F.Keyway.Depth1 = dblMidPlane + Max(0, Me.dblHubProjectionSide(1))
+        F.Keyway.Depth2 = dblMidPlane + Max(0, Me.dblHubProjectionSide(2))
+        F.Keyway.intSideSE = 2
+    End Sub
+
     ''' <summary>
     ''' Closed half profile (X along the axis, Y the radius) of the hub on side 1 (+X) or side 2
     ''' (-X), starting at the face dblMidPlane from the origin. A positive projection gives a boss with

@@ -440,16 +440,6 @@ Public Class Options
 #Region "Recent Files"
 
     ''' <summary>
-    ''' Most recently used design files, newest first.
-    ''' </summary>
-    <Browsable(False)>
-    Public ReadOnly Property strRecentFiles As String()
-        Get
-            Return m_strRecentFiles
-        End Get
-    End Property
-
-    ''' <summary>
     ''' Puts the design file of the current assembly at the head of the list, drops files that no
     ''' longer exist and keeps the newest intRecentFilesMax entries.
     ''' </summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Sketch-entity and screen helpers shared by the pulley classes (GearBelt, BeltPulley) and the
-''' planet carrier.
+''' Sketch-entity and screen helpers shared by the pulley classes (GearBelt, BeltPulley), the
+''' planet carrier and the bevel, worm and ACME classes.
 ''' </summary>
 Friend Module PulleyProfile
 
@@ -10,6 +10,14 @@ Friend Module PulleyProfile
         L.Ys = ys
         L.Xe = xe
         L.Ye = ye
+        Return L
+    End Function
+
+    ''' <summary>Line with restraint r, added to colE.</summary>
+    Friend Function NewLineCI(ByVal colE As Collection, ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double, ByVal r As EntitiesCI.Restraints) As LineCI
+        Dim L As LineCI = NewLineCI(xs, ys, xe, ye)
+        L.Restraint(0) = r
+        colE.Add(L)
         Return L
     End Function
 

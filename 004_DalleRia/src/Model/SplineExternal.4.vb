@@ -214,10 +214,7 @@ Partial Public Class SplineExternal
             Dim P As New PartFeaturesALL
             P.Units = Inch
             P.PartName = strName
-            Dim L1 As New LineCI
-            L1.Xs = 0 : L1.Ys = 0 : L1.Xe = 1 : L1.Ye = 0
-            L1.Restraint(0) = EntitiesCI.Restraints.Fixed
-            L1.Construction = True
+            Dim L1 As LineCI = NewRevolveAxis()
             P.SketchRevolveBase.Name = strName
             P.SketchRevolveBase.SketchCI.Entities = colRevolveEntities
             P.SketchRevolveBase.Axis = L1
@@ -290,10 +287,7 @@ Partial Public Class SplineExternal
             F.Add(NewLine(-x, dblOutside / 2, x, dblOutside / 2, EntitiesCI.Restraints.Horizontal, "BlankRadius", EntitiesCI.DimensionOrient.Vertical))
             F.Add(NewLine(x, dblOutside / 2, x, r1, EntitiesCI.Restraints.Vertical, "Side2", EntitiesCI.DimensionOrient.Horizontal))
             F.Add(NewLine(x, r1, -x, r1, EntitiesCI.Restraints.Horizontal, "MinorRadius", EntitiesCI.DimensionOrient.Vertical))
-            Dim L1 As New LineCI
-            L1.Xs = 0 : L1.Ys = 0 : L1.Xe = 1 : L1.Ye = 0
-            L1.Restraint(0) = EntitiesCI.Restraints.Fixed
-            L1.Construction = True
+            Dim L1 As LineCI = NewRevolveAxis()
             P.SketchRevolveBase.Name = P.PartName
             P.SketchRevolveBase.SketchCI.Entities = F
             P.SketchRevolveBase.Axis = L1

@@ -199,10 +199,7 @@ Partial Public Class Spur
                 Return C
             End If
 
-            Dim L1 As New LineCI
-            L1.Xs = 0 : L1.Ys = 0 : L1.Xe = 1 : L1.Ye = 0
-            L1.Restraint(0) = EntitiesCI.Restraints.Fixed
-            L1.Construction = True
+            Dim L1 As LineCI = NewRevolveAxis()
 
             With C.SketchRevolveBase
                 .Name = strName

@@ -8,28 +8,6 @@ Partial Public Class WormGearSet
 
 #Region "CAD"
 
-    Private Shared Function NewLineCI(ByVal colE As Collection, ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double, ByVal r As EntitiesCI.Restraints) As LineCI
-        Dim L As New LineCI
-        L.Xs = xs
-        L.Ys = ys
-        L.Xe = xe
-        L.Ye = ye
-        L.Restraint(0) = r
-        colE.Add(L)
-        Return L
-    End Function
-
-    Private Shared Function AxisLine() As LineCI
-        Dim lineAxis As New LineCI
-        lineAxis.Xs = 0
-        lineAxis.Ys = 0
-        lineAxis.Xe = 1
-        lineAxis.Ye = 0
-        lineAxis.Restraint(0) = EntitiesCI.Restraints.Fixed
-        lineAxis.Construction = True
-        Return lineAxis
-    End Function
-
     ''' <summary>
     ''' Wheel recipe: the blank (rim with the throat arc about the worm axis) revolved about X, the
     ''' tooth space lofted through worm-thread sections on planes turned about the worm axis and
@@ -45,7 +23,7 @@ Partial Public Class WormGearSet
         Else
             F.WormWheelCutMethod = PartFeaturesALL.WormWheelCutType.Loft
         End If
-        Dim lineAxis As LineCI = AxisLine()
+        Dim lineAxis As LineCI = NewRevolveAxis()
 
         F.SketchRevolveBase.Axis = lineAxis
         F.SketchRevolveBase.Name = Me.strName & "_wheel"
@@ -86,36 +64,7 @@ Partial Public Class WormGearSet
         F.Pattern.dblPatternRadius = dblPitchDiameter / 2
         F.Pattern.blnGeoPattern = True
 
-        F.HubRevolve1.SketchCI.Entities = Me.colHubRevolveEntities(1, Me.dblMidPlane)
-        F.HubRevolve1.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-        F.HubRevolve1.SketchCI.SketchName = "HubSketchSide1"
-        F.HubRevolve1.Name = "HubRevolve1"
-        F.HubRevolve1.Degrees = sngDegrees
-        F.HubRevolve1.IsCut = Not (Me.Length(1) > 0)
-        F.HubRevolve2.SketchCI.Entities = Me.colHubRevolveEntities(2, Me.dblMidPlane)
-        F.HubRevolve2.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-        F.HubRevolve2.SketchCI.SketchName = "HubSketchSide2"
-        F.HubRevolve2.Name = "HubRevolve2"
-        F.HubRevolve2.Degrees = sngDegrees
-        F.HubRevolve2.IsCut = Not (Me.Length(2) > 0)
-
-        F.TaperBoreRevolve.SketchCI.Entities = colBoreCutRevolveEntities(Me, 0)
-        F.TaperBoreRevolve.SketchCI.Plane = PartFeaturesALL.PlanesCI.Right
-        F.TaperBoreRevolve.SketchCI.SketchName = "BoreRevolveSketch"
-        F.TaperBoreRevolve.Axis = lineAxis
-        F.TaperBoreRevolve.Degrees = sngDegrees
-        F.TaperBoreRevolve.IsCut = True
-        F.TaperBoreRevolve.Name = "BoreRevolveCut"
-        F.objBore = GetChildBoreObject(Me)
-
-        F.Keyway.SketchCI.Entities = colKeyway(Me, 0)
-        F.Keyway.SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
-        F.Keyway.SketchCI.SketchName = "KeywaySketch"
-        F.Keyway.Name = "Keyway"
-        F.Keyway.IsCut = True
-        F.Keyway.Depth1 = Me.dblMidPlane + Max(0, Me.dblHubProjectionSide(1))
-        F.Keyway.Depth2 = Me.dblMidPlane + Max(0, Me.dblHubProjectionSide(2))
-        F.Keyway.intSideSE = 2
+        AddGearHubsBoreAndKeyway(F, lineAxis, sngDegrees, dblMidPlane)
         Return F
     End Function
 
@@ -238,7 +187,7 @@ Partial Public Class WormGearSet
         Dim rRoot As Double = dblWormRootDiameter / 2
         Dim rp As Double = dblWormPitchDiameter / 2
 
-        F.SketchRevolveBase.Axis = AxisLine()
+        F.SketchRevolveBase.Axis = NewRevolveAxis()
         F.SketchRevolveBase.Name = Me.strName & strPart
         F.SketchRevolveBase.Degrees = 360
         F.SketchRevolveBase.IsCut = False
