@@ -21,7 +21,7 @@ Partial Public Module DrawRoutines
         F.SetOffset(X, Y, Z)
         Dim intPts As Integer = db.Length \ 2
         ReDim pts(intPts - 1)
-        Dim xFirst, yFirst, xLast, yLast, xPrev, yPrev, x0Last, y0Last As Double
+        Dim xFirst, yFirst, xLast, yLast, xPrev, yPrev, x0First, y0First As Double
         For h As Integer = 0 To intTeeth - 1
             Dim a As Double = h / intTeeth * PI * 2 + myAP.sngMateCompensateAngle
             For k As Integer = 0 To intPts - 1
@@ -33,14 +33,16 @@ Partial Public Module DrawRoutines
                 pts(k) = F.Map(p(0), p(1), p(2))
             Next
             If pts.Length > 1 Then g.DrawCurve(myPen, pts, 0)
+            ' Tooth h - 1 lies 2π / N further on (the rotation above is by -a), so the arc runs up
+            ' from this tooth's first point to the previous tooth's last point.
             If h = 0 Then
-                x0Last = xLast : y0Last = yLast
+                x0First = xFirst : y0First = yFirst
             Else
-                DrawArc3dByCSE(g, myPen, chrAxis, xLast + X, yLast + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
+                DrawArc3dByCSE(g, myPen, chrAxis, xFirst + X, yFirst + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
             End If
-            xPrev = xFirst : yPrev = yFirst
+            xPrev = xLast : yPrev = yLast
         Next
-        If intTeeth > 1 Then DrawArc3dByCSE(g, myPen, chrAxis, x0Last + X, y0Last + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
+        If intTeeth > 1 Then DrawArc3dByCSE(g, myPen, chrAxis, x0First + X, y0First + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
     End Sub
 
     ''' <summary>

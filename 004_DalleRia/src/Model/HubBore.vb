@@ -515,14 +515,15 @@ Public Class HubBore
     ''' <summary>
     ''' Closed half profile (X along the axis, Y the radius) of the hub on side 1 (+X) or side 2
     ''' (-X), starting at the face dblMidPlane from the origin. A positive projection gives a boss with
-    ''' the face fillet; a negative projection gives the recess that the hub revolve cuts.
+    ''' the face fillet; a negative projection gives the recess that the hub revolve cuts. Nothing when
+    ''' the side has no hub, so the players skip the hub revolve.
     ''' </summary>
     Public Function colHubRevolveEntities(ByVal intSide As Integer, ByVal dblMidPlane As Double) As Collection
         Dim F As New Collection
         Dim dblL As Double = m_dblHubProjection(intSide)
         Dim dblR As Double = m_dblHubDiameter(intSide) / 2
         Dim dblRb As Double = dblBore(Me) / 2
-        If dblL = 0 Or dblR <= dblRb Then Return F
+        If dblL = 0 Or dblR <= dblRb Then Return Nothing
 
         Dim s As Double = 1
         If intSide = 2 Then s = -1

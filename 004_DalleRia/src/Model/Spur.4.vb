@@ -255,6 +255,8 @@ Partial Public Class Spur
                     .dblPlaneOffset = -dblFaceWidth / 2 / Inch
                     .StartPlane = PartFeaturesALL.PlanesCI.Front
                     .ToothStartPlane = PartFeaturesALL.PlanesCI.Front
+                    ' The coil turns about the gear's own axis (work axis 1).
+                    .HelixPlane = PartFeaturesALL.PlanesCI.HelicalPlane
                     .Clockwise = (m_intHelixDirection = HelixDirection.Right_Hand)
                     .Reversed = False
                     .FlipPlaneDirection = False

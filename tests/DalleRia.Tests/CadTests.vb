@@ -1,0 +1,174 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic.ApplicationServices
+Imports Xunit
+Imports DalleRia
+Imports DraviRixSE
+
+''' <summary>
+''' Issue 4, the CAD side, on the default spur pair (pinion SpurGear1: 18 teeth, P = 10 /in, face
+''' 1 in; gear SpurGear2: 28 teeth): the pinion's part recipe, the part CreatePartInCad builds from it
+''' in the Inventor stand-in, and the pair's screen drawing. Message boxes the code shows are closed
+''' and their texts kept, so a test fails instead of waiting.
+''' </summary>
+<Collection("Default designs")>
+Public Class CadTests
+    Implements IDisposable
+
+    Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "tcad" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly m_strTemplate As String = Default1.objOptions.strTemplateFilePart
+    Private ReadOnly m_colMessages As New List(Of String)
+    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        If DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DefaultGTX.CreateAssemblies()
+        ' GetCAD compares the host's release with My.Application.Info, which would otherwise
+        ' describe the test runner rather than DalleRia.exe.
+        Dim app As ApplicationBase = DalleRia.My.MyProject.Application
+        For Each fi As FieldInfo In GetType(ApplicationBase).GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If fi.FieldType Is GetType(AssemblyInfo) Then fi.SetValue(app, New AssemblyInfo(GetType(frmDalnoNex).Assembly))
+        Next
+        Directory.CreateDirectory(m_strDir)
+        m_tmrMessages.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmrMessages.Dispose()
+        Default1.objOptions.strTemplateFilePart = m_strTemplate
+        Directory.Delete(m_strDir, True)
+    End Sub
+
+    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name <> "MessageBoxForm" Then Continue For
+            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            m_colMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+            f.Close()
+        Next
+    End Sub
+
+    ''' <summary>Start and end point (x, y) of a sketch entity, in the order it runs.</summary>
+    Private Shared Function Ends(ByVal objE As Object) As Double()
+        If TypeOf objE Is LineCI Then
+            Dim L As LineCI = objE
+            Return {L.Xs, L.Ys, L.Xe, L.Ye}
+        ElseIf TypeOf objE Is ArcByCSECI Then
+            Dim A As ArcByCSECI = objE
+            If A.Direction = 1 Then Return {A.Xs, A.Ys, A.Xe, A.Ye}
+            Return {A.Xe, A.Ye, A.Xs, A.Ys}
+        End If
+        Dim d() As Double = CType(objE, SplineCI).DB
+        Dim n As Integer = If(CType(objE, SplineCI).Is2d, 2, 3)
+        Return {d(0), d(1), d(d.Length - n), d(d.Length - n + 1)}
+    End Function
+
+    <Fact>
+    Public Sub TheSpurRecipeHasAClosedToothSketchAndAPatternOfItsTeeth()
+        Dim C As PartFeaturesALL = DefaultGTX.objSpurGear1.PartCAD(DefaultGTX.objAPSpurGear1, False)
+        Dim colE As Collection = C.SketchExtrudeTooth.SketchCI.Entities
+        Assert.True(colE.Count >= 2)
+        ' Closed: each entity starts where the one before it ends, and the last ends at the first's start.
+        For i As Integer = 1 To colE.Count
+            Dim a() As Double = Ends(colE(i))
+            Dim b() As Double = Ends(colE(If(i = colE.Count, 1, i + 1)))
+            Assert.Equal(a(2), b(0), 9)
+            Assert.Equal(a(3), b(1), 9)
+        Next
+        ' The arc closing the tooth space runs on the outside circle: (18 + 2) / 10 / 2 = 1 in.
+        Dim arc As ArcByCSECI = colE(colE.Count)
+        Assert.Equal(0, arc.Xc, 9) : Assert.Equal(0, arc.Yc, 9)
+        Assert.Equal(1, Math.Sqrt(arc.Xs ^ 2 + arc.Ys ^ 2), 6)
+        Assert.Equal(1, Math.Sqrt(arc.Xe ^ 2 + arc.Ye ^ 2), 6)
+        Assert.Equal(EntitiesCI.PatternType.Circular, C.Pattern.PatternType)
+        Assert.Equal(18, C.Pattern.TeethToPattern)
+        Assert.Equal(2 * Math.PI / 18, C.Pattern.RepeatIncrement, 9)
+    End Sub
+
+    ''' <summary>The part CreatePartInCad makes of s as CreateActiveComponent calls it, as the stand-in saves it.</summary>
+    Private Function PartText(ByVal s As Spur, ByVal ap As AssyPosition) As String
+        Dim strTemplate As String = Path.Combine(m_strDir, "Standard.ipt")
+        File.WriteAllText(strTemplate, "")
+        Default1.objOptions.strTemplateFilePart = strTemplate
+        Dim strFile As String = Path.Combine(m_strDir, s.strName & ".ipt")
+        Assert.True(CadRoutines.CreatePartInCad(s, ap, strFile, 0))
+        Return File.ReadAllText(strFile)
+    End Function
+
+    <Fact>
+    Public Sub CreatingTheSpurPartLeavesItsToothSketchAndFeaturesInInventor()
+        Dim strText As String = PartText(DefaultGTX.objSpurGear1, DefaultGTX.objAPSpurGear1)
+        ' The tooth sketch, closed by an arc about the axis on the outside circle, 1 in = 2.54 cm.
+        Dim strSketch As String = strText.Substring(strText.IndexOf("sketch SketchToothSpurGear1 "))
+        strSketch = strSketch.Substring(0, strSketch.IndexOf(vbCrLf & "sketch ") + 2)
+        Assert.True(strSketch.Split({vbCrLf & "  arc "}, StringSplitOptions.None).Length > 2)
+        Assert.Contains(Regex.Matches(strSketch, "  arc center \(0,0\) start \((\S+),(\S+)\) end \((\S+),(\S+)\)").Cast(Of Match),
+                        Function(m) Math.Abs(Math.Sqrt(Val(m.Groups(1).Value) ^ 2 + Val(m.Groups(2).Value) ^ 2) - 2.54) < 0.000001 AndAlso
+                                    Math.Abs(Math.Sqrt(Val(m.Groups(3).Value) ^ 2 + Val(m.Groups(4).Value) ^ 2) - 2.54) < 0.000001)
+        ' Blank revolved, tooth space cut over the face width (2.54 cm), patterned 18 times by 2π/18.
+        Assert.Contains("feature SpurGear1 revolve full sketch=SketchRevolveSpurGear1 ", strText)
+        Assert.Matches("feature ToothExtrudeCutSpurGear1 extrude sketch=SketchToothSpurGear1 distance=2\.54 \(\w+\) direction=kSymmetricExtentDirection cut", strText)
+        Assert.Matches("feature PatternSpurGear1 circularpattern of ToothExtrudeCutSpurGear1 axis=X Axis count=18 \(\w+\) angle=0\.34906585 ", strText)
+        ' The default spur has no hubs: nothing complains about a hub profile.
+        Assert.Equal("", String.Join(" | ", m_colMessages))
+    End Sub
+
+    <Fact>
+    Public Sub AHelicalSpurIsCutByACoilAboutItsAxisAndPatterned()
+        Dim strText As String = PartText(New Spur("HelicalSpur") With {.intNumberOfTeeth = 18, .dblHelicalAngle = 20}, New AssyPosition("apHelicalSpur"))
+        ' Coil pitch = lead = pi d / tan(psi), d = 18 / (10 cos 20 deg) in, in cm.
+        Dim m As Match = Regex.Match(strText, "feature HelixHelicalSpur coil sketch=\S+ axis=X Axis pitch=(\S+) ")
+        Assert.True(m.Success, strText)
+        Dim psi As Double = 20 * Math.PI / 180
+        Assert.InRange(Val(m.Groups(1).Value) - 2.54 * Math.PI * 18 / (10 * Math.Cos(psi)) / Math.Tan(psi), -0.000001, 0.000001)
+        Assert.Matches("feature PatternHelicalSpur circularpattern of HelixHelicalSpur axis=X Axis count=18 ", strText)
+        Assert.Equal("", String.Join(" | ", m_colMessages))
+    End Sub
+
+    ''' <summary>Tooth spaces seen on the outside circle (radius r px about cx, cy): runs of at least 3 degrees without the colour.</summary>
+    Private Shared Function Spaces(ByVal bmp As Bitmap, ByVal cx As Double, ByVal cy As Double, ByVal r As Double, ByVal clr As Color) As Integer
+        Dim blnInk(719) As Boolean
+        For i As Integer = 0 To 719
+            Dim x0 As Integer = CInt(Math.Round(cx + (r - 1) * Math.Cos(i * Math.PI / 360)))
+            Dim y0 As Integer = CInt(Math.Round(cy + (r - 1) * Math.Sin(i * Math.PI / 360)))
+            For x As Integer = x0 - 1 To x0 + 1
+                For y As Integer = y0 - 1 To y0 + 1
+                    If bmp.GetPixel(x, y).ToArgb() = clr.ToArgb() Then blnInk(i) = True
+                Next
+            Next
+        Next
+        Dim i0 As Integer = Array.IndexOf(blnInk, True)
+        If i0 < 0 Then Return 0
+        Dim n As Integer = 0, intRun As Integer = 0
+        For k As Integer = 1 To 720
+            If blnInk((i0 + k) Mod 720) Then intRun = 0 Else intRun += 1
+            If intRun = 6 Then n += 1
+        Next
+        Return n
+    End Function
+
+    <Fact>
+    Public Sub TheScreenDrawingOfTheSpurPairShowsEachGearsTeeth()
+        Using bmp As New Bitmap(600, 400), g As Graphics = Graphics.FromImage(bmp), pen As New Pen(Color.Black)
+            g.Clear(Color.White)
+            ' As picScreen_Paint sets up: inch page units, the origin moved by pixels / DpiX.
+            g.PageUnit = GraphicsUnit.Inch
+            g.TranslateTransform(150 / g.DpiX, 200 / g.DpiX)
+            pen.Width = 2 / g.DpiX
+            For Each ap As AssyPosition In DefaultGTX.objSpurAssy.colAssyPositions
+                Dim s As Spur = ap.objComponent
+                pen.Color = s.Part_Color
+                Dim pts() As PointF = Nothing
+                DrawRoutines.DrawSpurExternalTeeth(g, s, ap, pen, pts, s.myDB(False, True), ap.dblX, -ap.dblY, ap.dblZ, "Z"c, 0, 0, 1)
+            Next
+            ' Scale 1: an inch of the model is an inch of the page. Pinion: outside radius (18 + 2) / 10 / 2
+            ' = 1 in at the origin; gear: (28 + 2) / 10 / 2 = 1.5 in, (18 + 28) / 10 / 2 = 2.3 in to the right.
+            Dim dpi As Double = g.DpiX
+            Assert.Equal(18, Spaces(bmp, 150, 200, 1 * dpi, DefaultGTX.objSpurGear1.Part_Color))
+            Assert.Equal(28, Spaces(bmp, 150 + 2.3 * dpi, 200, 1.5 * dpi, DefaultGTX.objSpurGear2.Part_Color))
+        End Using
+    End Sub
+
+End Class
