@@ -18,12 +18,8 @@ Public Class SizingTests
     Private Shared ReadOnly Alpha As Double = 20 * Math.PI / 180
     Private Const Rpm As Double = 1000, Torque As Double = 500
 
-    Private Shared blnMade As Boolean
-
     Private Shared Sub MakeDefaults()
-        If blnMade Then Return
-        blnMade = True
-        DefaultGTX.CreateAssemblies()
+        If DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DefaultGTX.CreateAssemblies()
     End Sub
 
     ''' <summary>Activates the default spur pair with the load a user types: 1000 rpm, 500 lb-in on the pinion.</summary>

@@ -18,7 +18,7 @@ Public Class SolidWorksTests
     Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
 
     Public Sub New()
-        If DalleRia.Default1.colGears.Count = 0 Then DalleRia.DefaultGTX.CreateAssemblies()
+        If DalleRia.DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DalleRia.DefaultGTX.CreateAssemblies()
         Directory.CreateDirectory(m_strDir)
         m_tmrMessages.Start()
     End Sub
