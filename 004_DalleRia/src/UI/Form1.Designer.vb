@@ -26,6 +26,7 @@ Partial Class Form1
     Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsSizing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsAddendumModification As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsCreateXYExcel As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsCreateXYText As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsCreateXYCSV As System.Windows.Forms.ToolStripMenuItem
@@ -62,6 +63,7 @@ Partial Class Form1
         Me.mnuFileExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsSizing = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsAddendumModification = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsCreateXYExcel = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsCreateXYText = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsCreateXYCSV = New System.Windows.Forms.ToolStripMenuItem()
@@ -108,9 +110,11 @@ Partial Class Form1
         Me.mnuFileExit.Text = "E&xit"
         Me.mnuTools.Name = "mnuTools"
         Me.mnuTools.Text = "&Tools"
-        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
+        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, Me.mnuToolsAddendumModification, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
         Me.mnuToolsSizing.Name = "mnuToolsSizing"
         Me.mnuToolsSizing.Text = "Spur/Helical &Sizing..."
+        Me.mnuToolsAddendumModification.Name = "mnuToolsAddendumModification"
+        Me.mnuToolsAddendumModification.Text = "&Addendum Modification..."
         Me.mnuToolsCreateXYExcel.Name = "mnuToolsCreateXYExcel"
         Me.mnuToolsCreateXYExcel.Text = "Create XY file (Excel)"
         Me.mnuToolsCreateXYText.Name = "mnuToolsCreateXYText"

@@ -674,6 +674,14 @@ Public Class Form1
         frmDalnoNex.OpenSizing()
     End Sub
 
+    Private Sub mnuToolsAddendumModification_Click(sender As Object, e As EventArgs) Handles mnuToolsAddendumModification.Click
+        If TypeOf objActiveComponent Is Spur Then
+            Using f As New frmAddMod
+                f.ShowDialog(Me)
+            End Using
+        End If
+    End Sub
+
     Private Sub mnuToolsCadAssemblyTemplate_Click(sender As Object, e As EventArgs) Handles mnuToolsCadAssemblyTemplate.Click
         frmDalnoNex.btnOptionsCadAssemblyTemplate_Click()
     End Sub
