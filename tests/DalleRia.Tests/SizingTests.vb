@@ -10,6 +10,7 @@ Imports DraviRixSE
 ''' the pair figures of AssyPosition, on the default designs. Expected values are worked out here
 ''' from the AGMA and gear-geometry formulas.
 ''' </summary>
+<Collection("Default designs")>
 Public Class SizingTests
 
     ' Default spur pair: pinion SpurGear1 18 teeth, gear SpurGear2 28 teeth, P = 10 /in, 20 deg,

@@ -10,6 +10,7 @@ Imports DraviRix
 ''' The dialog's Load refuses without a licence, so its job routines are called directly, as its buttons call them.
 ''' Message boxes the jobs show are closed and their texts kept (m_colMessages), so a test fails instead of waiting.
 ''' </summary>
+<Collection("Default designs")>
 Public Class SolidWorksTests
     Implements IDisposable
 

@@ -424,12 +424,13 @@ End Class
 
 ''' <summary>
 ''' The planetary arrangement shown by the figure stepper: intFigure is the figure number of the
-''' active assembly's planet mode (0 = none).
+''' active assembly's planet mode. No planet mode shows as figure 1, so the picture's write-back
+''' of figure 0 as 1 (PictureIndexerKC.Image, on every paint) leaves an ordinary gear train as it is.
 ''' </summary>
 Public Class PlanetarySetup
     Public Property intFigure() As Short
         Get
-            Return CShort(Default1.objAssemblyDraviRix.Mode_Planet)
+            Return CShort(Math.Max(1, CInt(Default1.objAssemblyDraviRix.Mode_Planet)))
         End Get
         Set(ByVal value As Short)
             Default1.objAssemblyDraviRix.Mode_Planet = CType(value, Options.PlanetMode)

@@ -1,0 +1,205 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports DalleRia
+Imports DalnoNex
+
+''' <summary>
+''' Starts the program once, as DalleRia.exe does: the start-up steps of My.Application, then the
+''' start-up window frmDalnoNex is shown, whose Load checks the licence, builds the default designs
+''' and shows the input window Form1.
+''' </summary>
+Public Class ProgramStart
+    Public Sub New()
+        ' Under the test runner the entry assembly is the runner; the program reads its own version
+        ' (licence files, registration pictures) through My.Application.Info.
+        Dim app As Object = DalleRia.My.MyProject.Application
+        For Each fi As FieldInfo In GetType(Microsoft.VisualBasic.ApplicationServices.ApplicationBase).GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If fi.FieldType Is GetType(Microsoft.VisualBasic.ApplicationServices.AssemblyInfo) Then
+                fi.SetValue(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(frmDalnoNex).Assembly))
+            End If
+        Next
+        app.GetType.GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
+        ' With the registration window's handle in place, Load takes its "already open" branch
+        ' instead of ShowDialog, which would block the test.
+        Dim h As IntPtr = DalleRia.My.MyProject.Forms.frmRegistration.Handle
+        DalleRia.My.MyProject.Forms.frmDalnoNex.Show()
+        Application.DoEvents()
+    End Sub
+End Class
+
+''' <summary>
+''' The designs are built once per run, by the start: tests that work on the default designs join
+''' this collection (CreateAssemblies adds every part again when called twice).
+''' </summary>
+<CollectionDefinition("Default designs")>
+Public Class DefaultDesigns
+    Implements ICollectionFixture(Of ProgramStart)
+End Class
+
+<Collection("Default designs")>
+Public Class StartTests
+
+    Private ReadOnly Property Main As Form1
+        Get
+            Return DalleRia.My.MyProject.Forms.Form1
+        End Get
+    End Property
+
+    Private Shared Sub Raise(ByVal ctl As Control, ByVal strOn As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(strOn, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {e})
+    End Sub
+
+    ''' <summary>A left click on PIX at (x, y), as the window passes it on.</summary>
+    Private Sub ClickPIX(ByVal x As Integer, ByVal y As Integer)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
+        Raise(Main.PIX, "OnMouseDown", e)
+        Raise(Main.PIX, "OnMouseUp", e)
+    End Sub
+
+    <Fact>
+    Public Sub StartBuildsTheDefaultDesignOfEveryTab()
+        ' every tab's assembly with its parts and positions, each part in colGears once
+        Dim expected As New Dictionary(Of AssemblyGTX, Integer()) From {
+            {DefaultGTX.objSpurAssy, {2, 2}}, {DefaultGTX.objBevelAssy, {2, 2}}, {DefaultGTX.objSprocketAssy, {1, 1}},
+            {DefaultGTX.objGearBeltAssy, {1, 1}}, {DefaultGTX.objPulleyAssy, {1, 1}}, {DefaultGTX.objWormAssy, {1, 1}},
+            {DefaultGTX.objSplineAssy, {2, 2}}, {DefaultGTX.objCycloidalAssy, {1, 1}}, {DefaultGTX.objEllipticalAssy, {1, 2}}}
+        Dim intParts As Integer = 0
+        For Each kv In expected
+            Assert.Equal(kv.Value(0), kv.Key.colAssyComponents.Count)
+            Assert.Equal(kv.Value(1), kv.Key.colAssyPositions.Count)
+            intParts += kv.Value(0)
+            For Each c As Object In kv.Key.colAssyComponents
+                Assert.Single(Default1.colGears.Cast(Of Object).Where(Function(g) g Is c))
+            Next
+        Next
+        Assert.Equal(intParts, Default1.colGears.Count)
+        Assert.Same(DefaultGTX.objSpurAssy, Default1.objAssemblyDraviRix)
+
+        ' the second gear of each pair is placed against the first
+        Assert.Equal(DefaultGTX.objAPSpurGear1.strName, DefaultGTX.objAPSpurGear2.strMate)
+        Assert.Equal(MateType.Gear, DefaultGTX.objAPSpurGear2.Mate_Type)
+        Assert.Equal(DefaultGTX.objAPBevel01.strName, DefaultGTX.objAPBevel02.strMate)
+        Assert.Equal(MateType.Shaft, DefaultGTX.objAPSplineINT.Mate_Type)
+
+        ' 18 : 28 spur pair, inch, diametral pitch P, full depth: major (z + 2) / P, minor (z - 2.5) / P
+        Dim p1 As Spur = DefaultGTX.objSpurGear1, p2 As Spur = DefaultGTX.objSpurGear2
+        Assert.Equal(18, p1.intNumberOfTeeth)
+        Assert.Equal(28, p2.intNumberOfTeeth)
+        Dim P As Double = Val(p1.Pitch_Diametral_Normal)
+        Assert.Equal(10, P, 6)
+        Assert.Equal(20 / P, Val(p1.Diameter_Major), 3)
+        Assert.Equal(30 / P, Val(p2.Diameter_Major), 3)
+        Assert.Equal(15.5 / P, Val(p1.Diameter_Minor), 3)
+        Assert.Equal(25.5 / P, Val(p2.Diameter_Minor), 3)
+        ' 60-tooth wheel on a 2-start worm
+        Assert.Equal(60, DefaultGTX.objWorm01.intNumberOfTeeth)
+        Assert.Equal(2, DefaultGTX.objWorm01.intThreads)
+        ' shown on the screen, the spur pair stays an ordinary pair: no planetary figure, ratio 28 / 18
+        Assert.Equal(Options.PlanetMode.None, DefaultGTX.objSpurAssy.PlanetMode)
+        Assert.Equal(28 / 18, DefaultGTX.objAPSpurGear2.sngGearRatio, 5)
+        ' and the input window shows the spur design it opened on
+        Assert.Equal(p1.Diameter_Major, Module1.txtSpurMajorDiameterp.Text)
+        Assert.Equal(p2.Diameter_Major, Module1.txtSpurMajorDiameterg.Text)
+    End Sub
+
+    <Fact>
+    Public Sub UnlicensedStartLocksTheInput()
+        ' no registration picture or code on this machine
+        Assert.False(DalleRia.My.MyProject.Forms.frmRegistration.OK_to_Run())
+        Assert.False(Main.PIX.Enabled)
+        Assert.False(Main.mnuFile.Enabled)
+        Assert.False(Main.mnuTools.Enabled)
+        Assert.False(Main.mnuDalnoNexPRO.Enabled)
+        ' the registration stays reachable
+        Assert.True(Main.mnuHelp.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub TypedValueLandsInThePropertyTheFieldNames()
+        Dim txt As TextBoxKC = Module1.txtSpurHelixAngle
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)       ' what a licensed start does
+        Try
+            Assert.Equal(DefaultGTX.iSpur, DefaultGTX.tabDalnoNexSelectedIndex)
+            ClickPIX(txt.Left + txt.Width \ 2, txt.Top + txt.Height \ 2)
+            Dim box As TextBox = Main.PIX.Controls.OfType(Of TextBox).Single
+            Assert.True(box.Visible)
+            box.SelectedText = "15"                          ' typed over the selected old value
+            Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+
+            Assert.False(box.Visible)
+            Assert.Equal(15, Val(DefaultGTX.objSpurGear1.Helix_Angle), 3)
+            Assert.Equal(15, Val(DefaultGTX.objSpurGear2.Helix_Angle), 3)
+            ' the design is recalculated and shown: transverse pitch P cos 15°, major 18 / (P cos 15°) + 2 / P
+            Dim dblMajor As Double = 18 / (10 * Math.Cos(15 * Math.PI / 180)) + 2 / 10
+            Assert.Equal(dblMajor, Val(DefaultGTX.objSpurGear1.Diameter_Major), 3)
+            Assert.Equal(DefaultGTX.objSpurGear1.Diameter_Major, Module1.txtSpurMajorDiameterp.Text)
+        Finally
+            DefaultGTX.objSpurGear1.Helix_Angle = "0"
+            DefaultGTX.objSpurGear2.Helix_Angle = "0"
+            Default1.RecalculateALL()
+            Main.ResetValuesAll()
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EditsThatMustNotLand()
+        Dim txt As TextBoxKC = Module1.txtSpurHelixAngle
+        Dim box As TextBox = Main.PIX.Controls.OfType(Of TextBox).Single
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            ' Esc drops what was typed
+            ClickPIX(txt.Left + txt.Width \ 2, txt.Top + txt.Height \ 2)
+            box.SelectedText = "15"
+            Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(27)))
+            Assert.False(box.Visible)
+            Assert.Equal(0, Val(DefaultGTX.objSpurGear1.Helix_Angle), 6)
+            ' text that is no angle leaves the angle as it was, and the field shows it again
+            DefaultGTX.objSpurGear1.Helix_Angle = "10"
+            DefaultGTX.objSpurGear2.Helix_Angle = "10"
+            Main.ResetValuesAll()
+            ClickPIX(txt.Left + txt.Width \ 2, txt.Top + txt.Height \ 2)
+            box.SelectedText = "abc"
+            Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+            Assert.Equal(10, Val(DefaultGTX.objSpurGear1.Helix_Angle), 6)
+            Assert.Equal(10, Val(DefaultGTX.objSpurGear2.Helix_Angle), 6)
+            Assert.Equal(DefaultGTX.objSpurGear1.Helix_Angle, txt.Text)
+            ' a field the full-depth standard computes opens no edit
+            Dim ro As TextBoxKC = Module1.txtSpurMajorDiameterp
+            Assert.True(ro.IsReadOnly)
+            ClickPIX(ro.Left + ro.Width \ 2, ro.Top + ro.Height \ 2)
+            Assert.False(box.Visible)
+        Finally
+            DefaultGTX.objSpurGear1.Helix_Angle = "0"
+            DefaultGTX.objSpurGear2.Helix_Angle = "0"
+            Main.ResetValuesAll()
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnThePlanetaryPictureStepsTheFigure()
+        Dim pic As PictureIndexerKC = Module1.picPlanetaryFigure
+        Dim y As Integer = pic.Top + pic.Height \ 2
+        Dim xLeft As Integer = pic.Left + 10, xRight As Integer = pic.Left + pic.Width - 10, xMid As Integer = pic.Left + pic.Width \ 2
+        ' figure before the click, where the click lands, figure after it
+        Dim steps()() As Integer = {
+            New Integer() {3, xRight, 4}, New Integer() {4, xLeft, 3},
+            New Integer() {2, xRight, 5}, New Integer() {5, xLeft, 2},
+            New Integer() {12, xRight, 30}, New Integer() {30, xLeft, 12},
+            New Integer() {30, xRight, 30}, New Integer() {7, xMid, 7}}
+        Dim oldMode As Options.PlanetMode = DefaultGTX.objSpurAssy.PlanetMode
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            For Each s As Integer() In steps
+                Module1.objPlanetarySetup.intFigure = CShort(s(0))
+                ClickPIX(s(1), y)
+                Assert.True(s(2) = Module1.objPlanetarySetup.intFigure, $"figure {s(0)}, click at x {s(1)}: {Module1.objPlanetarySetup.intFigure}, expected {s(2)}")
+            Next
+        Finally
+            DefaultGTX.objSpurAssy.PlanetMode = oldMode
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+End Class
