@@ -185,9 +185,13 @@ Namespace Inventor
 
         Public MustOverride ReadOnly Property DocumentType As DocumentTypeEnum
 
-        ''' The object in edit: here always the document itself (no sketch is opened for edit).
+        ''' The sketch put in edit by PlanarSketch.Edit, else Nothing.
+        Friend EditObject As Object
+
+        ''' The object in edit: the sketch in edit if any, else the document itself.
         Public ReadOnly Property ActivatedObject As Object
             Get
+                If EditObject IsNot Nothing Then Return EditObject
                 Return Me
             End Get
         End Property

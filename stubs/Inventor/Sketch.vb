@@ -173,8 +173,16 @@ Namespace Inventor
             Return New Point2d(Geo.Dot(d, Plane.XAxis), Geo.Dot(d, Plane.YAxis))
         End Function
 
-        ''' Leaves sketch edit. No sketch is ever opened for edit in the stand-in, so nothing changes.
+        ''' Puts the sketch in edit: it becomes its document's activated object and the document the active one.
+        Public Sub Edit()
+            Dim objDoc As PartDocument = Owner.Document
+            objDoc.EditObject = Me
+            objDoc.App.Documents.Active = objDoc
+        End Sub
+
+        ''' Leaves sketch edit.
         Public Sub ExitEdit()
+            If Owner.Document.EditObject Is Me Then Owner.Document.EditObject = Nothing
         End Sub
 
         ''' The work point (as a sketch point) or work axis (as a line one unit long from the point nearest the axis'

@@ -112,7 +112,7 @@ Public Class SolidWorksTests
         ' 18 teeth of diametral pitch 10: major diameter (18 + 2) / 10 = 2 in, teeth 360/18 = 20 degrees apart.
         Assert.Contains("feature SpurGear1 revolve ", strText)
         Assert.Contains("circular-pattern count=18 spacing=0.34906585 ", strText)
-        Assert.Equal(2 * 0.0254, Parameter(strText, "MajorDiameter@SketchRevolveSpurGear1"), 9)
+        Assert.Equal(2 / 2 * 0.0254, Parameter(strText, "OutsideRadius@SketchRevolveSpurGear1"), 9)
         Assert.Equal(0.5 / 2 * 0.0254, Parameter(strText, "BoreRadius@BoreRevolveSketch"), 9)
         Assert.Contains("configuration SpurGear1 ", strText)
         Assert.Contains("  property Number of Teeth=18", strText)
@@ -148,7 +148,7 @@ Public Class SolidWorksTests
 
         Assert.Contains("circular-pattern count=18 ", File.ReadAllText(m_strDir & "/\SpurGear1.SLDPRT"))
         ' 28 teeth: major diameter (28 + 2) / 10 = 3 in.
-        Assert.Equal(3 * 0.0254, Parameter(File.ReadAllText(m_strDir & "/\SpurGear2.SLDPRT"), "MajorDiameter@SketchRevolveSpurGear2"), 9)
+        Assert.Equal(3 / 2 * 0.0254, Parameter(File.ReadAllText(m_strDir & "/\SpurGear2.SLDPRT"), "OutsideRadius@SketchRevolveSpurGear2"), 9)
         Dim strAssy As String = File.ReadAllText(m_strDir & "/\SpurAssembly01.SLDASM")
         Assert.Contains("feature SpurGear1-1 component ", strAssy)
         Assert.Contains("feature SpurGear2-1 component ", strAssy)

@@ -86,7 +86,11 @@ Partial Public Class Spur
         Return L
     End Function
 
-    ''' <summary>Blank profile for the base revolve (x along the axis, y radius).</summary>
+    ''' <summary>
+    ''' Blank profile for the base revolve (x along the axis, y radius). The outside line comes second,
+    ''' from side 1 to side 2, and the dimensions carry the names the edit-model update writes:
+    ''' Side1 and Side2 (each face from the origin) and OutsideRadius (from the revolve axis).
+    ''' </summary>
     Private Function colRevolveEntities() As Collection
         Dim F As New Collection
         Dim x1 As Double = -dblFaceWidth / 2, x2 As Double = dblFaceWidth / 2
@@ -98,27 +102,32 @@ Partial Public Class Spur
             y1 = 0
             y2 = dblMajorDiameter / 2
         End If
-        Dim L1 As LineCI = NewLine(x1, y1, x2, y1)
-        L1.Restraint(0) = EntitiesCI.Restraints.Horizontal
+        Dim L1 As LineCI = NewLine(x1, y1, x1, y2)
+        L1.Restraint(0) = EntitiesCI.Restraints.Vertical
+        L1.DimOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+        L1.DimensionPartner(0) = 0
+        L1.DimensionName(0) = "Side1"
+        L1.DimX(0) = x1 / 2
+        L1.DimY(0) = y2 * 1.2
         F.Add(L1)
-        Dim L2 As LineCI = NewLine(x2, y1, x2, y2)
-        L2.Restraint(0) = EntitiesCI.Restraints.Vertical
+        Dim L2 As LineCI = NewLine(x1, y2, x2, y2)
+        L2.Restraint(0) = EntitiesCI.Restraints.Horizontal
+        L2.DimOrient(0) = EntitiesCI.DimensionOrient.Vertical
+        L2.DimensionPartner(0) = -1
+        L2.DimensionName(0) = "OutsideRadius"
+        L2.DimX(0) = x2 * 1.5
+        L2.DimY(0) = y2 / 2
         F.Add(L2)
-        Dim L3 As LineCI = NewLine(x2, y2, x1, y2)
-        L3.Restraint(0) = EntitiesCI.Restraints.Horizontal
-        L3.DimOrient(0) = EntitiesCI.DimensionOrient.Diameter
-        L3.DimensionPartner(0) = -1
-        L3.DimensionName(0) = If(m_intKind = ExternalInternalRack.Internal, "BlankOD", "MajorDiameter")
-        L3.DimX(0) = 0
-        L3.DimY(0) = y2 * 1.1
+        Dim L3 As LineCI = NewLine(x2, y2, x2, y1)
+        L3.Restraint(0) = EntitiesCI.Restraints.Vertical
+        L3.DimOrient(0) = EntitiesCI.DimensionOrient.Horizontal
+        L3.DimensionPartner(0) = 0
+        L3.DimensionName(0) = "Side2"
+        L3.DimX(0) = x2 / 2
+        L3.DimY(0) = y2 * 1.2
         F.Add(L3)
-        Dim L4 As LineCI = NewLine(x1, y2, x1, y1)
-        L4.Restraint(0) = EntitiesCI.Restraints.Vertical
-        L4.DimOrient(0) = EntitiesCI.DimensionOrient.Horizontal
-        L4.DimensionPartner(0) = 2
-        L4.DimensionName(0) = "FaceWidth"
-        L4.DimX(0) = 0
-        L4.DimY(0) = y2 * 1.2
+        Dim L4 As LineCI = NewLine(x2, y1, x1, y1)
+        L4.Restraint(0) = EntitiesCI.Restraints.Horizontal
         F.Add(L4)
         Return F
     End Function

@@ -1,0 +1,328 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
+Imports Xunit
+Imports DalleRia
+Imports DraviRixSE
+
+''' <summary>
+''' Issue 7, the Inventor jobs on the default designs: the tooth cut into the active sketch, the carrier
+''' plate from its template, editing a part, the XY and XYZ files and the annotation note. Each job runs
+''' through the routine its menu or button calls; what the Inventor stand-in saves or the file written is
+''' read back. Message boxes are answered (OK, or the answer a test queues) and their texts kept.
+''' </summary>
+<Collection("Default designs")>
+Public Class InventorJobTests
+    Implements IDisposable
+
+    Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "tinv" & Guid.NewGuid().ToString("N").Substring(0, 8))
+    Private ReadOnly m_strTemplate As String = Default1.objOptions.strTemplateFilePart
+    Private ReadOnly m_intTab As Short = DefaultGTX.tabDalnoNexSelectedIndex
+    Private ReadOnly m_colMessages As New List(Of String)
+    Private ReadOnly m_colAnswers As New Queue(Of String)
+    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+    Private ReadOnly m_objCad As Inventor.Application
+    ''' <summary>The file name the next save dialog gets, or "".</summary>
+    Private m_strSaveAs As String = ""
+
+    Public Sub New()
+        Directory.CreateDirectory(m_strDir)
+        Dim strTemplate As String = Path.Combine(m_strDir, "Standard.ipt")
+        File.WriteAllText(strTemplate, "")
+        Default1.objOptions.strTemplateFilePart = strTemplate
+        m_tmrMessages.Start()
+        m_objCad = CadRoutines.GetCAD()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmrMessages.Dispose()
+        Default1.objOptions.strTemplateFilePart = m_strTemplate
+        DefaultGTX.tabDalnoNexSelectedIndex = m_intTab
+        Directory.Delete(m_strDir, True)
+    End Sub
+
+    ''' <summary>Answers each open message box: the next queued button text, else its first button.</summary>
+    Private Sub AnswerMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name <> "MessageBoxForm" Then Continue For
+            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            m_colMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+            Dim strAnswer As String = If(m_colAnswers.Count > 0, m_colAnswers.Dequeue(), "")
+            Dim colButtons = f.Controls.OfType(Of Button)().OrderBy(Function(b) b.Left).ToList()
+            Dim btn As Button = colButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = strAnswer)
+            If btn Is Nothing AndAlso colButtons.Count > 0 Then btn = colButtons(0)
+            If btn IsNot Nothing Then btn.PerformClick() Else f.Close()
+        Next
+        ' The DXF choice: the pinion only, as lines or arcs as the dialog offers.
+        For Each f As frmDXF In Application.OpenForms.OfType(Of frmDXF).ToList()
+            If Not f.Visible Then Continue For
+            f.chkGear.Checked = False
+            f.btnOK.PerformClick()
+        Next
+        ' The save dialog of the graphics window: the file name is typed and Save pressed.
+        Dim dlg As SaveFileDialog = DefaultGTX.objDraviRix.SaveFileDialog1
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim cbo As ComboBox = GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg)
+        If m_strSaveAs <> "" AndAlso cbo IsNot Nothing AndAlso cbo.FindForm() IsNot Nothing AndAlso cbo.FindForm().Visible Then
+            cbo.Text = m_strSaveAs
+            m_strSaveAs = ""
+            CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>Saves the document as the stand-in's text and reads it back.</summary>
+    Private Function Saved(ByVal objDoc As Inventor.Document, ByVal strName As String) As String
+        Dim strFile As String = Path.Combine(m_strDir, strName)
+        objDoc.SaveAs(strFile, True)
+        Return File.ReadAllText(strFile)
+    End Function
+
+    Private Shared Function Prop(ByVal strText As String, ByVal strName As String) As String
+        Dim m As Match = Regex.Match(strText, "property \S+ " & Regex.Escape(strName) & "=(.*)\r\n")
+        Assert.True(m.Success, strName & " missing")
+        Return m.Groups(1).Value
+    End Function
+
+    Private Shared Function Dimension(ByVal strText As String, ByVal strName As String) As Double
+        Dim m As Match = Regex.Match(strText, "  dimension " & Regex.Escape(strName) & "=(\S+)")
+        Assert.True(m.Success, strName & " missing")
+        Return Val(m.Groups(1).Value)
+    End Function
+
+    <Fact>
+    Public Sub TheToothCutGoesIntoTheSketchInEditWithThePinionsPropertiesAndNeedsOne()
+        Dim objDoc As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
+        Dim objSketch As Inventor.PlanarSketch = objDoc.ComponentDefinition.Sketches.Add(objDoc.ComponentDefinition.WorkPlanes(3))
+        ' No sketch in edit: code 1, nothing drawn.
+        Assert.Equal(1S, CadRoutines.CreateToothEntitiesOnly(DefaultGTX.objAPSpurGear1, 0, "", False, True))
+        Assert.Equal(0, objSketch.SketchArcs.Count)
+        objSketch.Edit()
+        Assert.Equal(0S, CadRoutines.CreateToothEntitiesOnly(DefaultGTX.objAPSpurGear1, 0, "", False, True))
+        Dim strText As String = Saved(objDoc, "Tooth.ipt")
+        ' 18 teeth, P = 10 /in: pitch diameter 1.8 in, outside 2.0 in; the space is closed by an arc on
+        ' the outside circle, radius 1 in = 2.54 cm, about the axis.
+        Assert.Matches("  arc center \(0,0\) start \(2\.\d+,-?0\.\d+\) end ", strText)
+        Assert.Contains(Regex.Matches(strText, "  arc center \(0,0\) start \((\S+),(\S+)\) end").Cast(Of Match),
+                        Function(m) Math.Abs(Math.Sqrt(Val(m.Groups(1).Value) ^ 2 + Val(m.Groups(2).Value) ^ 2) - 2.54) < 0.000001)
+        Assert.True(Regex.Matches(strText, "  arc ").Count > 2)
+        Assert.Equal("18", Prop(strText, "Number of Teeth"))
+        Assert.Equal("1.800in", Prop(strText, "Pitch Diameter"))
+        Assert.Equal("2.000in", Prop(strText, "Major Diameter"))
+        Assert.Equal("", String.Join(" | ", m_colMessages))
+    End Sub
+
+    <Fact>
+    Public Sub TheCarrierPlateComesFromTheTemplateForThePlanetCountWithItsRadiusDiameterAndAngles()
+        ' The program opens its templates from Documents\Inventor files beside the running program;
+        ' under the test runner that is the runner's folder, so the shipped ones are put there.
+        Dim strShipped As String = Path.Combine(Path.GetDirectoryName(GetType(frmDalnoNex).Assembly.Location), "Documents", "Inventor files")
+        Dim strStartup As String = Path.Combine(Application.StartupPath, "Documents", "Inventor files")
+        Dim blnCopied As Boolean = Not Directory.Exists(strStartup)
+        If blnCopied Then
+            Directory.CreateDirectory(strStartup)
+            For Each strFile As String In Directory.GetFiles(strShipped, "*.ipt")
+                File.Copy(strFile, Path.Combine(strStartup, Path.GetFileName(strFile)))
+            Next
+        End If
+        Dim objAssy As AssemblyGTX = DefaultGTX.objSpurAssy, objActive As AssemblyGTX = Default1.objAssemblyDraviRix
+        Dim objPC As PlanetCarrier = DefaultGTX.objPlanetCarrier
+        Dim enmMode = objAssy.PlanetMode, intPlanets = objAssy.intPlanets, enmType = DefaultGTX.objAPSpurGear2.Gear_Type
+        Dim strLocation As String = CreateModelsGTX.m_strCadFileLocation
+        Try
+            Default1.objAssemblyDraviRix = objAssy
+            objAssy.PlanetMode = Options.PlanetMode.Figure_1
+            objAssy.intPlanets = 4
+            DefaultGTX.objAPSpurGear2.Gear_Type = Spur.GearType.Revolving_Driver
+            objPC.dblCarrierOD = 6
+            CreateModelsGTX.m_strCadFileLocation = m_strDir
+            Dim strName As String = ""
+            Dim objPlate As Object = CreateModelsGTX.ModifyCarrierPlate(m_objCad, Nothing, "", DefaultGTX.objSpurGear1, objPC, DefaultGTX.objAPSpurGear1, 0.0254, strName)
+            Assert.IsType(Of Inventor.PartDocument)(objPlate)
+            Assert.Equal(objPC.strNameFromFullPathName, strName)
+            Assert.True(File.Exists(Path.Combine(m_strDir, strName & ".ipt")))
+            Dim strText As String = Saved(objPlate, "Plate.ipt")
+            ' Planet 1 sits at the pair's centre distance, (18 + 28) / (2 · 10) = 2.3 in; the plate is
+            ' 6 in across; four planets 90° apart. Lengths in cm.
+            Assert.Equal(2.3 * 2.54, Dimension(strText, "PlanetRadius"), 6)
+            Assert.Equal(6 * 2.54, Dimension(strText, "BlankDiameter"), 6)
+            For k As Integer = 1 To 3
+                Assert.Equal(Math.PI / 2, Dimension(strText, "Angle" & k), 6)
+            Next
+            Assert.Equal("", String.Join(" | ", m_colMessages))
+        Finally
+            CreateModelsGTX.m_strCadFileLocation = strLocation
+            objPC.dblCarrierOD = 0
+            DefaultGTX.objAPSpurGear2.Gear_Type = enmType
+            objAssy.intPlanets = intPlanets
+            objAssy.PlanetMode = enmMode
+            Default1.objAssemblyDraviRix = objActive
+            If blnCopied Then Directory.Delete(Path.Combine(Application.StartupPath, "Documents"), True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UpdatingThePinionPartWritesTheNewFaceWidthIntoItsSketchAndProperties()
+        Dim enmTooth = Default1.objOptions.Tooth_Creation
+        Dim strFace As String = DefaultGTX.objSpurGear1.Face_Width
+        Dim f As New frmCadEditModels
+        Try
+            ' The editor reads the tooth flank back as one spline.
+            Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute
+            Assert.True(CadRoutines.CreatePartInCad(DefaultGTX.objSpurGear1, DefaultGTX.objAPSpurGear1, Path.Combine(m_strDir, "SpurGear1.ipt"), 0))
+            f.Show()
+            Application.DoEvents()
+            Assert.Same(DefaultGTX.objSpurGear1, f.grdEditModels.SelectedObject)
+            DefaultGTX.objSpurGear1.Face_Width = "1.5"
+            f.btnUpdateCAD.PerformClick()
+            Dim strText As String = Saved(m_objCad.ActiveDocument, "Edited.ipt")
+            ' Faces 0.75 in either side of the origin, outside radius 1 in; in cm.
+            Assert.Equal(0.75 * 2.54, Dimension(strText, "Side1"), 6)
+            Assert.Equal(0.75 * 2.54, Dimension(strText, "Side2"), 6)
+            Assert.Equal(1 * 2.54, Dimension(strText, "OutsideRadius"), 6)
+            Assert.Equal("1.500in", Prop(strText, "Face Width"))
+            Assert.Equal("", String.Join(" | ", m_colMessages))
+        Finally
+            DefaultGTX.objSpurGear1.Face_Width = strFace
+            Default1.objOptions.Tooth_Creation = enmTooth
+            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheWormWheelXyzFileHoldsEveryToothAsTheFirstTurnedAboutTheWheelAxis()
+        Dim strPath As String = DefaultGTX.objWorm01.strPath
+        Try
+            DefaultGTX.objWorm01.strPath = m_strDir
+            DefaultGTX.tabDalnoNexSelectedIndex = 5
+            DefaultGTX.objDraviRix.CreateXYZSurfaceFile()
+        Finally
+            DefaultGTX.objWorm01.strPath = strPath
+        End Try
+        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, DefaultGTX.objWorm01.strName & "_XYZ.txt"))
+        Dim n As Integer = DefaultGTX.objWorm01.intNumberOfTeeth
+        Assert.True(strLines.Length > n)
+        Assert.Equal(0, strLines.Length Mod n)
+        Dim intPer As Integer = strLines.Length \ n
+        Dim p0() As Double = strLines(0).Split(" "c).Select(Function(s) Val(s)).ToArray
+        Dim p1() As Double = strLines(intPer).Split(" "c).Select(Function(s) Val(s)).ToArray
+        ' The next tooth: 360° / n further about X, the wheel axis.
+        Dim a As Double = 2 * Math.PI / n
+        Assert.Equal(p0(0), p1(0), 9)
+        Assert.Equal(p0(1) * Math.Cos(a) - p0(2) * Math.Sin(a), p1(1), 9)
+        Assert.Equal(p0(1) * Math.Sin(a) + p0(2) * Math.Cos(a), p1(2), 9)
+    End Sub
+
+    <Fact>
+    Public Sub TheCycloidalXyFileGoesToExcelTextAndCsvAfterTheCoarsePointsQuestion()
+        Dim objSet As CycloidalSet = DefaultGTX.objCycloidalSet
+        Dim strPath As String = objSet.strPath
+        Dim intPoints As Integer = objSet.intLobes * objSet.intPointsPerLobes
+        Try
+            objSet.strPath = m_strDir
+            DefaultGTX.tabDalnoNexSelectedIndex = 7
+            ' Fewer than 100 points per lobe asks first; No writes nothing.
+            m_colAnswers.Enqueue("No")
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.CSV, Nothing, False, "")
+            Assert.Empty(Directory.GetFiles(m_strDir, "*.csv"))
+            m_colAnswers.Enqueue("Yes")
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.CSV, Nothing, False, "")
+            m_colAnswers.Enqueue("Yes")
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.TXT, Nothing, False, "")
+            m_colAnswers.Enqueue("Yes") : m_colAnswers.Enqueue("Yes")
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.Excel, Nothing, False, "")
+        Finally
+            objSet.strPath = strPath
+        End Try
+        Dim strCsv() As String = File.ReadAllLines(Path.Combine(m_strDir, objSet.strName & ".csv"))
+        Dim strTxt() As String = File.ReadAllLines(Path.Combine(m_strDir, objSet.strName & ".txt"))
+        Dim objBook As Object = Excel.Application.Running.Workbooks(1)
+        objBook.SaveAs(Path.Combine(m_strDir, "XY.xls"))
+        Dim strXls() As String = File.ReadAllLines(Path.Combine(m_strDir, "XY.xls")).Where(Function(s) Not s.StartsWith("sheet ")).ToArray
+        ' One row per point (lobes × points per lobe); the CSV after five comment lines, each x,y,0.0.
+        Assert.Equal("' Name: " & objSet.strName, strCsv(0))
+        Assert.Equal(5 + intPoints, strCsv.Length)
+        Assert.Equal(intPoints, strTxt.Length)
+        Assert.Equal(intPoints, strXls.Length)
+        For j As Integer = 0 To intPoints - 1 Step 37
+            Dim c() As String = strCsv(5 + j).Split(","c)
+            Dim t() As String = strTxt(j).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim x() As String = strXls(j).Split(vbTab(0))
+            Assert.Equal("0.0", c(2))
+            Assert.Equal(Val(c(0)), Val(t(0)), 5) : Assert.Equal(Val(c(1)), Val(t(1)), 5)
+            Assert.Equal(Val(c(0)), Val(x(0)), 5) : Assert.Equal(Val(c(1)), Val(x(1)), 5)
+        Next
+        Assert.Equal(5, m_colMessages.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SetCustomInfoAddsAPropertyOnceAndOverwritesItAfterwards()
+        Dim objDoc As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
+        CadRoutines.SetCustomInfo(objDoc, "Face Width", "str", "1.000in", 0, "New")
+        CadRoutines.SetCustomInfo(objDoc, "Face Width", "str", "1.500in", 0, "UPDATE")
+        CadRoutines.SetCustomInfo(objDoc, "Teeth", "num", "", 18, "NEW")
+        CadRoutines.SetCustomInfo(objDoc, "Crowned", "bln", "yes", 0, "NEW")
+        CadRoutines.SetCustomInfo(objDoc, "Hub", "bln", "", 0, "NEW")
+        CadRoutines.SetCustomInfo(objDoc, "Saved", "str", "x", 0, "Save")
+        Dim strText As String = Saved(objDoc, "Props.ipt")
+        Assert.Equal(1, Regex.Matches(strText, " Face Width=").Count)
+        Assert.Equal("1.500in", Prop(strText, "Face Width"))
+        Assert.Equal("18", Prop(strText, "Teeth"))
+        Assert.Equal("True", Prop(strText, "Crowned"))
+        Assert.Equal("False", Prop(strText, "Hub"))
+        Assert.DoesNotContain(" Saved=", strText)
+    End Sub
+
+    <Fact>
+    Public Sub TheSpurAnnotationGoesIntoTheActiveDrawingAsANoteAndOnlyThere()
+        Dim objPart As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
+        CadRoutines.InsertAnnotations(True, DefaultGTX.objSpurGear1, False, False)
+        Assert.Contains("not a drawing", String.Join(" | ", m_colMessages))
+        Assert.DoesNotContain("note ", Saved(objPart, "NoNote.ipt"))
+        Dim objDrg As Inventor.DrawingDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kDrawingDocumentObject)
+        CadRoutines.InsertAnnotations(True, DefaultGTX.objSpurGear1, False, False)
+        Dim strNotes() As String = Saved(objDrg, "Note.idw").Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("note ")).ToArray
+        Assert.Single(strNotes)
+        ' One line per field, each naming the part's property that holds its value.
+        Assert.Matches("Number of Teeth: +""Number of Teeth""", strNotes(0))
+        Assert.Matches("Pitch Diameter: +""Pitch Diameter""", strNotes(0))
+    End Sub
+
+    <Fact>
+    Public Sub ThePinionDxfHoldsTheBoreAndEveryToothBetweenRootAndTipCircles()
+        DefaultGTX.tabDalnoNexSelectedIndex = 0
+        m_strSaveAs = Path.Combine(m_strDir, "Pinion.dxf")
+        m_colAnswers.Enqueue("No")
+        DefaultGTX.objDraviRix.subCreateDXF()
+        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, "Pinion.dxf"))
+        Assert.Equal({" 0", "SECTION", " 2", "ENTITIES"}, strLines.Take(4).ToArray)
+        Assert.Equal({" 0", "ENDSEC", " 0", "EOF"}, strLines.Where(Function(l) l <> "").Reverse.Take(4).Reverse.ToArray)
+        ' Entities as group code / value pairs.
+        Dim colEntities As New List(Of Dictionary(Of String, String))
+        For j As Integer = 4 To strLines.Length - 2 Step 2
+            Dim strCode As String = strLines(j).Trim, strValue As String = strLines(j + 1).Trim
+            If strCode = "0" Then
+                colEntities.Add(New Dictionary(Of String, String) From {{"0", strValue}})
+            ElseIf colEntities.Count > 0 AndAlso Not colEntities(colEntities.Count - 1).ContainsKey(strCode) Then
+                colEntities(colEntities.Count - 1)(strCode) = strValue
+            End If
+        Next
+        ' The 0.5 in bore about the axis.
+        Dim objBore = colEntities.Single(Function(e) e("0") = "CIRCLE")
+        Assert.Equal("Bore", objBore("8"))
+        Assert.Equal(0.25, Val(objBore("40")), 9)
+        ' 18 equal teeth; every flank point between the root (1.55 in) and tip (2.0 in) circles.
+        Dim colTooth = colEntities.Where(Function(e) e.ContainsKey("8") AndAlso e("8") = "Tooth").ToList
+        Assert.NotEmpty(colTooth)
+        Assert.Equal(0, colTooth.Count Mod 18)
+        For Each e In colTooth.Where(Function(t) t("0") = "ARC")
+            For Each strAngle As String In {"50", "51"}
+                Dim a As Double = Val(e(strAngle)) * Math.PI / 180
+                Dim x As Double = Val(e("10")) + Val(e("40")) * Math.Cos(a), y As Double = Val(e("20")) + Val(e("40")) * Math.Sin(a)
+                Dim r As Double = Math.Sqrt(x * x + y * y)
+                Assert.InRange(r, 0.775 - 0.0001, 1.0 + 0.0001)
+            Next
+        Next
+        Assert.Contains("was created", String.Join(" | ", m_colMessages))
+    End Sub
+End Class
