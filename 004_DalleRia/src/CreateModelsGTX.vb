@@ -577,7 +577,7 @@ Module CreateModelsGTX
             If Not TypeOf objC Is PlanetCarrier Then
                 If objApp Is Nothing Then
                     Try
-                        objApp = GetObject(, "Inventor.application")
+                        objApp = GetCAD()
                         objApp.Visible = True
                     Catch
 

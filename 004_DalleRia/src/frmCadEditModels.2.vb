@@ -357,7 +357,6 @@ Partial Public Class frmCadEditModels
         srtTS = mySketchTooth.SketchSplines
         mySAr = mySketchTooth.SketchArcs
         mySL = mySketchTooth.SketchLines
-        mySpline = srtTS.Item(1)
 
         ' first try to make sure that we at least have a spline and an arc
         If srtTS.Count = 1 And mySAr.Count = intArcCheck And mySL.Count = intLineCheck Then
@@ -365,6 +364,7 @@ Partial Public Class frmCadEditModels
             UpdateSketchWithSpline = "The tooth sketch does not contains the original entities or they are invalid.  The tooth sketch will not be rebuilt."
             Exit Function
         End If
+        mySpline = srtTS.Item(1)
 
         '  first we should defer the updates
         mySketchTooth.DeferUpdates = True

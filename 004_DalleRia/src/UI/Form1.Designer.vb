@@ -42,6 +42,15 @@ Partial Class Form1
     Friend WithEvents mnuToolsSaveDefaultAnnotation As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDalnoNexPRO As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPROEditCADModels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsInventorAnnotations As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsInventorPlanetNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsInventorGearNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsInventorSplineNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSolidWorksPlanetNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSolidWorksGearNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSolidWorksSplineNote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSolidWorksDXFTeeth As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPROEditCADModelsRevised As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPROShowAlertReadout As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPROToolsCreateDXFFile As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
@@ -79,6 +88,15 @@ Partial Class Form1
         Me.mnuToolsSaveDefaultAnnotation = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDalnoNexPRO = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPROEditCADModels = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsInventorAnnotations = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsInventorPlanetNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsInventorGearNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsInventorSplineNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsSolidWorksPlanetNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsSolidWorksGearNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsSolidWorksSplineNote = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsSolidWorksDXFTeeth = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPROEditCADModelsRevised = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPROShowAlertReadout = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPROToolsCreateDXFFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem()
@@ -110,7 +128,7 @@ Partial Class Form1
         Me.mnuFileExit.Text = "E&xit"
         Me.mnuTools.Name = "mnuTools"
         Me.mnuTools.Text = "&Tools"
-        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, Me.mnuToolsAddendumModification, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
+        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, Me.mnuToolsAddendumModification, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsInventorAnnotations, Me.mnuToolsInventorPlanetNote, Me.mnuToolsInventorGearNote, Me.mnuToolsInventorSplineNote, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, Me.mnuToolsSolidWorksPlanetNote, Me.mnuToolsSolidWorksGearNote, Me.mnuToolsSolidWorksSplineNote, Me.mnuToolsSolidWorksDXFTeeth, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
         Me.mnuToolsSizing.Name = "mnuToolsSizing"
         Me.mnuToolsSizing.Text = "Spur/Helical &Sizing..."
         Me.mnuToolsAddendumModification.Name = "mnuToolsAddendumModification"
@@ -143,9 +161,27 @@ Partial Class Form1
         Me.mnuToolsSaveDefaultAnnotation.Text = "Save default annotations"
         Me.mnuDalnoNexPRO.Name = "mnuDalnoNexPRO"
         Me.mnuDalnoNexPRO.Text = "&PRO"
-        Me.mnuDalnoNexPRO.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPROEditCADModels, Me.mnuPROShowAlertReadout, Me.mnuPROToolsCreateDXFFile})
+        Me.mnuDalnoNexPRO.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPROEditCADModels, Me.mnuPROEditCADModelsRevised, Me.mnuPROShowAlertReadout, Me.mnuPROToolsCreateDXFFile})
         Me.mnuPROEditCADModels.Name = "mnuPROEditCADModels"
         Me.mnuPROEditCADModels.Text = "Edit CAD models..."
+        Me.mnuToolsInventorAnnotations.Name = "mnuToolsInventorAnnotations"
+        Me.mnuToolsInventorAnnotations.Text = "Inventor: insert annotations"
+        Me.mnuToolsInventorPlanetNote.Name = "mnuToolsInventorPlanetNote"
+        Me.mnuToolsInventorPlanetNote.Text = "Inventor: planet assembly note"
+        Me.mnuToolsInventorGearNote.Name = "mnuToolsInventorGearNote"
+        Me.mnuToolsInventorGearNote.Text = "Inventor: gear assembly note"
+        Me.mnuToolsInventorSplineNote.Name = "mnuToolsInventorSplineNote"
+        Me.mnuToolsInventorSplineNote.Text = "Inventor: spline assembly note"
+        Me.mnuToolsSolidWorksPlanetNote.Name = "mnuToolsSolidWorksPlanetNote"
+        Me.mnuToolsSolidWorksPlanetNote.Text = "SolidWorks: planet assembly note"
+        Me.mnuToolsSolidWorksGearNote.Name = "mnuToolsSolidWorksGearNote"
+        Me.mnuToolsSolidWorksGearNote.Text = "SolidWorks: gear assembly note"
+        Me.mnuToolsSolidWorksSplineNote.Name = "mnuToolsSolidWorksSplineNote"
+        Me.mnuToolsSolidWorksSplineNote.Text = "SolidWorks: spline assembly note"
+        Me.mnuToolsSolidWorksDXFTeeth.Name = "mnuToolsSolidWorksDXFTeeth"
+        Me.mnuToolsSolidWorksDXFTeeth.Text = "SolidWorks: DXF file of the teeth..."
+        Me.mnuPROEditCADModelsRevised.Name = "mnuPROEditCADModelsRevised"
+        Me.mnuPROEditCADModelsRevised.Text = "Edit CAD model (revised values)..."
         Me.mnuPROShowAlertReadout.Name = "mnuPROShowAlertReadout"
         Me.mnuPROShowAlertReadout.Text = "Show alert readout"
         Me.mnuPROToolsCreateDXFFile.Name = "mnuPROToolsCreateDXFFile"

@@ -723,6 +723,45 @@ Public Class Form1
         Default1.objEditComp.Show()
     End Sub
 
+    Private Sub mnuPROEditCADModelsRevised_Click(sender As Object, e As EventArgs) Handles mnuPROEditCADModelsRevised.Click
+        Dim f As New frmCadEditModelsGTX
+        If f.LoadActivePart() Then f.Show() Else f.Dispose()
+    End Sub
+
+    Private Sub mnuToolsInventorAnnotations_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorAnnotations.Click
+        If objActiveComponent Is Nothing Then Exit Sub
+        CadRoutines.InsertAnnotations(False, objActiveComponent, TypeOf objActiveComponent Is Spur AndAlso objActiveComponent.dblHelicalAngle > 0.0002, False)
+    End Sub
+
+    Private Sub mnuToolsInventorPlanetNote_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorPlanetNote.Click
+        CadRoutines.InsertAnnotationsPlanetAssemblyNote(False)
+    End Sub
+
+    Private Sub mnuToolsInventorGearNote_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorGearNote.Click
+        CadRoutines.InsertAnnotationsGearAssemblyNote(False)
+    End Sub
+
+    Private Sub mnuToolsInventorSplineNote_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorSplineNote.Click
+        CadRoutines.InsertAnnotationsSplineAssembly(False)
+    End Sub
+
+    Private Sub mnuToolsSolidWorksPlanetNote_Click(sender As Object, e As EventArgs) Handles mnuToolsSolidWorksPlanetNote.Click
+        DraviRix.CadRoutines.InsertAnnotationsPlanetAssemblyNote(False)
+    End Sub
+
+    Private Sub mnuToolsSolidWorksGearNote_Click(sender As Object, e As EventArgs) Handles mnuToolsSolidWorksGearNote.Click
+        DraviRix.CadRoutines.InsertAnnotationsGearAssemblyNote(False)
+    End Sub
+
+    Private Sub mnuToolsSolidWorksSplineNote_Click(sender As Object, e As EventArgs) Handles mnuToolsSolidWorksSplineNote.Click
+        DraviRix.CadRoutines.InsertAnnotationsSplineAssembly(False)
+    End Sub
+
+    Private Sub mnuToolsSolidWorksDXFTeeth_Click(sender As Object, e As EventArgs) Handles mnuToolsSolidWorksDXFTeeth.Click
+        If objActiveComponent Is Nothing Then Exit Sub
+        DraviRix.CadRoutines.DrawDXFTeeth(objActiveComponent.PartCAD(objActivePosition, True).SketchExtrudeTooth.SketchCI, objActiveComponent.intNumberOfTeeth, objActiveComponent.Units)
+    End Sub
+
     Private Sub mnuPROShowAlertReadout_Click(sender As Object, e As EventArgs) Handles mnuPROShowAlertReadout.Click
         objOptions.Show_Assembly_Readout = mnuPROShowAlertReadout.Checked
         frmDalnoNex.picScreen.Refresh()
@@ -744,6 +783,8 @@ Public Class Form1
 
     Private Sub mnuDalnoNexPRO_DropDownOpening(sender As Object, e As EventArgs) Handles mnuDalnoNexPRO.DropDownOpening
         mnuPROShowAlertReadout.Checked = objOptions.Show_Assembly_Readout
+        mnuPROEditCADModelsRevised.Visible = mnuPROEditCADModels.Visible
+        mnuPROEditCADModelsRevised.Enabled = mnuPROEditCADModels.Enabled
     End Sub
 
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
