@@ -325,4 +325,96 @@ Public Class InventorJobTests
         Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
     End Sub
+    ''' <summary>
+    ''' CreateAll behind its licence check, for a default pair: each part made and saved, the
+    ''' assembly started in the units of colGears(2) (the component CreateAll takes them from) and
+    ''' saved, each part placed at its position × the CAD scaling and freed, then the mates CreateAll
+    ''' adds (given the assembly, the scaling and the assembly name); the assembly saved and read back.
+    ''' </summary>
+    Private Function AssemblyText(ByVal objAssy As AssemblyGTX, ByVal AddMates As Action(Of Object, Double, String)) As String
+        Dim objActive As AssemblyGTX = Default1.objAssemblyDraviRix
+        Dim strAssyTemplate As String = Default1.objOptions.strTemplateFileAssembly
+        Dim strAssyName As String = objAssy.strFullAssyName
+        Try
+            Default1.objAssemblyDraviRix = objAssy
+            Default1.objOptions.strTemplateFileAssembly = Path.Combine(m_strDir, "Standard.iam")
+            File.WriteAllText(Default1.objOptions.strTemplateFileAssembly, "")
+            Default1.RecalculateALL()
+            For Each ap As AssyPosition In objAssy.colAssyPositions
+                Assert.True(CadRoutines.CreatePartInCad(ap.objComponent, ap, Path.Combine(m_strDir, ap.objComponent.strName & ".ipt"), 0))
+            Next
+            Dim objC As Object = Default1.colGears(2)
+            Dim objCadAssy As Object = CadRoutines.StartNewAssembly(m_objCad, objC.LengthUnits.ToString)
+            CadRoutines.SaveCadAssembly(objCadAssy, Path.Combine(m_strDir, strAssyName))
+            Dim f As Double = CadRoutines.GetCadScaling(objC)
+            For Each ap As AssyPosition In objAssy.colAssyPositions
+                Dim strName As String = ap.objComponent.strName
+                CadRoutines.AddComponentToAssembly(m_objCad, objCadAssy, Path.Combine(m_strDir, strName & ".ipt"), strName,
+                                                   ap.dblX * f, ap.dblY * f, ap.dblZ * f, ap.sngMateCompensateAngle, "Z"c)
+                CadRoutines.UnfixPartCad(objCadAssy, strName & "-1@" & strAssyName)
+            Next
+            AddMates(objCadAssy, f, strAssyName)
+            Assert.True(CadRoutines.SaveCadAssembly(objCadAssy, Path.Combine(m_strDir, strAssyName)))
+            Return File.ReadAllText(Path.Combine(m_strDir, strAssyName & ".iam"))
+        Finally
+            Default1.objOptions.strTemplateFileAssembly = strAssyTemplate
+            Default1.objAssemblyDraviRix = objActive
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub TheSpurPairIsPlacedAtItsCentreDistanceAndGearMatedByItsToothRatio()
+        Dim ap1 As AssyPosition = DefaultGTX.objAPSpurGear1, ap2 As AssyPosition = DefaultGTX.objAPSpurGear2
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2
+        ' The pinion has no partner (MateType.None); the gear is gear-mated to it.
+        Dim strText As String = AssemblyText(DefaultGTX.objSpurAssy,
+            Sub(objCadAssy, f, strAssyName)
+                CadRoutines.AddCadNoneMate(objCadAssy, ap1.dblZ * f, g1.strName, ap1.intInstance.ToString)
+                CadRoutines.AddCadGearMates(objCadAssy, g2.intNumberOfTeeth, g1.intNumberOfTeeth, ap2.dblX * f, ap2.dblY * f, (ap1.dblZ - ap2.dblZ) * f,
+                                            ap2.sngMateCompensateAngle, g2.strName, ap2.intInstance, g1.strName, ap1.intInstance, "", strAssyName)
+            End Sub)
+        ' Centre distance (18 + 28) / (2 · 10) = 2.3 in = 5.842 cm; the program's X is the
+        ' assembly's -Z. Both parts free (not grounded).
+        Assert.Contains("units kInchLengthUnits ", strText)
+        Assert.Matches("occurrence SpurGear1:1 file=\S+SpurGear1\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,0\]\r\n", strText)
+        Assert.Matches("occurrence SpurGear2:1 file=\S+SpurGear2\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,-5\.842\]\r\n", strText)
+        ' Pinion: face on the front plane, axis on the origin line. Gear: axis 2.3 in off, faces
+        ' flush, and the pinion turns 28/18 turns the other way per turn of the gear.
+        For Each strConstraint As String In {"flush YZ Plane to SpurGear1:1/YZ Plane offset=0", "mate SpurGear1:1/X Axis to XZ Plane offset=0",
+                                             "mate SpurGear1:1/X Axis to XY Plane offset=0", "mate SpurGear2:1/X Axis to XZ Plane offset=0",
+                                             "mate SpurGear2:1/X Axis to XY Plane offset=-?5\.842", "flush SpurGear2:1/YZ Plane to SpurGear1:1/YZ Plane offset=0",
+                                             "rotate-rotate SpurGear2:1/X Axis to SpurGear1:1/X Axis ratio=1\.5555\d* reverse"}
+            Assert.Matches("constraint \S+ " & strConstraint & "\r\n", strText)
+        Next
+        Assert.Equal(7, Regex.Matches(strText, "constraint ").Count)
+        Assert.Equal("", String.Join(" | ", m_colMessages))
+    End Sub
+
+    <Fact>
+    Public Sub TheSplineIsShaftMatedInItsHubHalfAToothPitchRound()
+        Dim apE As AssyPosition = DefaultGTX.objAPSplineEXT, apI As AssyPosition = DefaultGTX.objAPSplineINT
+        Dim sE As SplineExternal = DefaultGTX.objSplineEXT, sI As SplineInternal = DefaultGTX.objSplineINT
+        ' The hub's tooth space is closed only when teeth are defined with composites.
+        Dim enmCreation As Options.enmToothCreation = Default1.objOptions.Tooth_Creation
+        Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Defined_With_Composites
+        ' The shaft has no partner and goes to the origin; the hub is shaft-mated to it.
+        Dim strText As String = AssemblyText(DefaultGTX.objSplineAssy,
+            Sub(objCadAssy, f, strAssyName)
+                CadRoutines.AddCadMateToOrigin(objCadAssy, Nothing, sE.strName, apE.intInstance.ToString, apE.dblZ * f)
+                CadRoutines.AddCadSplineMate(objCadAssy, sI.intNumberOfTeeth, sI.intNumberOfTeeth, apI.dblCenterDistanceActual * f, apI.dblZ * f,
+                                             sI.strName, "-" & apI.intInstance.ToString & "@" & strAssyName, sE.strName, "-1@" & strAssyName)
+            End Sub)
+        Default1.objOptions.Tooth_Creation = enmCreation
+        Assert.Matches("occurrence SplineEXT:1 file=\S+SplineEXT\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,0\]\r\n", strText)
+        Assert.Matches("occurrence SplineINT:1 file=\S+SplineINT\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,0\]\r\n", strText)
+        ' One axis, faces flush, the hub turned π / 20 = 0.15707963 rad so its spaces take the
+        ' shaft's teeth.
+        For Each strConstraint As String In {"mate SplineEXT:1/X Axis to Center Point offset=0", "flush YZ Plane to SplineEXT:1/YZ Plane offset=0",
+                                             "mate SplineINT:1/X Axis to SplineEXT:1/X Axis offset=0", "flush SplineINT:1/YZ Plane to SplineEXT:1/YZ Plane offset=0",
+                                             "angle SplineINT:1/XY Plane to SplineEXT:1/XY Plane angle=0\.1570796\d*"}
+            Assert.Matches("constraint \S+ " & strConstraint & "\r\n", strText)
+        Next
+        Assert.Equal(5, Regex.Matches(strText, "constraint ").Count)
+        Assert.Equal("", String.Join(" | ", m_colMessages))
+    End Sub
 End Class
