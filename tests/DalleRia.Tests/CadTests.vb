@@ -3,7 +3,6 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
-Imports Microsoft.VisualBasic.ApplicationServices
 Imports Xunit
 Imports DalleRia
 Imports DraviRixSE
@@ -20,34 +19,18 @@ Public Class CadTests
 
     Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "tcad" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Private ReadOnly m_strTemplate As String = Default1.objOptions.strTemplateFilePart
-    Private ReadOnly m_colMessages As New List(Of String)
-    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+    Private ReadOnly m_objMessages As New MessageBoxCatcher
+    Private ReadOnly m_colMessages As List(Of String) = m_objMessages.Texts
 
     Public Sub New()
         If DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DefaultGTX.CreateAssemblies()
-        ' GetCAD compares the host's release with My.Application.Info, which would otherwise
-        ' describe the test runner rather than DalleRia.exe.
-        Dim app As ApplicationBase = DalleRia.My.MyProject.Application
-        For Each fi As FieldInfo In GetType(ApplicationBase).GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
-            If fi.FieldType Is GetType(AssemblyInfo) Then fi.SetValue(app, New AssemblyInfo(GetType(frmDalnoNex).Assembly))
-        Next
         Directory.CreateDirectory(m_strDir)
-        m_tmrMessages.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_tmrMessages.Dispose()
+        m_objMessages.Dispose()
         Default1.objOptions.strTemplateFilePart = m_strTemplate
         Directory.Delete(m_strDir, True)
-    End Sub
-
-    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name <> "MessageBoxForm" Then Continue For
-            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-            m_colMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
-            f.Close()
-        Next
     End Sub
 
     ''' <summary>Start and end point (x, y) of a sketch entity, in the order it runs.</summary>

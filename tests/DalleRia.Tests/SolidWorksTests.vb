@@ -15,32 +15,21 @@ Public Class SolidWorksTests
     Implements IDisposable
 
     Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "swtest" & Guid.NewGuid().ToString("N").Substring(0, 8))
-    Private ReadOnly m_colMessages As New List(Of String)
-    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+    Private ReadOnly m_objMessages As New MessageBoxCatcher
+    Private ReadOnly m_colMessages As List(Of String) = m_objMessages.Texts
 
     Public Sub New()
         If DalleRia.DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DalleRia.DefaultGTX.CreateAssemblies()
         Directory.CreateDirectory(m_strDir)
-        m_tmrMessages.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_tmrMessages.Dispose()
+        m_objMessages.Dispose()
         With DalleRia.DefaultGTX.objSpurAssy
             .strFullAssyName = "SpurAssembly01"
             .strAssyPath = ""
         End With
         Directory.Delete(m_strDir, True)
-    End Sub
-
-    ''' <summary>Closes an open message box (they run their own message loop), keeping its text.</summary>
-    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f.GetType().Name <> "MessageBoxForm" Then Continue For
-            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-            m_colMessages.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
-            f.Close()
-        Next
     End Sub
 
     ''' <summary>Makes objC the active component as the input window does, and opens the dialog (not shown).</summary>

@@ -203,3 +203,28 @@ Public Class StartTests
         End Try
     End Sub
 End Class
+
+''' <summary>Closes the message boxes a job opens (each runs its own loop) and keeps their texts, so a test fails instead of waiting.</summary>
+Public Class MessageBoxCatcher
+    Implements IDisposable
+
+    Public ReadOnly Texts As New List(Of String)
+    Private WithEvents m_tmrMessages As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        m_tmrMessages.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tmrMessages.Dispose()
+    End Sub
+
+    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tmrMessages.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name <> "MessageBoxForm" Then Continue For
+            Dim fi As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            Texts.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+            f.Close()
+        Next
+    End Sub
+End Class
