@@ -110,6 +110,27 @@ Public Class CadTests
         Assert.Equal("", String.Join(" | ", m_colMessages))
     End Sub
 
+    <Fact>
+    Public Sub EveryDefaultComponentMakesItsPartInInventor()
+        Default1.objOptions.strTemplateFilePart = Path.Combine(m_strDir, "Standard.ipt")
+        File.WriteAllText(Default1.objOptions.strTemplateFilePart, "")
+        For Each objAssy As AssemblyGTX In {DefaultGTX.objSpurAssy, DefaultGTX.objBevelAssy, DefaultGTX.objWormAssy, DefaultGTX.objSplineAssy, DefaultGTX.objSprocketAssy,
+                                             DefaultGTX.objCycloidalAssy, DefaultGTX.objEllipticalAssy, DefaultGTX.objGearBeltAssy, DefaultGTX.objPulleyAssy}
+            For Each ap As AssyPosition In objAssy.colAssyPositions
+                Dim c As Object = ap.objComponent
+                Dim strFile As String = Path.Combine(m_strDir, c.strName & ".ipt")
+                ' The internal spline's tooth space is closed only when teeth are defined with composites.
+                Dim enmCreation As Options.enmToothCreation = Default1.objOptions.Tooth_Creation
+                If TypeOf c Is SplineInternal Then Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Defined_With_Composites
+                Dim blnMade As Boolean = CadRoutines.CreatePartInCad(c, ap, strFile, 0)
+                Default1.objOptions.Tooth_Creation = enmCreation
+                Assert.True(blnMade, CStr(c.strName))
+                Assert.Matches("feature \S+ (revolve|extrude) ", File.ReadAllText(strFile))
+                Assert.Equal(c.strName & ": ", c.strName & ": " & String.Join(" | ", m_colMessages))
+            Next
+        Next
+    End Sub
+
     ''' <summary>Tooth spaces seen on the outside circle (radius r px about cx, cy): runs of at least 3 degrees without the colour.</summary>
     Private Shared Function Spaces(ByVal bmp As Bitmap, ByVal cx As Double, ByVal cy As Double, ByVal r As Double, ByVal clr As Color) As Integer
         Dim blnInk(719) As Boolean
