@@ -539,9 +539,7 @@ Public Class Form1
         If assy.colAssyComponents.Count = 0 Then Exit Sub
 
         Dim intTab As Short = TakeOverAssembly(assy)
-        For Each c As Object In assy.colAssyComponents
-            If Not colGears.Contains(c) Then colGears.Add(c)
-        Next
+        frmDalnoNex.colGearsRedo()
         m_strAssyFile = strFile
         assy.strAssyPath = Path.GetDirectoryName(strFile)
         assy.strFullAssyName = strFile
