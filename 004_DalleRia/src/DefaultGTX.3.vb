@@ -12,8 +12,6 @@ Partial Module DefaultGTX
         Dim Posn As Integer
         Dim FN As String
 
-        blnOpeningFile = True
-
         Posn = InStrRev(myFileName, "\")
         ' Strips the folder and the last four characters. For "C:\p\pair.gtx", Posn is 5 and the
         ' length is 13 - 5 - 4 = 4, so FN is "pair".
@@ -41,6 +39,7 @@ Partial Module DefaultGTX
             If InStr(mySplit(2), "Spur/Helical") Then
                 Dim myCollection As Collection
 
+                blnOpeningFile = True
                 myCollection = OpenLegacyDalnoNexSpur(mySplit, FN)
 
                 ' A Collection indexes from 1. The first item is named as the pinion and the
@@ -57,6 +56,12 @@ Partial Module DefaultGTX
                     objSpurGear2.Part_Color = Color.DarkBlue
                 End If
                 frmDalnoNex.colGearsRedo()
+                ' The spur assembly and its positions take the imported pair in place of the old one.
+                objSpurAssy.colAssyComponents.Clear()
+                objSpurAssy.colAssyComponents.Add(objSpurGear1)
+                objSpurAssy.colAssyComponents.Add(objSpurGear2)
+                objAPSpurGear1.strComponentName = objSpurGear1.strName
+                objAPSpurGear2.strComponentName = objSpurGear2.strName
 
                 tabDalnoNexSelectedIndex = 0
                 UpdateTABs()
