@@ -382,7 +382,7 @@ Partial Public Class Spur
             Return m_intNumberOfTeeth
         End Get
         Set(ByVal value As Integer)
-            If blnLocked Or value < 1 Then Exit Property
+            If blnLocked Or value < 1 Or value > Default1.objOptions.intMaxNumTeeth Then Exit Property
             m_intNumberOfTeeth = value
             Changed()
         End Set
