@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
@@ -200,6 +201,84 @@ Public Class StartTests
         Finally
             DefaultGTX.objSpurAssy.PlanetMode = oldMode
             DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+
+    ''' <summary>Puts the default spur pair back in its slots after a job replaced it.</summary>
+    Private Sub RestoreSpurPair(ByVal keep() As Object)
+        DefaultGTX.objSpurAssy = keep(0) : DefaultGTX.objSpurGear1 = keep(1) : DefaultGTX.objSpurGear2 = keep(2)
+        DefaultGTX.objAPSpurGear1 = keep(3) : DefaultGTX.objAPSpurGear2 = keep(4)
+        DefaultGTX.objSpurGear1.intNumberOfTeeth = 18
+        DefaultGTX.objSpurAssy.colAssyComponents.Clear()
+        DefaultGTX.objSpurAssy.colAssyComponents.Add(keep(1)) : DefaultGTX.objSpurAssy.colAssyComponents.Add(keep(2))
+        DefaultGTX.objAPSpurGear1.strComponentName = "SpurGear1" : DefaultGTX.objAPSpurGear2.strComponentName = "SpurGear2"
+        DefaultGTX.objDraviRix.colGearsRedo()
+        Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+        DefaultGTX.tabDalnoNexSelectedIndex = DefaultGTX.iSpur
+        Main.ResetValuesAll()
+        DefaultGTX.objDraviRix.EnableDalnoNex(False)
+    End Sub
+
+    <Fact>
+    Public Sub OpenShowsAndSavesTheSavedDesign()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaOpen.gtx")
+        Dim keep() As Object = {DefaultGTX.objSpurAssy, DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear1, DefaultGTX.objAPSpurGear2}
+        Dim save As MethodInfo = GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance)
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            DefaultGTX.objSpurGear1.Number_of_teeth = "22"
+            save.Invoke(Main, New Object() {strFile})           ' what File > Save As writes
+            DefaultGTX.objSpurGear1.Number_of_teeth = "19"
+            Main.OpenAssembly(strFile)
+
+            ' the saved 22 : 28 pair is the active design, on the input window and on the screen at (22 + 28) / 2P
+            Assert.NotSame(keep(1), DefaultGTX.objSpurGear1)
+            Assert.Same(DefaultGTX.objSpurAssy, Default1.objAssemblyDraviRix)
+            Assert.Same(DefaultGTX.objSpurGear1, Default1.objActiveComponent)
+            Assert.Equal("22", Module1.txtSpurNumberOfTeethp.strValue)
+            Assert.Equal("28", Module1.txtSpurNumberOfTeethg.strValue)
+            Assert.Same(DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear2.objComponent)
+            Assert.Equal(50 / 20, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)
+            ' File > Save writes it, not the 19-tooth pinion it replaced
+            Main.mnuFileSave.PerformClick()
+            Main.OpenAssembly(strFile)
+            Assert.Equal(22, DefaultGTX.objSpurGear1.intNumberOfTeeth)
+            Assert.Equal(28, DefaultGTX.objSpurGear2.intNumberOfTeeth)
+        Finally
+            RestoreSpurPair(keep)
+            File.Delete(strFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LegacySpurFileBecomesTheSpurPair()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaLegacy.txt")
+        Dim keep() As Object = {DefaultGTX.objSpurAssy, DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear1, DefaultGTX.objAPSpurGear2}
+        Try
+            ' name and value a line, "mg" for the mating gear, the product type on the third line
+            File.WriteAllLines(strFile, {"DalnoNex Version" & vbTab & "2.1", "Name" & vbTab & "pair", "ProductType" & vbTab & "Spur/Helical",
+                                         "Number of Teeth" & vbTab & "21", "mgNumber of Teeth" & vbTab & "40", "Normal Diametral Pitch" & vbTab & "8"})
+            Assert.True(DefaultGTX.OpenDalnoNexFile(strFile))
+            Assert.Equal(21, DefaultGTX.objSpurGear1.intNumberOfTeeth)
+            Assert.Equal(40, DefaultGTX.objSpurGear2.intNumberOfTeeth)
+            ' the pair Save writes and the screen draws, at (21 + 40) / 2P
+            Assert.Same(DefaultGTX.objSpurGear1, DefaultGTX.objSpurAssy.colAssyComponents(1))
+            Assert.Same(DefaultGTX.objSpurGear2, DefaultGTX.objSpurAssy.colAssyComponents(2))
+            Assert.Same(DefaultGTX.objSpurGear1, DefaultGTX.objAPSpurGear1.objComponent)
+            Assert.Same(DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear2.objComponent)
+            Assert.Equal(61 / 16, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)
+            Assert.False(DefaultGTX.blnOpeningFile)
+
+            ' a file of another product stops with a message and leaves the screen updating
+            File.WriteAllLines(strFile, {"DalnoNex Version" & vbTab & "2.1", "Name" & vbTab & "chain", "ProductType" & vbTab & "Sprocket"})
+            Using mb As New MessageBoxCatcher
+                Assert.False(DefaultGTX.OpenDalnoNexFile(strFile))
+                Assert.Equal({"Only spur gear files can be converted."}, mb.Texts)
+            End Using
+            Assert.False(DefaultGTX.blnOpeningFile)
+        Finally
+            RestoreSpurPair(keep)
+            File.Delete(strFile)
         End Try
     End Sub
 End Class
