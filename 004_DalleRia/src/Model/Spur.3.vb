@@ -300,11 +300,15 @@ Partial Public Class Spur
 
 #Region " d Tooth Geometry "
 
-    <Category("d Tooth Geometry"), PropertyOrder(300), Description("Reference (pitch) diameter.")>
-    Public ReadOnly Property Diameter_Pitch() As String
+    <Category("d Tooth Geometry"), PropertyOrder(300), Description("Reference (pitch) diameter. Typed only with Free_Form: the tooth count stays, the diametral pitch follows.")>
+    Public Property Diameter_Pitch() As String
         Get
             Return FmtL(dblPitchDiameter)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 Then dblDiametralPitch = intNumberOfTeeth / v * Inch
+        End Set
     End Property
 
     <Category("d Tooth Geometry"), PropertyOrder(301), Description("Pitch diameter of the virtual spur gear in the normal plane, d / cos²β.")>
@@ -475,18 +479,32 @@ Partial Public Class Spur
         End Set
     End Property
 
-    <Category("e Tooth Thickness"), PropertyOrder(401), Description("Normal circular tooth thickness at the pitch circle.")>
-    Public ReadOnly Property Tooth_Thickness_Normal() As String
+    <Category("e Tooth Thickness"), PropertyOrder(401), Description("Normal circular tooth thickness at the pitch circle. Typed only with Free_Form.")>
+    Public Property Tooth_Thickness_Normal() As String
         Get
             Return FmtL(dblToothThickness * CosBeta)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 Then
+                m_dblFFToothThickness = v / CosBeta
+                Changed()
+            End If
+        End Set
     End Property
 
-    <Category("e Tooth Thickness"), PropertyOrder(402), Description("Smallest transverse tooth thickness (allowance and tolerance taken off).")>
-    Public ReadOnly Property Tooth_Thickness_Minimum() As String
+    <Category("e Tooth Thickness"), PropertyOrder(402), Description("Smallest transverse tooth thickness (allowance and tolerance taken off). Typed only with Free_Form.")>
+    Public Property Tooth_Thickness_Minimum() As String
         Get
             Return FmtL(dblToothThicknessMinimum)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 Then
+                m_dblFFToothThickness = v + dblToothThicknessTolerance
+                Changed()
+            End If
+        End Set
     End Property
 
     <Category("e Tooth Thickness"), PropertyOrder(403), Description("Tooth thickness on the tip circle (top land).")>
@@ -496,25 +514,46 @@ Partial Public Class Spur
         End Get
     End Property
 
-    <Category("e Tooth Thickness"), PropertyOrder(404), Description("Transverse space width at the pitch circle.")>
-    Public ReadOnly Property Space_Width() As String
+    <Category("e Tooth Thickness"), PropertyOrder(404), Description("Transverse space width at the pitch circle. Typed only with Free_Form.")>
+    Public Property Space_Width() As String
         Get
             Return FmtL(dblCirclePitch - dblToothThickness)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 AndAlso v < dblCirclePitch Then
+                m_dblFFToothThickness = dblCirclePitch - v
+                Changed()
+            End If
+        End Set
     End Property
 
-    <Category("e Tooth Thickness"), PropertyOrder(405), Description("Normal space width at the pitch circle.")>
-    Public ReadOnly Property Space_Width_Normal() As String
+    <Category("e Tooth Thickness"), PropertyOrder(405), Description("Normal space width at the pitch circle. Typed only with Free_Form.")>
+    Public Property Space_Width_Normal() As String
         Get
             Return FmtL((dblCirclePitch - dblToothThickness) * CosBeta)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 AndAlso v < dblCirclePitch * CosBeta Then
+                m_dblFFToothThickness = dblCirclePitch - v / CosBeta
+                Changed()
+            End If
+        End Set
     End Property
 
-    <Category("e Tooth Thickness"), PropertyOrder(406), Description("Largest transverse space width (minimum tooth thickness).")>
-    Public ReadOnly Property Space_Width_Maximum() As String
+    <Category("e Tooth Thickness"), PropertyOrder(406), Description("Largest transverse space width (minimum tooth thickness). Typed only with Free_Form.")>
+    Public Property Space_Width_Maximum() As String
         Get
             Return FmtL(dblCirclePitch - dblToothThicknessMinimum)
         End Get
+        Set(ByVal value As String)
+            Dim v As Double
+            If Gear_Standard = Standards.Free_Form AndAlso ParseL(value, v) AndAlso v > 0 AndAlso v < dblCirclePitch Then
+                m_dblFFToothThickness = dblCirclePitch - v + dblToothThicknessTolerance
+                Changed()
+            End If
+        End Set
     End Property
 
     <Category("e Tooth Thickness"), PropertyOrder(407), Description("Range between the largest and smallest tooth thickness.")>

@@ -181,6 +181,8 @@ Partial Public Class frmCadEditModels
             Dim strProperty As String
             Select Case kv.Key
                 Case "DalnoNex Version", "ProductType", "Name", "Units", "InternalID" : Continue For
+                ' The transverse Tooth Thickness carries it; read before the helix angle it would turn wrong.
+                Case "Tooth Thickness Normal" : Continue For
                 Case "Gear Type" : strProperty = "External_Internal_Rack"
                 Case "Normal Diametral Pitch" : strProperty = "Pitch_Diametral_Normal"
                 Case "Normal Pressure Angle" : strProperty = "Pressure_Angle_Normal"
