@@ -303,6 +303,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub mnuToolsCreateDataSheet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsCreateDataSheet.Click
+        ' The parent of the three data-sheet items: its drop-down opens by itself.
+    End Sub
+
     Private Sub mnuToolsDataExcellFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDataExcellFile.Click
         CreateDataFile(DataFileType.Excel)
     End Sub
@@ -313,6 +317,14 @@ Partial Public Class frmSizing
 
     Private Sub mnuToolsDataCSV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToolsDataCSV.Click
         CreateDataFile(DataFileType.CSV)
+    End Sub
+
+    Private Sub Label29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label29.Click
+
+    End Sub
+
+    Private Sub Label37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label37.Click
+
     End Sub
 
 End Class

@@ -22,12 +22,20 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtRPMp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtRPMp.TextChanged
+
+    End Sub
+
     Private Sub txtTorquep_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTorquep.KeyPress
         If e.KeyChar = Chr(13) Then
             mySpurSizingp.Torque = txtTorquep.Text
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtTorquep_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTorquep.TextChanged
+
     End Sub
 
     Private Sub txtHPp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtHPp.KeyPress
@@ -38,12 +46,20 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtHPp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtHPp.TextChanged
+
+    End Sub
+
     Private Sub txtW_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtW.KeyPress
         If e.KeyChar = Chr(13) Then
             mySpurSizingp.ToothLoad = txtW.Text
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtW_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtW.TextChanged
+
     End Sub
 
     Private Sub txtTensilePSIp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTensilePSIp.KeyPress
@@ -54,12 +70,20 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtTensilePSIp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTensilePSIp.TextChanged
+
+    End Sub
+
     Private Sub txtTensilePSIg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTensilePSIg.KeyPress
         If e.KeyChar = Chr(13) Then
             objSpurGear.Tensile_Strength_Ultimate_PSI = txtTensilePSIg.Text
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtTensilePSIg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTensilePSIg.TextChanged
+
     End Sub
 
     Private Sub txtSafePSIp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSafePSIp.KeyPress
@@ -70,12 +94,20 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtSafePSIp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSafePSIp.TextChanged
+
+    End Sub
+
     Private Sub txtSafePSIg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSafePSIg.KeyPress
         If e.KeyChar = Chr(13) Then
             objSpurGear.Safe_Bending_Strength_PSI = txtSafePSIg.Text
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtSafePSIg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSafePSIg.TextChanged
+
     End Sub
 
     Private Sub txtup_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtup.KeyPress
@@ -86,12 +118,20 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtup_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtup.TextChanged
+
+    End Sub
+
     Private Sub txtug_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtug.KeyPress
         If e.KeyChar = Chr(13) Then
             objSpurGear.Poissons_Ratio = txtug.Text
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtug_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtug.TextChanged
+
     End Sub
 
     Private Sub txtEp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtEp.KeyPress
@@ -105,6 +145,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtEp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEp.TextChanged
+
+    End Sub
+
     Private Sub txtEg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtEg.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -114,6 +158,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtEg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEg.TextChanged
+
     End Sub
 
     Private Sub txtPSIAllowable_sac_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPSIAllowable_sac.KeyPress
@@ -128,6 +176,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtPSIAllowable_sac_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPSIAllowable_sac.TextChanged
+
+    End Sub
+
     Private Sub txtKBp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKBp.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -137,6 +189,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtKBp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKBp.TextChanged
+
     End Sub
 
     Private Sub txtKBg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKBg.KeyPress
@@ -150,6 +206,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtKBg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKBg.TextChanged
+
+    End Sub
+
     Private Sub txtYNp_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtYNp.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -161,6 +221,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtYNp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtYNp.TextChanged
+
+    End Sub
+
     Private Sub txtYNg_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtYNg.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -170,6 +234,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtYNg_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtYNg.TextChanged
+
     End Sub
 
     Private Sub txtKo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKo.KeyPress
@@ -185,6 +253,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtKo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKo.TextChanged
+
+    End Sub
+
     Private Sub txtKv_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKv.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -195,6 +267,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtKv_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKv.TextChanged
+
     End Sub
 
     Private Sub txtKs_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKs.KeyPress
@@ -209,6 +285,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtKs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKs.TextChanged
+
+    End Sub
+
     Private Sub txtKm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKm.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -219,6 +299,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtKm_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKm.TextChanged
+
     End Sub
 
     Private Sub txtCf_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCf.KeyPress
@@ -233,6 +317,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtCf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCf.TextChanged
+
+    End Sub
+
     Private Sub txtZN_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtZN.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -243,6 +331,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtZN_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtZN.TextChanged
+
     End Sub
 
     Private Sub txtCH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCH.KeyPress
@@ -257,6 +349,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtCH_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCH.TextChanged
+
+    End Sub
+
     Private Sub txtSH_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSH.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -267,6 +363,10 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtSH_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSH.TextChanged
+
     End Sub
 
     Private Sub txtSF_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSF.KeyPress
@@ -281,6 +381,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtSF_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSF.TextChanged
+
+    End Sub
+
     Private Sub txtKT_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKT.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -293,6 +397,10 @@ Partial Public Class frmSizing
         End If
     End Sub
 
+    Private Sub txtKT_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKT.TextChanged
+
+    End Sub
+
     Private Sub txtKR_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtKR.KeyPress
         Dim y As Double
         If e.KeyChar = Chr(13) Then
@@ -303,6 +411,30 @@ Partial Public Class frmSizing
             RefreshSizing()
             e.Handled = True
         End If
+    End Sub
+
+    Private Sub txtKR_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtKR.TextChanged
+
+    End Sub
+
+    Private Sub txtI_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtI.TextChanged
+
+    End Sub
+
+    Private Sub txtLoadPAp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtLoadPAp.TextChanged
+
+    End Sub
+
+    Private Sub txtPSIActual_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPSIActual.TextChanged
+
+    End Sub
+
+    Private Sub txtPatp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPatp.TextChanged
+
+    End Sub
+
+    Private Sub txtstp_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtstp.TextChanged
+
     End Sub
 
 End Class

@@ -190,6 +190,57 @@ Public Class InventorJobTests
     End Sub
 
     <Fact>
+    Public Sub FreeFormValuesTypedInTheRevisedEditLandInTheRevisingSpur()
+        Dim p As Spur = DefaultGTX.objSpurGear1, enmStandard As Spur.Standards = p.Gear_Standard, strHelix As String = p.Helix_Angle
+        Dim f As New frmCadEditModelsGTX
+        Dim Enter = Sub(t As TextBox, strTyped As String)
+                        Assert.False(t.ReadOnly, t.Name)
+                        t.Text = strTyped
+                        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, New Object() {New KeyPressEventArgs(ChrW(13))})
+                    End Sub
+        Try
+            ' a Free_Form part with a 20° helix, from a design since turned back to spur teeth
+            p.Gear_Standard = Spur.Standards.Free_Form
+            p.Helix_Angle = "20"
+            Dim dblPart As Double = p.dblToothThickness
+            Assert.True(CadRoutines.CreatePartInCad(p, DefaultGTX.objAPSpurGear1, Path.Combine(m_strDir, "FreeForm.ipt"), 0))
+            p.Helix_Angle = "0"
+            Assert.True(f.LoadActivePart())
+            f.Show()
+            Application.DoEvents()
+            Dim s As Spur = f.grdEditSpur.SelectedObject
+            Assert.NotSame(p, s)
+            Assert.Equal(dblPart, s.dblToothThickness, 3)
+            ' 18 teeth on a 2 in pitch circle: transverse pitch 9, normal pitch 9 / cos 20°
+            Dim c As Double = Math.Cos(20 * Math.PI / 180), pt As Double = Math.PI / 9
+            Enter(f.txtPitchDiameterRevised, "2")
+            Assert.Equal(2, s.dblPitchDiameter, 6)
+            Assert.Equal(9 / c, s.dblNormalPitch, 6)
+            Assert.Equal(s.Pitch_Diametral_Normal, f.txtSpurDPnRevised.Text)
+            ' each box sets the transverse tooth thickness, and the other boxes show it
+            Dim tol As Double = s.dblToothThicknessTolerance
+            For Each t As Tuple(Of TextBox, String, Double) In {
+                    Tuple.Create(f.txtToothThicknessNormalRevised, "0.16", 0.16 / c),
+                    Tuple.Create(f.txtToothThicknessMinimumRevised, "0.15", 0.15 + tol),
+                    Tuple.Create(f.txtSpaceWidthTransverseRevised, "0.2", pt - 0.2),
+                    Tuple.Create(f.txtSpaceWidthNormalRevised, "0.19", pt - 0.19 / c),
+                    Tuple.Create(f.txtSpaceWidthMaximumRevised, "0.18", pt - 0.18 + tol)}
+                Enter(t.Item1, t.Item2)
+                Assert.True(Math.Abs(t.Item3 - s.dblToothThickness) < 0.000001, $"{t.Item1.Name}: {s.dblToothThickness}, expected {t.Item3}")
+                Assert.Equal(s.Tooth_Thickness, f.txtToothThicknessTransverseRevised.Text)
+                Assert.Equal(s.Space_Width, f.txtSpaceWidthTransverseRevised.Text)
+            Next
+            ' the design's pinion stays as it was
+            Assert.Equal(10, Val(p.Pitch_Diametral_Normal), 6)
+            Assert.Equal("", String.Join(" | ", m_colMessages))
+        Finally
+            f.Close()
+            p.Helix_Angle = strHelix
+            p.Gear_Standard = enmStandard
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheWormWheelXyzFileHoldsEveryToothAsTheFirstTurnedAboutTheWheelAxis()
         Dim strPath As String = DefaultGTX.objWorm01.strPath
         Try

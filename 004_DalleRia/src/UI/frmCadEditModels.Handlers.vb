@@ -67,6 +67,10 @@ Partial Public Class frmCadEditModels
         LoadComponent()
     End Sub
 
+    Private Sub cboConfigList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboConfigList.Click
+        ' The configuration is taken when it is picked (SelectedIndexChanged).
+    End Sub
+
     ''' <summary>
     ''' Rebuilds the component from the custom properties of the active configuration, keeps a copy
     ''' of it for Cancel and shows it in the grid.

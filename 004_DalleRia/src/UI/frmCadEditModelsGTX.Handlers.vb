@@ -138,12 +138,39 @@ Partial Public Class frmCadEditModelsGTX
         Return True
     End Function
 
+    Private Sub txtSpurActivePart_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpurActivePart.TextChanged
+
+    End Sub
+
 #End Region
 
 #Region " Spur revised values "
 
     Private Sub grdEditSpur_PropertyValueChanged(ByVal s As Object, ByVal e As System.Windows.Forms.PropertyValueChangedEventArgs) Handles grdEditSpur.PropertyValueChanged
         ' The grid has already written mySpurRevising; the text boxes follow it.
+        UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub grdEditSpur_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdEditSpur.Click
+        UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub grdEditSpur_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdEditSpur.DoubleClick
+        UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub grdEditSpur_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles grdEditSpur.KeyPress
+        If e.KeyChar = Chr(13) Then
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub grdEditSpur_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdEditSpur.MouseWheel
+        UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub GroupBox4_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupBox4.Enter
+        ' The update choices of this group decide which boxes can be typed in (face width, blank OD).
         UpdateTextBoxesRevised()
     End Sub
 
@@ -165,6 +192,12 @@ Partial Public Class frmCadEditModelsGTX
         If sender.SelectedIndex < 0 Then Exit Sub
         ' "none" or the series number "21" to "30".
         mySpurRevising.strDINToleranceSeries = sender.text
+        UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub cboSpurAGMAToleranceCodeRevised_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSpurAGMAToleranceCodeRevised.SelectedIndexChanged
+        If sender.SelectedIndex < 0 Then Exit Sub
+        ' The spur's code follows its DIN quality and series; the refresh shows it again.
         UpdateTextBoxesRevised()
     End Sub
 
@@ -201,6 +234,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSpurBlankODRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpurBlankODRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSpurCrowningDropRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSpurCrowningDropRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSpurCrowningDropRevised_LostFocus(sender, e)
@@ -212,6 +249,10 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Crowning_Drop = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSpurCrowningDropRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpurCrowningDropRevised.TextChanged
+
     End Sub
 
     Private Sub txtSpurISOPitchesRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSpurISOPitchesRevised.KeyPress
@@ -227,6 +268,14 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSpurISOPitchesRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpurISOPitchesRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtISOPitches_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtISOPitches.TextChanged
+
+    End Sub
+
     Private Sub txtToppingAdjustmentRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtToppingAdjustmentRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtToppingAdjustmentRevised_LostFocus(sender, e)
@@ -238,6 +287,10 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Topping_Adjustment = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtToppingAdjustmentRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToppingAdjustmentRevised.TextChanged
+
     End Sub
 
     Private Sub txtToothTipRadiusRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtToothTipRadiusRevised.KeyPress
@@ -253,6 +306,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtToothTipRadiusRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothTipRadiusRevised.TextChanged
+
+    End Sub
+
     Private Sub txtHobProtuberanceRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtHobProtuberanceRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtHobProtuberanceRevised_LostFocus(sender, e)
@@ -264,6 +321,27 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Hob_Protuberance = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtHobProtuberanceRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtHobProtuberanceRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtPitchDiameterRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPitchDiameterRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtPitchDiameterRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtPitchDiameterRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPitchDiameterRevised.LostFocus
+        If mySpurRevising.Diameter_Pitch <> sender.text Then
+            mySpurRevising.Diameter_Pitch = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtPitchDiameterRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPitchDiameterRevised.TextChanged
+
     End Sub
 
     Private Sub txtMajorDiameterRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMajorDiameterRevised.KeyPress
@@ -279,6 +357,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtMajorDiameterRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMajorDiameterRevised.TextChanged
+
+    End Sub
+
     Private Sub txtMinorDiameterRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMinorDiameterRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtMinorDiameterRevised_LostFocus(sender, e)
@@ -290,6 +372,10 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Diameter_Minor = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtMinorDiameterRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMinorDiameterRevised.TextChanged
+
     End Sub
 
     Private Sub txtAddendumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAddendumRevised.KeyPress
@@ -305,6 +391,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtAddendumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAddendumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtDedendumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDedendumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtDedendumRevised_LostFocus(sender, e)
@@ -316,6 +406,10 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Dedendum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtDedendumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDedendumRevised.TextChanged
+
     End Sub
 
     Private Sub txtFilletRadiusRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFilletRadiusRevised.KeyPress
@@ -331,6 +425,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtFilletRadiusRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFilletRadiusRevised.TextChanged
+
+    End Sub
+
     Private Sub txtToothThicknessTransverseRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtToothThicknessTransverseRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtToothThicknessTransverseRevised_LostFocus(sender, e)
@@ -342,6 +440,95 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Tooth_Thickness = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtToothThicknessTransverseRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothThicknessTransverseRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtToothThicknessNormalRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtToothThicknessNormalRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtToothThicknessNormalRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtToothThicknessNormalRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothThicknessNormalRevised.LostFocus
+        If mySpurRevising.Tooth_Thickness_Normal <> sender.text Then
+            mySpurRevising.Tooth_Thickness_Normal = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtToothThicknessNormalRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothThicknessNormalRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtToothThicknessMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtToothThicknessMinimumRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtToothThicknessMinimumRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtToothThicknessMinimumRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothThicknessMinimumRevised.LostFocus
+        If mySpurRevising.Tooth_Thickness_Minimum <> sender.text Then
+            mySpurRevising.Tooth_Thickness_Minimum = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtToothThicknessMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtToothThicknessMinimumRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtSpaceWidthTransverseRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSpaceWidthTransverseRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtSpaceWidthTransverseRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthTransverseRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthTransverseRevised.LostFocus
+        If mySpurRevising.Space_Width <> sender.text Then
+            mySpurRevising.Space_Width = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthTransverseRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthTransverseRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtSpaceWidthNormalRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSpaceWidthNormalRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtSpaceWidthNormalRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthNormalRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthNormalRevised.LostFocus
+        If mySpurRevising.Space_Width_Normal <> sender.text Then
+            mySpurRevising.Space_Width_Normal = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthNormalRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthNormalRevised.TextChanged
+
+    End Sub
+
+    Private Sub txtSpaceWidthMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSpaceWidthMaximumRevised.KeyPress
+        If e.KeyChar = Chr(13) Then
+            txtSpaceWidthMaximumRevised_LostFocus(sender, e)
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthMaximumRevised_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthMaximumRevised.LostFocus
+        If mySpurRevising.Space_Width_Maximum <> sender.text Then
+            mySpurRevising.Space_Width_Maximum = sender.text
+            UpdateTextBoxesRevised()
+        End If
+    End Sub
+
+    Private Sub txtSpaceWidthMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSpaceWidthMaximumRevised.TextChanged
+
     End Sub
 
     Private Sub txtCoefficientAddendumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCoefficientAddendumRevised.KeyPress
@@ -357,6 +544,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtCoefficientAddendumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoefficientAddendumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtCoefficientClearanceRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCoefficientClearanceRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtCoefficientClearanceRevised_LostFocus(sender, e)
@@ -368,6 +559,10 @@ Partial Public Class frmCadEditModelsGTX
             mySpurRevising.Coefficient_Clearance = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtCoefficientClearanceRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoefficientClearanceRevised.TextChanged
+
     End Sub
 
     Private Sub txtCoefficientFilletRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCoefficientFilletRevised.KeyPress
@@ -383,6 +578,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtCoefficientFilletRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoefficientFilletRevised.TextChanged
+
+    End Sub
+
 #End Region
 
 #Region " Bevel revised values "
@@ -392,6 +591,10 @@ Partial Public Class frmCadEditModelsGTX
         myBevelEdit02.Modular = sender.text
         myAPbevel02.SetBevelPairProperties(myBevelEdit01, myBevelEdit02)
         UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub txtBevelModuleRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelModuleRevised.TextChanged
+
     End Sub
 
     Private Sub txtBevelPressureAngleRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelPressureAngleRevised.KeyPress
@@ -407,6 +610,10 @@ Partial Public Class frmCadEditModelsGTX
         UpdateTextBoxesRevised()
     End Sub
 
+    Private Sub txtBevelPressureAngleRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelPressureAngleRevised.TextChanged
+
+    End Sub
+
     Private Sub txtBevelFaceWidthRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelFaceWidthRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtBevelFaceWidthRevised_LostFocus(sender, e)
@@ -420,6 +627,10 @@ Partial Public Class frmCadEditModelsGTX
         UpdateTextBoxesRevised()
     End Sub
 
+    Private Sub txtBevelFaceWidthRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelFaceWidthRevised.TextChanged
+
+    End Sub
+
     Private Sub txtBevelKFactorRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelKFactorRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtBevelKFactorRevised_LostFocus(sender, e)
@@ -431,6 +642,10 @@ Partial Public Class frmCadEditModelsGTX
         myBevelEdit02.K_Factor = sender.text
         myAPbevel02.SetBevelPairProperties(myBevelEdit01, myBevelEdit02)
         UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub txtBevelKFactorRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelKFactorRevised.TextChanged
+
     End Sub
 
     Private Sub txtBevelBacklashRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelBacklashRevised.KeyPress
@@ -452,6 +667,10 @@ Partial Public Class frmCadEditModelsGTX
         UpdateTextBoxesRevised()
     End Sub
 
+    Private Sub txtBevelBacklashRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelBacklashRevised.TextChanged
+
+    End Sub
+
     Private Sub txtBevelCrowntoBackRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelCrowntoBackRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtBevelCrowntoBackRevised_LostFocus(sender, e)
@@ -469,6 +688,10 @@ Partial Public Class frmCadEditModelsGTX
             End If
         End If
         UpdateTextBoxesRevised()
+    End Sub
+
+    Private Sub txtBevelCrowntoBackRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelCrowntoBackRevised.TextChanged
+
     End Sub
 
     Private Sub txtBevelToothThicknessRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtBevelToothThicknessRevised.KeyPress
@@ -505,6 +728,10 @@ Partial Public Class frmCadEditModelsGTX
         UpdateTextBoxesRevised()
     End Sub
 
+    Private Sub txtBevelSumOfPitchAnglesRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBevelSumOfPitchAnglesRevised.TextChanged
+
+    End Sub
+
 #End Region
 
 #Region " Spline revised values "
@@ -522,6 +749,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineEXTDiameterMajorMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTDiameterMajorMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineEXTDiameterMajorMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTDiameterMajorMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineEXTDiameterMajorMinimumRevised_LostFocus(sender, e)
@@ -533,6 +764,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineEXT.Diameter_Major_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineEXTDiameterMajorMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTDiameterMajorMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineEXTDiameterMinorMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTDiameterMinorMaximumRevised.KeyPress
@@ -548,6 +783,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineEXTDiameterMinorMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTDiameterMinorMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineEXTDiameterMinorMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTDiameterMinorMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineEXTDiameterMinorMinimumRevised_LostFocus(sender, e)
@@ -559,6 +798,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineEXT.Diameter_Minor_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineEXTDiameterMinorMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTDiameterMinorMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineEXTToothThicknessActualMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTToothThicknessActualMaximumRevised.KeyPress
@@ -574,6 +817,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineEXTToothThicknessActualMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTToothThicknessActualMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineEXTToothThicknessActualMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTToothThicknessActualMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineEXTToothThicknessActualMinimumRevised_LostFocus(sender, e)
@@ -585,6 +832,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineEXT.Tooth_Thickness_Actual_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineEXTToothThicknessActualMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTToothThicknessActualMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineEXTToothThicknessEffectiveMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTToothThicknessEffectiveMaximumRevised.KeyPress
@@ -600,6 +851,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineEXTToothThicknessEffectiveMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTToothThicknessEffectiveMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineEXTToothThicknessEffectiveMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineEXTToothThicknessEffectiveMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineEXTToothThicknessEffectiveMinimumRevised_LostFocus(sender, e)
@@ -611,6 +866,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineEXT.Tooth_Thickness_Effective_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineEXTToothThicknessEffectiveMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineEXTToothThicknessEffectiveMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineINTDiameterMajorMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTDiameterMajorMaximumRevised.KeyPress
@@ -626,6 +885,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineINTDiameterMajorMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTDiameterMajorMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineINTDiameterMajorMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTDiameterMajorMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineINTDiameterMajorMinimumRevised_LostFocus(sender, e)
@@ -637,6 +900,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineINT.Diameter_Major_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineINTDiameterMajorMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTDiameterMajorMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineINTDiameterMinorMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTDiameterMinorMaximumRevised.KeyPress
@@ -652,6 +919,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineINTDiameterMinorMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTDiameterMinorMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineINTDiameterMinorMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTDiameterMinorMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineINTDiameterMinorMinimumRevised_LostFocus(sender, e)
@@ -663,6 +934,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineINT.Diameter_Minor_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineINTDiameterMinorMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTDiameterMinorMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineINTSpaceWidthActualMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTSpaceWidthActualMaximumRevised.KeyPress
@@ -678,6 +953,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineINTSpaceWidthActualMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTSpaceWidthActualMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineINTSpaceWidthActualMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTSpaceWidthActualMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineINTSpaceWidthActualMinimumRevised_LostFocus(sender, e)
@@ -689,6 +968,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineINT.Space_Width_Actual_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineINTSpaceWidthActualMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTSpaceWidthActualMinimumRevised.TextChanged
+
     End Sub
 
     Private Sub txtSplineINTSpaceWidthEffectiveMaximumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTSpaceWidthEffectiveMaximumRevised.KeyPress
@@ -704,6 +987,10 @@ Partial Public Class frmCadEditModelsGTX
         End If
     End Sub
 
+    Private Sub txtSplineINTSpaceWidthEffectiveMaximumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTSpaceWidthEffectiveMaximumRevised.TextChanged
+
+    End Sub
+
     Private Sub txtSplineINTSpaceWidthEffectiveMinimumRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTSpaceWidthEffectiveMinimumRevised.KeyPress
         If e.KeyChar = Chr(13) Then
             txtSplineINTSpaceWidthEffectiveMinimumRevised_LostFocus(sender, e)
@@ -715,6 +1002,10 @@ Partial Public Class frmCadEditModelsGTX
             mySplineINT.Space_Width_Effective_Minimum = sender.text
             UpdateTextBoxesRevised()
         End If
+    End Sub
+
+    Private Sub txtSplineINTSpaceWidthEffectiveMinimumRevised_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSplineINTSpaceWidthEffectiveMinimumRevised.TextChanged
+
     End Sub
 
 #End Region
