@@ -67,6 +67,10 @@ Partial Public Class frmCadEditModels
         LoadComponent()
     End Sub
 
+    Private Sub cboConfigList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboConfigList.Click
+        ' The configuration is taken when it is picked (SelectedIndexChanged).
+    End Sub
+
     ''' <summary>
     ''' Rebuilds the component from the custom properties of the active configuration, keeps a copy
     ''' of it for Cancel and shows it in the grid.
@@ -181,6 +185,8 @@ Partial Public Class frmCadEditModels
             Dim strProperty As String
             Select Case kv.Key
                 Case "DalnoNex Version", "ProductType", "Name", "Units", "InternalID" : Continue For
+                ' The transverse Tooth Thickness carries it; read before the helix angle it would turn wrong.
+                Case "Tooth Thickness Normal" : Continue For
                 Case "Gear Type" : strProperty = "External_Internal_Rack"
                 Case "Normal Diametral Pitch" : strProperty = "Pitch_Diametral_Normal"
                 Case "Normal Pressure Angle" : strProperty = "Pressure_Angle_Normal"
