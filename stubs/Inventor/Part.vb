@@ -30,8 +30,9 @@ Namespace Inventor
             End Get
         End Property
 
+        ''' For Each runs over the items as they were when it began, so a loop may delete them, as in Inventor.
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
+            Return Items.ToArray().GetEnumerator()
         End Function
 
         ''' By 1-based index or by name; a name not found raises an error, as in Inventor.
@@ -360,8 +361,13 @@ Namespace Inventor
             End Get
         End Property
 
+        ''' A parameter not named gets the next free model parameter name (d0, d1 ...).
         Friend Function Make(ByVal dblValue As Double, Optional ByVal strName As String = Nothing) As Parameter
-            Dim objParam As New Parameter With {.Name = If(strName, "d" & Items.Count), .Value = dblValue, .Owner = Me}
+            Dim n As Integer = Items.Count
+            Do While strName Is Nothing AndAlso Items.Exists(Function(p) p.Name = "d" & n)
+                n += 1
+            Loop
+            Dim objParam As New Parameter With {.Name = If(strName, "d" & n), .Value = dblValue, .Owner = Me}
             Items.Add(objParam)
             Return objParam
         End Function

@@ -354,6 +354,15 @@ Namespace Inventor
         End Sub
 
         Public MustOverride Sub Delete()
+
+        ''' As in Inventor, the constraints and dimensions on a deleted entity go with it, and so do the dimensions' parameters.
+        Friend Sub DeleteConstraints()
+            Sketch.GeometricConstraints.Items.RemoveAll(Function(c) c.Uses(Me))
+            For Each objDim As DimensionConstraint In Sketch.DimensionConstraints.Items.FindAll(Function(d) d.Entities.Contains(Me))
+                Sketch.DimensionConstraints.Items.Remove(objDim)
+                If Sketch.Owner IsNot Nothing Then Sketch.Owner.Parameters.Items.Remove(objDim.Parameter)
+            Next
+        End Sub
     End Class
 
     Public Class SketchPoint
@@ -403,10 +412,10 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchPoints.Items.Remove(Me)
+            DeleteConstraints()
             For Each objSpline As SketchSpline In Sketch.SketchSplines.Items
                 objSpline.FitPoints.Items.Remove(Me)
             Next
-            Sketch.GeometricConstraints.Items.RemoveAll(Function(c) c.Uses(Me))
         End Sub
 
         Friend Function Text() As String
@@ -450,6 +459,7 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchLines.Items.Remove(Me)
+            DeleteConstraints()
         End Sub
 
         Friend Overrides Function Shape() As String
@@ -500,6 +510,7 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchArcs.Items.Remove(Me)
+            DeleteConstraints()
         End Sub
 
         Friend Overrides Function Shape() As String
@@ -574,6 +585,7 @@ Namespace Inventor
         Public Overrides Sub Delete()
             Deleted = True
             Sketch.SketchCircles.Items.Remove(Me)
+            DeleteConstraints()
         End Sub
 
         Friend Overrides Function Shape() As String
