@@ -310,7 +310,7 @@ Partial Public Class BeltPulley
         Dim W As Double = dblFaceWidth / 2
         Dim bt As Double = dblGrooveTopWidth / 2
         Dim bb As Double = dblGrooveBottomWidth / 2
-        col.Add(NewLineCI(-W, rb, -W, Ro))
+        col.Add(NamedLineCI(NewLineCI(-W, rb, -W, Ro), 0, EntitiesCI.DimensionOrient.Horizontal, "BeltPulleySide1"))
         Dim x As Double = -W
         For i As Integer = 0 To m_intNumberOfGrooves - 1
             Dim xc As Double = dblGrooveCenter(i)
@@ -321,7 +321,7 @@ Partial Public Class BeltPulley
             x = xc + bt
         Next
         If W > x Then col.Add(NewLineCI(x, Ro, W, Ro))
-        col.Add(NewLineCI(W, Ro, W, rb))
+        col.Add(NamedLineCI(NamedLineCI(NewLineCI(W, Ro, W, rb), 0, EntitiesCI.DimensionOrient.Horizontal, "BeltPulleySide2"), 1, EntitiesCI.DimensionOrient.Vertical, "BeltPulleyOutsideRadius"))
         col.Add(NewLineCI(W, rb, -W, rb))
         Return col
     End Function

@@ -94,9 +94,9 @@ Partial Public Class GearBelt
         Dim rFillet As Double = 0.2 * t
         Select Case m_enmFlangeCreation
             Case FlangeCreation.No_Flange
-                col.Add(NewLineCI(-W, rb, -W, R))
-                col.Add(NewLineCI(-W, R, W, R))
-                col.Add(NewLineCI(W, R, W, rb))
+                col.Add(NamedLineCI(NewLineCI(-W, rb, -W, R), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide1"))
+                col.Add(NamedLineCI(NewLineCI(-W, R, W, R), 0, EntitiesCI.DimensionOrient.Vertical, "GearBeltOutsideDiameter"))
+                col.Add(NamedLineCI(NewLineCI(W, R, W, rb), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide2"))
                 col.Add(NewLineCI(W, rb, -W, rb))
             Case FlangeCreation.Single_Cast_Flange
                 Dim xi As Double = -W + t

@@ -22,6 +22,19 @@ Friend Module PulleyProfile
     End Function
 
     ''' <summary>
+    ''' L with dimension slot i measured from its start point to the origin (Horizontal or
+    ''' Vertical) and named strName, as the edit window finds it.
+    ''' </summary>
+    Friend Function NamedLineCI(ByVal L As LineCI, ByVal i As Integer, ByVal orient As EntitiesCI.DimensionOrient, ByVal strName As String) As LineCI
+        L.DimOrient(i) = orient
+        L.DimensionPartner(i) = 0
+        L.DimensionName(i) = strName
+        L.DimX(i) = (L.Xs + L.Xe) / 2 * 1.2
+        L.DimY(i) = (L.Ys + L.Ye) / 2 * 1.2
+        Return L
+    End Function
+
+    ''' <summary>
     ''' Arc about (xc, yc) from (xs, ys) to (xe, ye); intDirection 1 = counter-clockwise.
     ''' </summary>
     Friend Function NewArcCI(ByVal xc As Double, ByVal yc As Double, ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double, ByVal intDirection As Integer) As ArcByCSECI

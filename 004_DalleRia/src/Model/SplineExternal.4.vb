@@ -130,7 +130,7 @@ Partial Public Class SplineExternal
             Dim x As Double = dblMidPlane
             Dim R As Double = dblMajorDiameterMax / 2
             F.Add(NewLine(-x, 0, -x, R, EntitiesCI.Restraints.Vertical, "Side1", EntitiesCI.DimensionOrient.Horizontal))
-            F.Add(NewLine(-x, R, x, R, EntitiesCI.Restraints.Horizontal, "MajorRadius", EntitiesCI.DimensionOrient.Vertical))
+            F.Add(NewLine(-x, R, x, R, EntitiesCI.Restraints.Horizontal, "OutsideRadius", EntitiesCI.DimensionOrient.Vertical))
             F.Add(NewLine(x, R, x, 0, EntitiesCI.Restraints.Vertical, "Side2", EntitiesCI.DimensionOrient.Horizontal))
             F.Add(NewLine(x, 0, -x, 0, EntitiesCI.Restraints.Horizontal, "", EntitiesCI.DimensionOrient.None))
             Return F
