@@ -718,12 +718,11 @@ Partial Public Class SplineInternal : Inherits SplineInherit
                     Sp1.Restraint(0) = EntitiesCI.Restraints.None
                 End If
 
-                If Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Defined_With_Composites Then
                     F.Add(New ArcByCSECI)
 
-                    ' Joins the mirrored ends of the involute data. It runs from (myDB(0),
-                    ' -myDB(1)) to (myDB(0), myDB(1)) about the origin. myDB needs at least two
-                    ' entries. It is added only when teeth are defined with composites.
+                    ' Joins the mirrored ends of the involute data, whichever way the teeth are
+                    ' drawn, so the tooth space is closed. It runs from (myDB(0), -myDB(1)) to
+                    ' (myDB(0), myDB(1)) about the origin. myDB needs at least two entries.
                     Dim A2 As ArcByCSECI = CType(F(F.Count), ArcByCSECI)
                     With A2
                         .Xs = myDB(0)
@@ -736,7 +735,6 @@ Partial Public Class SplineInternal : Inherits SplineInherit
                         .DimOrient(0) = EntitiesCI.DimensionOrient.Concentric
                         .DimensionPartner(0) = 0
                     End With
-                End If
             End If
             colToothEntities = F
 
