@@ -699,8 +699,15 @@ Public Class Form1
     End Sub
 
     Private Sub mnuToolsInventorActive_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorActive.Click
-        If objActiveComponent IsNot Nothing Then CreateModelsGTX.CreateActiveComponent(objActiveComponent, objActivePosition, objActiveComponent.strName)
+        If objActiveComponent IsNot Nothing Then CreateModelsGTX.CreateActiveComponent(objActiveComponent, objActivePosition, ActivePartFile())
     End Sub
+
+    ''' <summary>The active part's file: the design's folder (My Documents while the design is unsaved), its name and the part extension.</summary>
+    Friend Function ActivePartFile() As String
+        Dim strFolder As String = objAssemblyDraviRix.strAssyPath
+        If strFolder = "" Then strFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        Return Path.Combine(strFolder, objActiveComponent.strName & strPartExtension)
+    End Function
 
     Private Sub mnuToolsInventorAll_Click(sender As Object, e As EventArgs) Handles mnuToolsInventorAll.Click
         Using dlg As New FolderBrowserDialog
