@@ -175,7 +175,8 @@ Partial Module CadRoutines
 	
     ''' <summary>
     ''' Needs a running Inventor with a drawing as the active document. myComp only selects the
-    ''' branch; the annotation text comes from the module-level object for that component type.
+    ''' branch; the annotation text comes from the module-level object for that component type,
+    ''' or from myComp itself for an ACME or cycloidal set.
     ''' </summary>
     Public Sub InsertAnnotations(ByVal AsText As Boolean, ByVal myComp As Object, ByVal blnHelical As Boolean, ByVal blnLegacyDalnoNex As Boolean)
         Dim strdata As String
@@ -210,8 +211,8 @@ Partial Module CadRoutines
 
         strdata = ""
 
-        ' For an ACME set or an unrecognized type, strdata stays empty and that empty text is
-        ' still placed below.
+        ' For an unrecognized type, strdata stays empty and that empty text is still placed
+        ' below.
         If TypeOf myComp Is Spur Then
 
             With objSpurGear1
@@ -260,8 +261,9 @@ Partial Module CadRoutines
                 strdata = .Annotation.CreateAnnotationStringINT(vOperator, blnLegacyDalnoNex)
             End With
 
-        ElseIf TypeOf myComp Is ACMEScrewThreadSet Then
+        ElseIf TypeOf myComp Is ACMEScrewThreadSet Or TypeOf myComp Is CycloidalSet Then
 
+            strdata = myComp.Annotation.CreateAnnotationString(vOperator)
 
         ElseIf TypeOf myComp Is Elliptical Then
 
