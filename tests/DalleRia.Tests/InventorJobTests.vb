@@ -161,31 +161,63 @@ Public Class InventorJobTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub UpdatingThePinionPartWritesTheNewFaceWidthIntoItsSketchAndProperties()
-        Dim enmTooth = Default1.objOptions.Tooth_Creation
-        Dim strFace As String = DefaultGTX.objSpurGear1.Face_Width
+    ''' <summary>Makes the part, opens the edit window on it, changes the component and presses Update; the part as saved.</summary>
+    Private Function UpdatedPart(ByVal objC As Object, ByVal ap As AssyPosition, ByVal Change As Action, ByVal Undo As Action) As String
         Dim f As New frmCadEditModels
+        Try
+            Assert.True(CadRoutines.CreatePartInCad(objC, ap, Path.Combine(m_strDir, objC.strName & ".ipt"), 0))
+            f.Show()
+            Application.DoEvents()
+            Assert.Same(objC, f.grdEditModels.SelectedObject)
+            Change()
+            f.btnUpdateCAD.PerformClick()
+            Return Saved(m_objCad.ActiveDocument, "Edited.ipt")
+        Finally
+            Undo()
+            f.Close()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub UpdatingAPinionSprocketOrSplinePartWritesTheNewValuesIntoItsSketch()
+        Dim enmTooth = Default1.objOptions.Tooth_Creation
+        Dim g As Spur = DefaultGTX.objSpurGear1, s As Sprocket = DefaultGTX.objSprocket01, e As SplineExternal = DefaultGTX.objSplineEXT
+        Dim strFace As String = g.Face_Width, intSprocket As Integer = s.Number_of_Teeth, intSpline As Integer = e.intNumberOfTeeth
         Try
             ' The editor reads the tooth flank back as one spline.
             Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute
-            Assert.True(CadRoutines.CreatePartInCad(DefaultGTX.objSpurGear1, DefaultGTX.objAPSpurGear1, Path.Combine(m_strDir, "SpurGear1.ipt"), 0))
-            f.Show()
-            Application.DoEvents()
-            Assert.Same(DefaultGTX.objSpurGear1, f.grdEditModels.SelectedObject)
-            DefaultGTX.objSpurGear1.Face_Width = "1.5"
-            f.btnUpdateCAD.PerformClick()
-            Dim strText As String = Saved(m_objCad.ActiveDocument, "Edited.ipt")
+            Dim strText As String = UpdatedPart(g, DefaultGTX.objAPSpurGear1, Sub() g.Face_Width = "1.5", Sub() g.Face_Width = strFace)
             ' Faces 0.75 in either side of the origin, outside radius 1 in; in cm.
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side1"), 6)
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side2"), 6)
             Assert.Equal(1 * 2.54, Dimension(strText, "OutsideRadius"), 6)
             Assert.Equal("1.500in", Prop(strText, "Face Width"))
+            ' The sprocket's sketch is redrawn: 25 teeth of 1/4 in pitch reach 0.25 (0.6 + cot 7.2°) / 2 = 1.0645 in.
+            strText = UpdatedPart(s, DefaultGTX.objAPSprocket01, Sub() s.Number_of_Teeth = 25, Sub() s.Number_of_Teeth = intSprocket)
+            Assert.Equal(0.25 * (0.6 + 1 / Math.Tan(Math.PI / 25)) / 2 * 2.54, Dimension(strText, "SprocketOutsideRadius"), 6)
+            ' 30 spline teeth of pitch 16/32: major diameter (30 + 1) / 16 in.
+            strText = UpdatedPart(e, DefaultGTX.objAPSplineEXT, Sub() e.intNumberOfTeeth = 30, Sub() e.intNumberOfTeeth = intSpline)
+            Assert.Equal(31 / 16 / 2 * 2.54, Dimension(strText, "OutsideRadius"), 6)
             Assert.Equal("", String.Join(" | ", m_colMessages))
         Finally
-            DefaultGTX.objSpurGear1.Face_Width = strFace
             Default1.objOptions.Tooth_Creation = enmTooth
-            f.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheActivePartIsSavedInTheDesignsFolderWithThePartExtension()
+        Dim objAssy As AssemblyGTX = Default1.objAssemblyDraviRix, objC As Object = Default1.objActiveComponent
+        Try
+            Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+            DefaultGTX.objSpurAssy.strAssyPath = m_strDir
+            Default1.objActiveComponent = DefaultGTX.objSpurGear1
+            ' The file the menu job names; the part made as the job makes it behind its licence check.
+            Assert.True(CadRoutines.CreatePartInCad(DefaultGTX.objSpurGear1, DefaultGTX.objAPSpurGear1, DalleRia.My.MyProject.Forms.Form1.ActivePartFile(), 0))
+            Assert.True(File.Exists(Path.Combine(m_strDir, "SpurGear1.ipt")))
+        Finally
+            DefaultGTX.objSpurAssy.strAssyPath = ""
+            Default1.objAssemblyDraviRix = objAssy
+            Default1.objActiveComponent = objC
         End Try
     End Sub
 
@@ -281,11 +313,15 @@ Public Class InventorJobTests
         Assert.DoesNotContain("note ", Saved(objPart, "NoNote.ipt"))
         Dim objDrg As Inventor.DrawingDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kDrawingDocumentObject)
         CadRoutines.InsertAnnotations(True, DefaultGTX.objSpurGear1, False, False)
+        CadRoutines.InsertAnnotations(True, New ACMEScrewThreadSet("ACME01"), False, False)
+        CadRoutines.InsertAnnotations(True, DefaultGTX.objCycloidalSet, False, False)
         Dim strNotes() As String = Saved(objDrg, "Note.idw").Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.StartsWith("note ")).ToArray
-        Assert.Single(strNotes)
+        Assert.Equal(3, strNotes.Length)
         ' One line per field, each naming the part's property that holds its value.
         Assert.Matches("Number of Teeth: +""Number of Teeth""", strNotes(0))
         Assert.Matches("Pitch Diameter: +""Pitch Diameter""", strNotes(0))
+        Assert.Matches("Number of Starts: +""Number of Starts""", strNotes(1))
+        Assert.Matches("Lobes: +""Lobes""", strNotes(2))
     End Sub
 
     <Fact>
@@ -394,9 +430,6 @@ Public Class InventorJobTests
     Public Sub TheSplineIsShaftMatedInItsHubHalfAToothPitchRound()
         Dim apE As AssyPosition = DefaultGTX.objAPSplineEXT, apI As AssyPosition = DefaultGTX.objAPSplineINT
         Dim sE As SplineExternal = DefaultGTX.objSplineEXT, sI As SplineInternal = DefaultGTX.objSplineINT
-        ' The hub's tooth space is closed only when teeth are defined with composites.
-        Dim enmCreation As Options.enmToothCreation = Default1.objOptions.Tooth_Creation
-        Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Defined_With_Composites
         ' The shaft has no partner and goes to the origin; the hub is shaft-mated to it.
         Dim strText As String = AssemblyText(DefaultGTX.objSplineAssy,
             Sub(objCadAssy, f, strAssyName)
@@ -404,7 +437,8 @@ Public Class InventorJobTests
                 CadRoutines.AddCadSplineMate(objCadAssy, sI.intNumberOfTeeth, sI.intNumberOfTeeth, apI.dblCenterDistanceActual * f, apI.dblZ * f,
                                              sI.strName, "-" & apI.intInstance.ToString & "@" & strAssyName, sE.strName, "-1@" & strAssyName)
             End Sub)
-        Default1.objOptions.Tooth_Creation = enmCreation
+        ' The hub's tooth spaces are cut and patterned with the default tooth option.
+        Assert.Matches("feature \S+ circularpattern of ToothExtrudeCutSplineINT ", File.ReadAllText(Path.Combine(m_strDir, "SplineINT.ipt")))
         Assert.Matches("occurrence SplineEXT:1 file=\S+SplineEXT\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,0\]\r\n", strText)
         Assert.Matches("occurrence SplineINT:1 file=\S+SplineINT\.ipt matrix=\[[^;]*,0;[^;]*,0;[^;]*,0\]\r\n", strText)
         ' One axis, faces flush, the hub turned π / 20 = 0.15707963 rad so its spaces take the
