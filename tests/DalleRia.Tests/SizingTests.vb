@@ -95,8 +95,11 @@ Public Class SizingTests
         Try
             Dim sp As SpurSizing = f.mySpurSizingp, sg As SpurSizing = f.mySpurSizingg
             Near(Wt, sp.dblToothLoad, 0.000001)
-            ' The 28-tooth gear's tooth is the stronger one.
-            Assert.True(sg.dblJGeometryFactorBending > sp.dblJGeometryFactorBending)
+            ' AGMA 908 by hand for this hob (tip radius 0.3/P, 1.25/P deep), loaded at the highest
+            ' point of single tooth contact: sF = 0.1843 in, J = 0.3361 pinion, 0.3724 gear.
+            Near(0.1843, sp.dblsFToothThicknessAtCriticalSection, 0.005)
+            Near(0.3361, sp.dblJGeometryFactorBending, 0.005)
+            Near(0.3724, sg.dblJGeometryFactorBending, 0.005)
             ' st = Wt Ko Kv Ks Pd Km KB / (F J) with the J each member shows.
             Near(Bending(sp.dblJGeometryFactorBending), sp.dblst, 0.002)
             Near(Bending(sg.dblJGeometryFactorBending), sg.dblst, 0.002)

@@ -22,7 +22,6 @@ Public Module ToothGeometry
         Dim rRoot As Double     ' root circle: inner radius (external), outer radius (internal)
         Dim rho As Double       ' root fillet radius
         Dim internal As Boolean
-        Dim protuberance As Double
         Dim fullFillet As Boolean
     End Structure
 
@@ -78,7 +77,6 @@ Public Module ToothGeometry
                 T.rRoot = S.dblMinorDiameter / 2
             End If
             T.rho = S.dblFilletRadius
-            T.protuberance = S.dblHobProtuberance
             T.fullFillet = (S.Manufacturing_Method = Spur.ManufacturingMethod.Full_Fillet_Radius)
         ElseIf TypeOf obj Is SplineInternal Then
             Dim SI As SplineInternal = CType(obj, SplineInternal)
@@ -212,7 +210,9 @@ Public Module ToothGeometry
         If T.fullFillet Or rho > rhoFull Then rho = Max(0, rhoFull)
         Dim bc As Double = hf - rho
         If bc <= 0 Then Return Nothing
-        Dim ac As Double = (e / 2 - bc * ta) - rho / ca + T.protuberance / ca
+        ' The flanks are the finished ones: a protuberance hob leaves that much stock on them, so the
+        ' fillet lies where a plain hob of the finished tooth puts it.
+        Dim ac As Double = (e / 2 - bc * ta) - rho / ca
         If ac < 0 Then ac = 0
 
         Dim half As New List(Of Double())
