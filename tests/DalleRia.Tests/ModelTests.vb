@@ -157,6 +157,7 @@ Public Class ModelTests
             Assert.Equal((24 + 1) / 12.0, se.dblMajorDiameterMax, 9)      ' Do = (N + 1)/P
             Assert.Equal((24 - 1.35) / 12.0, se.dblMinorDiameterMax, 9)   ' Dre = (N − 1.35)/P
             Assert.Equal((24 - 1) / 12.0, si.dblMinorDiameterMin, 9)      ' Di = (N − 1)/P
+            Assert.Equal((24 + 1.35) / 12.0, si.dblMajorDiameterMin, 9)   ' Dri = (N + 1.35)/P
         Finally
             se.Pitch_Diametral = pe.ToString(Globalization.CultureInfo.InvariantCulture)
             se.Number_of_teeth = zE

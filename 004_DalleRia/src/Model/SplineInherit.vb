@@ -32,11 +32,14 @@ Public MustInherit Class SplineInherit
         X_None = 6
     End Enum
 
-    ''' <summary>Root form and fit. The first three equal the FitType values used by the tables.</summary>
+    ''' <summary>
+    ''' Root form and fit. The first three equal the FitType values, the rows of the tables read by
+    ''' number: 0 fillet root, 1 flat root side fit, 2 major-diameter fit.
+    ''' </summary>
     Public Enum RootAndFit
-        Flat_Root_Side_Fit = 0
-        Flat_Root_Major_Diameter_Fit = 1
-        Flat_Root_Minor_Diameter_Fit = 2
+        Flat_Root_Side_Fit = 1
+        Flat_Root_Major_Diameter_Fit = 2
+        Flat_Root_Minor_Diameter_Fit = 0
         SAE_To_Slide_No_Load = 3
         SAE_To_Slide_With_Load = 4
         SAE_To_Slide_Under_Load = 5
@@ -45,9 +48,9 @@ Public MustInherit Class SplineInherit
     End Enum
 
     Public Enum FitType
-        Flat_Root_Side_Fit = 0
-        Major_Diameter_Fit = 1
-        Standard_Root_Side_Fit = 2
+        Flat_Root_Side_Fit = 1
+        Major_Diameter_Fit = 2
+        Standard_Root_Side_Fit = 0
     End Enum
 
     Public Enum TeethToPattern
@@ -138,9 +141,9 @@ Public MustInherit Class SplineInherit
                 Case InternationalStandard.DIN_5482
                     Return RootAndFit.Flat_Root_Side_Fit
                 Case InternationalStandard.SAE
-                    If m_intFit <= RootAndFit.Flat_Root_Minor_Diameter_Fit Then m_intFit = RootAndFit.SAE_To_Slide_No_Load
+                    If m_intFit <= RootAndFit.Flat_Root_Major_Diameter_Fit Then m_intFit = RootAndFit.SAE_To_Slide_No_Load
                 Case Else
-                    If m_intFit > RootAndFit.Flat_Root_Minor_Diameter_Fit Then m_intFit = RootAndFit.Flat_Root_Minor_Diameter_Fit
+                    If m_intFit > RootAndFit.Flat_Root_Major_Diameter_Fit Then m_intFit = RootAndFit.Flat_Root_Minor_Diameter_Fit
             End Select
             Return CType(m_intFit, RootAndFit)
         End Get
