@@ -228,9 +228,9 @@ Partial Public Class AssyPosition
                         intHighTeeth = xThis
                         intLowTeeth = xMate
                     End If
-                    ' This part's dblRPM times the smaller tooth count of the pair, whichever side
-                    ' it belongs to. 30 rpm with 20 and 30 teeth gives "600.0".
-                    Return Format(dblRPM * intLowTeeth, "0.0")
+                    ' Teeth meshing a minute: this part's dblRPM times its own tooth count, the
+                    ' same on both sides. 30 rpm on the 20 of a 20/30 pair gives "600.0".
+                    Return Format(dblRPM * xThis, "0.0")
                 End If
             End If
             Return "N/A"
@@ -313,10 +313,11 @@ Partial Public Class AssyPosition
             End If
             Dim arrFactors() As Short
             arrFactors = GetCommonFactorsSpurINT()
-            ' This reduces to dblRPM times the greatest common factor divided by the larger tooth
-            ' count. At 30 rpm with 20 and 30 teeth the factor is 10, giving 30 * 20 * 10 / (30 *
-            ' 20) = 10.0. When the factor list is only {0}, the result is 0.
-            Return (dblRPM * intLowTeeth * arrFactors(arrFactors.Length - 1)) / (intHighTeeth * intLowTeeth)
+            ' The mesh rate (dblRPM times this part's teeth) over the meshes between two meetings
+            ' of the same tooth pair, the product of the tooth counts over their greatest common
+            ' factor. At 30 rpm on the 30 of a 20/30 pair the factor is 10, giving 30 * 30 * 10 /
+            ' (30 * 20) = 15.0. When the factor list is only {0}, the result is 0.
+            Return (dblRPM * xThis * arrFactors(arrFactors.Length - 1)) / (intHighTeeth * intLowTeeth)
         End If
         Return 0
     End Function
