@@ -59,6 +59,17 @@ Partial Public Class Bevel
         End Set
     End Property
 
+    <Category("a Bevel Gear Data"), PropertyOrder(103)>
+    <Description("Number of teeth.")>
+    Public Property Number_of_Teeth() As Integer
+        Get
+            Return m_intNumberOfTeeth
+        End Get
+        Set(ByVal value As Integer)
+            If value <= Default1.objOptions.intMaxNumTeeth Then intNumberOfTeeth = value
+        End Set
+    End Property
+
     <Category("a Bevel Gear Data"), PropertyOrder(104)>
     <Description("Diametral pitch at the outer (heel) end, teeth per inch of pitch diameter.")>
     Public Property Diametral_Pitch() As String

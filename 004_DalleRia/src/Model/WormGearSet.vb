@@ -186,6 +186,28 @@ Partial Public Class WormGearSet
         End Set
     End Property
 
+    <Category("a Worm Gear Set"), PropertyOrder(105)>
+    <Description("Number of teeth of the wheel.")>
+    Public Property Number_of_Teeth() As Integer
+        Get
+            Return m_intNumberOfTeeth
+        End Get
+        Set(ByVal value As Integer)
+            If value <= Default1.objOptions.intMaxNumTeeth Then intNumberOfTeeth = value
+        End Set
+    End Property
+
+    <Category("a Worm Gear Set"), PropertyOrder(106)>
+    <Description("Number of threads (starts) of the worm.")>
+    Public Property Number_of_Threads() As Integer
+        Get
+            Return m_intThreads
+        End Get
+        Set(ByVal value As Integer)
+            intThreads = value
+        End Set
+    End Property
+
     <Category("a Worm Gear Set"), PropertyOrder(100)>
     <Description("Tooth proportions standard of the set.")>
     Public Property Gear_Standard() As Standards
