@@ -31,6 +31,13 @@ Partial Public Class Bevel
         End Get
         Set(ByVal value As ManuFacturingMethod)
             If Not blnLocked Then
+                ' leaving Free_Form drops the typed addendum, face angle and tooth thickness: the
+                ' method's own come back (the pair sets them again for a mated gear)
+                If m_intManufacturingMethod = ManuFacturingMethod.Free_Form AndAlso value <> ManuFacturingMethod.Free_Form Then
+                    m_dblAddendum = m_dblAddendumCoef / m_dblDiametralPitch * Inch
+                    m_dblFaceAngle = 0
+                    m_dblToothThickness = dblCirclePitch / 2
+                End If
                 m_intManufacturingMethod = value
                 m_blnBevelRecalculate = True
             End If
