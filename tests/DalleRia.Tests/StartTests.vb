@@ -170,10 +170,63 @@ Public Class StartTests
             Assert.True(ro.IsReadOnly)
             ClickPIX(ro.Left + ro.Width \ 2, ro.Top + ro.Height \ 2)
             Assert.False(box.Visible)
+            ' a tooth count outside the arrows' limits (3 .. 1000) is refused, without an exception
+            Dim nud As NumericUpDownBoxKC = Module1.txtSpurNumberOfTeethp
+            For Each strTyped As String In New String() {"2", "99999"}
+                ClickPIX(nud.Left + 5, nud.Top + nud.Height \ 2)
+                box.SelectedText = strTyped
+                Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                Assert.Equal(18, DefaultGTX.objSpurGear1.intNumberOfTeeth)
+                Assert.Equal("18", nud.strValue)
+            Next
         Finally
             DefaultGTX.objSpurGear1.Helix_Angle = "0"
             DefaultGTX.objSpurGear2.Helix_Angle = "0"
+            DefaultGTX.objSpurGear1.intNumberOfTeeth = 18
             Main.ResetValuesAll()
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ValueSetInThePropertyGridLandsInTheModel()
+        Dim grd As PropertyGrid = DefaultGTX.objDraviRix.grdData
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            ' below the spur fields, on the active pinion
+            Assert.Same(Main.PIX, grd.Parent)
+            Assert.True(grd.Visible)
+            Assert.True(grd.Top > Module1.picPlanetaryFigure.Top + Module1.picPlanetaryFigure.Height)
+            Assert.Same(DefaultGTX.objSpurGear1, grd.SelectedObject)
+            ' the grid commits a typed entry through its item's SetValue
+            Dim root As GridItem = grd.SelectedGridItem
+            While root.Parent IsNot Nothing
+                root = root.Parent
+            End While
+            Dim item As GridItem = root.GridItems.Cast(Of GridItem).SelectMany(Function(c) c.GridItems.Cast(Of GridItem)).Single(Function(i) i.Label = "Pitch_Diametral_Normal")
+            item.GetType.GetMethod("SetValue").Invoke(item, New Object() {"8", Nothing})
+            Assert.Equal(8, Val(DefaultGTX.objSpurGear1.Pitch_Diametral_Normal), 6)
+            ' recalculated and shown in the fields: major (18 + 2) / 8
+            Assert.Equal(2.5, Val(DefaultGTX.objSpurGear1.Diameter_Major), 3)
+            Assert.Equal(DefaultGTX.objSpurGear1.Diameter_Major, Module1.txtSpurMajorDiameterp.Text)
+        Finally
+            DefaultGTX.objSpurGear1.Pitch_Diametral_Normal = "10"
+            Default1.RecalculateALL()
+            Main.ResetValuesAll()
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SideArrowRetractsAndExpandsTheInputWindow()
+        Dim intWidth As Integer = Main.ClientSize.Width
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            ClickPIX(Main.PIX.ClientSize.Width - 5, 40)
+            Assert.True(Main.PIX.ClientSize.Width < Module1.txtSpurHelixAngle.Left)
+            ClickPIX(Main.PIX.ClientSize.Width - 5, 40)
+            Assert.Equal(intWidth, Main.ClientSize.Width)
+        Finally
             DefaultGTX.objDraviRix.EnableDalnoNex(False)
         End Try
     End Sub

@@ -14,6 +14,7 @@ Public Class Form1
     Private Const X_P As Integer = 210
     Private Const X_G As Integer = 325
     Private Const W_BOX As Integer = 110
+    Private Const GRID_H As Integer = 320
 
     ' field -> objects whose property it shows (first) and writes (all)
     Private m_Targets As New Dictionary(Of Object, Func(Of Object)())
@@ -24,11 +25,19 @@ Public Class Form1
     Private m_ToolTip As New ToolTip
     Private m_strLastTip As String = ""
     Private m_strAssyFile As String = ""
+    ' the property grid section below the fields, and the arrow that retracts the window
+    Private btnGridSection As New SideButtonKC With {.UniqueName = "btnGridSection", .Text = "Properties", .Width = 16,
+        .Alignment = StringFormatFlags.DirectionVertical, .MouseOverText = "Properties of the active part"}
+    Private SideRetactor1 As New SideRetactor With {.Top = 26, .Width = 15, .Height = 30}
+    Private m_intExpandedWidth As Integer = 0
+    Private m_objGridPart As Object
 
     Private Shared ReadOnly m_strTabs() As String = {"Spur_Helical", "Bevel", "Sprocket", "Gear_Belt", "Belt_Pulley", "Worm_Gear_Set", "Splines", "Cycloidal", "Elliptical", "Options"}
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         PIX.Controls.Add(txtEdit)
+        PIX.Controls.Add(frmDalnoNex.grdData)
+        AddHandler frmDalnoNex.grdData.SelectedObjectsChanged, AddressOf grdData_SelectedObjectsChanged
         If colControlsSpur.Count = 0 Then BuildFields()
     End Sub
 
@@ -145,7 +154,10 @@ Public Class Form1
         For Each col As Collection In TabCollections()
             col.Add(lblFormTitle, Before:=1)
             col.Add(cboDalnoNexTabs, After:=1)
+            col.Add(btnGridSection)
+            col.Add(SideRetactor1)
         Next
+        btnLastExpansionButtonPushed = btnGridSection.UniqueName
     End Sub
 
     Private Function TabCollections() As Collection()
@@ -253,7 +265,30 @@ Public Class Form1
         Default1.RecalculateALL()
         DefaultGTX.UpdateTABs()
         ResetValuesAll()
+        frmDalnoNex.grdData.Refresh()
         frmDalnoNex.picScreen.Refresh()
+    End Sub
+
+    ''' <summary>
+    ''' Watches the values of the part grdData shows: one set there recalculates like a typed field.
+    ''' (The property descriptors report every set; Mono's grid raises PropertyValueChanged only
+    ''' when the property reads back the very text that was entered.)
+    ''' </summary>
+    Private Sub grdData_SelectedObjectsChanged(sender As Object, e As EventArgs)
+        If m_objGridPart IsNot Nothing Then
+            For Each pd As ComponentModel.PropertyDescriptor In ComponentModel.TypeDescriptor.GetProperties(m_objGridPart)
+                pd.RemoveValueChanged(m_objGridPart, AddressOf GridValueChanged)
+            Next
+        End If
+        m_objGridPart = frmDalnoNex.grdData.SelectedObject
+        If m_objGridPart Is Nothing Then Exit Sub
+        For Each pd As ComponentModel.PropertyDescriptor In ComponentModel.TypeDescriptor.GetProperties(m_objGridPart)
+            pd.AddValueChanged(m_objGridPart, AddressOf GridValueChanged)
+        Next
+    End Sub
+
+    Private Sub GridValueChanged(sender As Object, e As EventArgs)
+        RefreshAll()
     End Sub
 
     ''' <summary>Refills every field of the collection from the property it names.</summary>
@@ -274,9 +309,39 @@ Public Class Form1
                 CType(ctl, ComboBoxKC).Text = If(v Is Nothing, "", v.ToString)
             ElseIf TypeOf ctl Is TextBoxKC Then
                 CType(ctl, TextBoxKC).Text = If(v Is Nothing, "", v.ToString)
+                ' a field whose property has no setter is shown read-only
+                Dim objs() As Object = Targets(ctl)
+                Dim pd As ComponentModel.PropertyDescriptor = If(objs.Length = 0, Nothing, ComponentModel.TypeDescriptor.GetProperties(objs(0)).Find(ctl.PropertyName, False))
+                If pd IsNot Nothing AndAlso pd.IsReadOnly Then CType(ctl, TextBoxKC).IsReadOnly = True
             End If
         Next
+        PlaceGridSection()
         PIX.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the property grid section below the shown tab's fields: grdData on the active part with
+    ''' its side button on the right, open while that button was the last pushed. The window takes
+    ''' the height of the fields and the section, as far as the screen allows.
+    ''' </summary>
+    Private Sub PlaceGridSection()
+        Dim grd As PropertyGrid = frmDalnoNex.grdData
+        If objActiveComponent Is Nothing AndAlso grd.SelectedObject Is Nothing Then SetActiveAssembly(objAssemblyDraviRix)
+        Dim yTop As Integer = 0
+        For Each ctl As Object In CurrentCollection()
+            If ctl IsNot btnGridSection AndAlso ctl IsNot SideRetactor1 Then yTop = Math.Max(yTop, ctl.Top + ctl.Height)
+        Next
+        yTop += 8
+        Dim blnOpen As Boolean = btnLastExpansionButtonPushed = btnGridSection.UniqueName
+        Dim intH As Integer = 100
+        If blnOpen Then intH = Math.Max(intH, Math.Min(GRID_H, Screen.FromControl(Me).WorkingArea.Bottom - Top - (Height - PIX.Height) - yTop - 8))
+        btnGridSection.Left = CShort(X_G + W_BOX - btnGridSection.Width)
+        btnGridSection.Top = CShort(yTop)
+        btnGridSection.Height = CShort(intH)
+        grd.SetBounds(X_LABEL, yTop, btnGridSection.Left - 4 - X_LABEL, intH)
+        grd.Visible = blnOpen And m_intExpandedWidth = 0
+        ClientSize = New Size(ClientSize.Width, ClientSize.Height - PIX.Height + yTop + intH + 8)
+        SideRetactor1.Left = CShort(PIX.ClientSize.Width - SideRetactor1.Width - 2)
     End Sub
 
     Public Sub ResetValuesAll()
@@ -323,7 +388,7 @@ Public Class Form1
     Private Sub PIX_Paint(sender As Object, e As PaintEventArgs) Handles PIX.Paint
         OverADropDownButton = False
         MouseOverName = ""
-        For Each ctl As Object In CurrentCollection()
+        For Each ctl As Object In ShownControls()
             If ctl.Visible Then ctl.Draw(e.Graphics)
         Next
         If MouseOverName <> m_strLastTip Then
@@ -353,7 +418,7 @@ Public Class Form1
         MouseIsDown = False
         CommitEdit()
         Dim hit As Object = Nothing
-        For Each ctl As Object In CurrentCollection()
+        For Each ctl As Object In ShownControls()
             If ctl.Visible AndAlso TypeOf ctl Is BasicInherit AndAlso CType(ctl, BasicInherit).Contains(e.X, e.Y) Then hit = ctl
         Next
         If hit Is Nothing Then PIX.Invalidate() : Exit Sub
@@ -373,8 +438,31 @@ Public Class Form1
         ElseIf TypeOf hit Is TextBoxKC Then
             Dim txt As TextBoxKC = CType(hit, TextBoxKC)
             If Not txt.IsReadOnly AndAlso m_Targets.ContainsKey(txt) Then BeginEdit(txt)
+        ElseIf hit Is btnGridSection Then
+            btnLastExpansionButtonPushed = If(btnLastExpansionButtonPushed = btnGridSection.UniqueName, "", btnGridSection.UniqueName)
+            PlaceGridSection()
+        ElseIf hit Is SideRetactor1 Then
+            RetractOrExpand()
         End If
         PIX.Invalidate()
+    End Sub
+
+    ''' <summary>While the window is retracted only its arrow is shown.</summary>
+    Private Function ShownControls() As IEnumerable
+        If m_intExpandedWidth > 0 Then Return New Object() {SideRetactor1}
+        Return CurrentCollection()
+    End Function
+
+    ''' <summary>The side arrow: retracts the window to the arrow, and the next click expands it again.</summary>
+    Private Sub RetractOrExpand()
+        If m_intExpandedWidth = 0 Then
+            m_intExpandedWidth = ClientSize.Width
+            ClientSize = New Size(SideRetactor1.Width + 4, ClientSize.Height)
+        Else
+            ClientSize = New Size(m_intExpandedWidth, ClientSize.Height)
+            m_intExpandedWidth = 0
+        End If
+        PlaceGridSection()
     End Sub
 
     ''' <summary>Steps the planetary figure (1, 2, 5 … 12, 30) left or right.</summary>
@@ -435,6 +523,8 @@ Public Class Form1
         m_EditControl = Nothing
         txtEdit.Visible = False
         Dim strOld As String = If(TypeOf ctl Is NumericUpDownBoxKC, ctl.strValue, ctl.Text)
+        ' a typed count obeys the limits of the arrows; outside them it is refused
+        If TypeOf ctl Is NumericUpDownBoxKC AndAlso (Val(txtEdit.Text) < ctl.intLowLimit Or Val(txtEdit.Text) > ctl.intHighLimit) Then Exit Sub
         If txtEdit.Text <> strOld Then WriteValue(ctl, txtEdit.Text)
     End Sub
 

@@ -52,7 +52,7 @@ Partial Public Class frmDalnoNex
     Public ReadOnly Property grdData() As PropertyGrid
         Get
             If m_grdData Is Nothing Then
-                m_grdData = New PropertyGrid
+                m_grdData = New PropertyGrid With {.PropertySort = PropertySort.Categorized, .ToolbarVisible = False}
                 m_grdData.SelectedObject = Default1.objActiveComponent
             End If
             Return m_grdData
