@@ -200,9 +200,9 @@ Partial Public Class frmCreateModels
                 Startup.objDraviRix.blnCreatingModel = False
                 Exit Sub
             End If
-            ' A full name with no backslash means the DraviRix assembly has not been saved to a
-            ' folder. Without that folder there is no assembly path to build into.
-            If InStr(objAssemblyDraviRix.strFullAssyName, "\") < 1 Then
+            ' A full name with no folder separator means the DraviRix assembly has not been saved
+            ' to a folder. Without that folder there is no assembly path to build into.
+            If InStr(objAssemblyDraviRix.strFullAssyName, IO.Path.DirectorySeparatorChar) < 1 Then
                 MessageBox.Show("Please save the DraviRix assembly before modeling in CAD.", "DraviRix", MessageBoxButtons.OK)
                 txtMessage.Text = "Ready"
             Else

@@ -459,6 +459,11 @@ Partial Module DefaultGTX
             objCycloidalSet.Annotation = aCycloidal
         End If
 
+        ' The default designs start unchanged: only what the user changes counts as unsaved.
+        For Each objComponent As Object In colGears
+            objComponent.IsDirty = False
+        Next
+
         ' The view is fitted only after every assembly and annotation has been set up.
         objDraviRix.subZoomToFit()
 
