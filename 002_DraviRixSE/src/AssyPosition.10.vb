@@ -212,7 +212,8 @@ Partial Public Class AssyPosition
     ''' </summary>
     Public Function GetAssemblyNoteText() As String()
         Dim strReturn() As String = {""}
-        Dim padnar As Short = 18
+        ' Label and colon fill the first 37 characters: the drawing-note table cuts its cells there.
+        Dim padnar As Short = 37
         Dim padwid As Short = 12
         If intMateType <> MateType.Gear Then Return strReturn
         If Not TypeOf objComponent Is Spur OrElse Not TypeOf objComponentParent Is Spur Then Return strReturn
@@ -220,17 +221,17 @@ Partial Public Class AssyPosition
         Dim gParent As Spur = CType(objComponentParent, Spur)
 
         ReDim strReturn(10)
-        strReturn(0) = Default1.CadCase("Gear".PadRight(padnar)) & gParent.strName.PadRight(padwid) & gMe.strName
-        strReturn(1) = Default1.CadCase("DP, Normal".PadRight(CInt(padnar + padwid * 0.5))) & gMe.Pitch_Diametral.ToString()
-        strReturn(2) = Default1.CadCase("Module, Normal".PadRight(CInt(padnar + padwid * 0.5))) & gMe.Modular.ToString()
-        strReturn(3) = Default1.CadCase("Number of Teeth".PadRight(padnar)) & gParent.Number_of_teeth.ToString.PadRight(padwid) & gMe.Number_of_teeth.ToString
-        strReturn(4) = Default1.CadCase("Pitch Diameter".PadRight(padnar)) & gParent.Diameter_Pitch.ToString.PadRight(padwid) & gMe.Diameter_Pitch.ToString
-        strReturn(5) = Default1.CadCase("Addendum".PadRight(padnar)) & gParent.Addendum.ToString.PadRight(padwid) & gMe.Addendum.ToString
-        strReturn(6) = Default1.CadCase("Dedendum".PadRight(padnar)) & gParent.Dedendum.ToString.PadRight(padwid) & gMe.Dedendum.ToString
-        strReturn(7) = Default1.CadCase("Center Distance".PadRight(padnar)) & Center_Distance_Actual
-        strReturn(8) = Default1.CadCase("Pressure Angle, Working".PadRight(padnar)) & Pressure_Angle_Working
-        strReturn(9) = Default1.CadCase("Contact Ratio".PadRight(padnar)) & Contact_Ratio
-        strReturn(10) = Default1.CadCase("Gear Ratio".PadRight(padnar)) & Gear_Ratio
+        strReturn(0) = Default1.CadCase("Gear:".PadRight(padnar)) & gParent.strName.PadRight(padwid) & gMe.strName
+        strReturn(1) = Default1.CadCase("DP, Normal:".PadRight(CInt(padnar + padwid * 0.5))) & gMe.Pitch_Diametral.ToString()
+        strReturn(2) = Default1.CadCase("Module, Normal:".PadRight(CInt(padnar + padwid * 0.5))) & gMe.Modular.ToString()
+        strReturn(3) = Default1.CadCase("Number of Teeth:".PadRight(padnar)) & gParent.Number_of_teeth.ToString.PadRight(padwid) & gMe.Number_of_teeth.ToString
+        strReturn(4) = Default1.CadCase("Pitch Diameter:".PadRight(padnar)) & gParent.Diameter_Pitch.ToString.PadRight(padwid) & gMe.Diameter_Pitch.ToString
+        strReturn(5) = Default1.CadCase("Addendum:".PadRight(padnar)) & gParent.Addendum.ToString.PadRight(padwid) & gMe.Addendum.ToString
+        strReturn(6) = Default1.CadCase("Dedendum:".PadRight(padnar)) & gParent.Dedendum.ToString.PadRight(padwid) & gMe.Dedendum.ToString
+        strReturn(7) = Default1.CadCase("Center Distance:".PadRight(padnar)) & Center_Distance_Actual
+        strReturn(8) = Default1.CadCase("Pressure Angle, Working:".PadRight(padnar)) & Pressure_Angle_Working
+        strReturn(9) = Default1.CadCase("Contact Ratio:".PadRight(padnar)) & Contact_Ratio
+        strReturn(10) = Default1.CadCase("Gear Ratio:".PadRight(padnar)) & Gear_Ratio
         Return strReturn
     End Function
 
@@ -240,7 +241,8 @@ Partial Public Class AssyPosition
     ''' </summary>
     Public Function GetSplineAssemblyNoteText() As String()
         Dim strReturn() As String = {""}
-        Dim padnar As Short = 18
+        ' Label and colon fill the first 37 characters: the drawing-note table cuts its cells there.
+        Dim padnar As Short = 37
         Dim padwid As Short = 14
         Dim objMe As Object = objComponent
         If Not (TypeOf objMe Is SplineInternal OrElse TypeOf objMe Is SplineExternal) Then Return strReturn
@@ -260,14 +262,14 @@ Partial Public Class AssyPosition
         End If
 
         ReDim strReturn(7)
-        strReturn(0) = Default1.CadCase("Spline".PadRight(padnar)) & "INTERNAL".PadRight(padwid) & "EXTERNAL"
-        strReturn(1) = Default1.CadCase("Standard".PadRight(padnar)) & objInt.Standard.ToString()
-        strReturn(2) = Default1.CadCase("Root and Fit".PadRight(padnar)) & objInt.Root_and_Fit.ToString().PadRight(padwid) & objExt.Root_and_Fit.ToString()
-        strReturn(3) = Default1.CadCase("Number of Teeth".PadRight(padnar)) & objInt.intNumberOfTeeth.ToString().PadRight(padwid) & objExt.intNumberOfTeeth.ToString()
-        strReturn(4) = Default1.CadCase("Diametral Pitch".PadRight(padnar)) & CStr(objInt.Pitch_Diametral).PadRight(padwid) & CStr(objExt.Pitch_Diametral)
-        strReturn(5) = Default1.CadCase("Module".PadRight(padnar)) & CStr(objInt.Modular).PadRight(padwid) & CStr(objExt.Modular)
-        strReturn(6) = Default1.CadCase("Pressure Angle".PadRight(padnar)) & CStr(objInt.Pressure_Angle).PadRight(padwid) & CStr(objExt.Pressure_Angle)
-        strReturn(7) = Default1.CadCase("Pitch Diameter".PadRight(padnar)) & CStr(objInt.Diameter_Pitch).PadRight(padwid) & CStr(objExt.Diameter_Pitch)
+        strReturn(0) = Default1.CadCase("Spline:".PadRight(padnar)) & "INTERNAL".PadRight(padwid) & "EXTERNAL"
+        strReturn(1) = Default1.CadCase("Standard:".PadRight(padnar)) & objInt.Standard.ToString()
+        strReturn(2) = Default1.CadCase("Root and Fit:".PadRight(padnar)) & objInt.Root_and_Fit.ToString().PadRight(padwid) & objExt.Root_and_Fit.ToString()
+        strReturn(3) = Default1.CadCase("Number of Teeth:".PadRight(padnar)) & objInt.intNumberOfTeeth.ToString().PadRight(padwid) & objExt.intNumberOfTeeth.ToString()
+        strReturn(4) = Default1.CadCase("Diametral Pitch:".PadRight(padnar)) & CStr(objInt.Pitch_Diametral).PadRight(padwid) & CStr(objExt.Pitch_Diametral)
+        strReturn(5) = Default1.CadCase("Module:".PadRight(padnar)) & CStr(objInt.Modular).PadRight(padwid) & CStr(objExt.Modular)
+        strReturn(6) = Default1.CadCase("Pressure Angle:".PadRight(padnar)) & CStr(objInt.Pressure_Angle).PadRight(padwid) & CStr(objExt.Pressure_Angle)
+        strReturn(7) = Default1.CadCase("Pitch Diameter:".PadRight(padnar)) & CStr(objInt.Diameter_Pitch).PadRight(padwid) & CStr(objExt.Diameter_Pitch)
         Return strReturn
     End Function
 
