@@ -143,14 +143,15 @@ Partial Module CadRoutines
         objpartCad.SelectByID(strPlane(objpartCad, 3), "PLANE", 0, 0, 0)
         objpartCad.AndSelectByID(strPlane(objpartCad, 1), "PLANE", 0, 0, 0)
         objpartCad.InsertAxis2(True)
+        Dim objHobAxis As Object = objpartCad.FeatureByPositionReverse(0)
 
         Dim objBevelCavity = RenameCavityRev1(objpartCad)
 
         Dim colKeep As New Collection
         colKeep.Add(objBevelCavity)
         ' Two instances spaced π apart put a copy of the renamed cavity on the opposite side of
-        ' the wheel.
-        Dim objPCS = PatternCircularCI(objCAD, objpartCad, "HobSide1", colKeep, "Axis3",, 2, Math.PI, "HobSide2", False, 0#)
+        ' the wheel, about the axis just made.
+        Dim objPCS = PatternCircularCI(objCAD, objpartCad, "HobSide1", colKeep, "Axis3", objHobAxis, 2, Math.PI, "HobSide2", False, 0#)
         ' The collection now holds the two-sided pattern, so the tooth pattern below repeats both
         ' hob sides together.
         colKeep.Clear()
