@@ -80,6 +80,44 @@ Partial Public Class Spur
         Return F
     End Function
 
+    ''' <summary>
+    ''' The tooth sketch with its flank spline as the pieces a CAD sketch draws for it under the arcs
+    ''' option: arcs through the points 0-1-2, 2-3-4, ..., a line where three points are in line and
+    ''' for a last single step.
+    ''' </summary>
+    Private Function colFlankArcs(ByVal colIn As Collection) As Collection
+        Dim F As New Collection
+        For Each obj As Object In colIn
+            If Not TypeOf obj Is SplineCI Then
+                F.Add(obj)
+                Continue For
+            End If
+            Dim db() As Double = CType(obj, SplineCI).DB
+            Dim n As Integer = db.Length \ 2
+            Dim i As Integer = 0
+            Do While i < n - 1
+                Dim k As Integer = Min(i + 2, n - 1)
+                Dim x1 As Double = db(2 * i), y1 As Double = db(2 * i + 1)
+                Dim x2 As Double = db(2 * i + 2), y2 As Double = db(2 * i + 3)
+                Dim x3 As Double = db(2 * k), y3 As Double = db(2 * k + 1)
+                Dim dblCross As Double = (x2 - x1) * (y3 - y1) - (y2 - y1) * (x3 - x1)
+                If Abs(dblCross) < 0.0000000001 Then
+                    F.Add(NewLine(x1, y1, x3, y3))
+                Else
+                    Dim d As Double = 2 * (x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2))
+                    Dim A As New ArcByCSECI
+                    A.Xs = x1 : A.Ys = y1 : A.Xe = x3 : A.Ye = y3
+                    A.Xc = ((x1 * x1 + y1 * y1) * (y2 - y3) + (x2 * x2 + y2 * y2) * (y3 - y1) + (x3 * x3 + y3 * y3) * (y1 - y2)) / d
+                    A.Yc = ((x1 * x1 + y1 * y1) * (x3 - x2) + (x2 * x2 + y2 * y2) * (x1 - x3) + (x3 * x3 + y3 * y3) * (x2 - x1)) / d
+                    A.Direction = If(dblCross > 0, 1, -1)
+                    F.Add(A)
+                End If
+                i = k
+            Loop
+        Next
+        Return F
+    End Function
+
     Private Function NewLine(ByVal xs As Double, ByVal ys As Double, ByVal xe As Double, ByVal ye As Double) As LineCI
         Dim L As New LineCI
         L.Xs = xs : L.Ys = ys : L.Xe = xe : L.Ye = ye
@@ -235,6 +273,7 @@ Partial Public Class Spur
                     .Depth2 = dblFaceWidth / 2 + dblAddendum
                 Else
                     .SketchCI.Entities = colToothEntities(0)
+                    If blnForDXF And Default1.objOptions.Tooth_Creation = Options.enmToothCreation.With_Arcs Then .SketchCI.Entities = colFlankArcs(.SketchCI.Entities)
                     ' A helical or sectionally crowned tooth is made by the sweep/loft below; the
                     ' sketch stays for CreateToothEntitiesOnly and a zero extrude adds nothing.
                     If isHelical Or intNumOfSketches > 1 Then
