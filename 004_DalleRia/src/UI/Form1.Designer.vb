@@ -40,6 +40,7 @@ Partial Class Form1
     Friend WithEvents mnuToolsSolidWorks As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsSolidWorksAnnotations As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsSaveDefaultAnnotation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsAnnotationSelector As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDalnoNexPRO As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPROEditCADModels As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsInventorAnnotations As System.Windows.Forms.ToolStripMenuItem
@@ -86,6 +87,7 @@ Partial Class Form1
         Me.mnuToolsSolidWorks = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsSolidWorksAnnotations = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsSaveDefaultAnnotation = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuToolsAnnotationSelector = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDalnoNexPRO = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPROEditCADModels = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsInventorAnnotations = New System.Windows.Forms.ToolStripMenuItem()
@@ -159,6 +161,9 @@ Partial Class Form1
         Me.mnuToolsSolidWorksAnnotations.Text = "SolidWorks: insert annotations"
         Me.mnuToolsSaveDefaultAnnotation.Name = "mnuToolsSaveDefaultAnnotation"
         Me.mnuToolsSaveDefaultAnnotation.Text = "Save default annotations"
+        Me.mnuTools.DropDownItems.Add(Me.mnuToolsAnnotationSelector)
+        Me.mnuToolsAnnotationSelector.Name = "mnuToolsAnnotationSelector"
+        Me.mnuToolsAnnotationSelector.Text = "Annotation Selector"
         Me.mnuDalnoNexPRO.Name = "mnuDalnoNexPRO"
         Me.mnuDalnoNexPRO.Text = "&PRO"
         Me.mnuDalnoNexPRO.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuPROEditCADModels, Me.mnuPROEditCADModelsRevised, Me.mnuPROShowAlertReadout, Me.mnuPROToolsCreateDXFFile})

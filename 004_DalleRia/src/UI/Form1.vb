@@ -718,6 +718,11 @@ Public Class Form1
         DraviRix.CadRoutines.InsertAnnotations(False)
     End Sub
 
+    ''' <summary>Puts the active component's annotation in the property grid, where the annotation jobs read it.</summary>
+    Private Sub mnuToolsAnnotationSelector_Click(sender As Object, e As EventArgs) Handles mnuToolsAnnotationSelector.Click
+        If objActiveComponent IsNot Nothing Then frmDalnoNex.grdData.SelectedObject = objActiveComponent.Annotation
+    End Sub
+
     Private Sub mnuPROEditCADModels_Click(sender As Object, e As EventArgs) Handles mnuPROEditCADModels.Click
         If Default1.objEditComp Is Nothing OrElse Default1.objEditComp.IsDisposed Then Default1.objEditComp = New frmCadEditModels
         Default1.objEditComp.Show()
