@@ -51,17 +51,22 @@ Namespace SldWorks
             Dim objItem As Object = Nothing
             If strName = "" Then
                 objItem = strType & " at " & Fmt.P3(x, y, z)
-            ElseIf strName.Equals("Point1@Origin", StringComparison.OrdinalIgnoreCase) Then
-                objItem = FindFeature("Origin")
             Else
-                objItem = FindFeature(strName)
-                If objItem Is Nothing AndAlso Parameters.ContainsKey(strName) Then objItem = Parameters(strName)
+                objItem = NamedItem(strName)
                 If objItem Is Nothing AndAlso ActiveSketch IsNot Nothing AndAlso strType.ToUpperInvariant() = "SKETCHSEGMENT" Then objItem = strName
             End If
             If objItem Is Nothing Then Return False
             Selection.Selected.Add(objItem)
             SelectedNames.Add(If(strName = "", CStr(objItem), strName))
             Return True
+        End Function
+
+        ''' The named item the document holds (a feature, a dimension "D1@Sketch1", the origin point), or Nothing.
+        Friend Function NamedItem(ByVal strName As String) As Object
+            If strName.Equals("Point1@Origin", StringComparison.OrdinalIgnoreCase) Then Return FindFeature("Origin")
+            Dim objItem As Object = FindFeature(strName)
+            If objItem Is Nothing AndAlso Parameters.ContainsKey(strName) Then objItem = Parameters(strName)
+            Return objItem
         End Function
 
         ''' Selects an object the program holds (a feature, a sketch segment or point), as its Select methods do.
@@ -578,20 +583,32 @@ Namespace SldWorks
             End Get
         End Property
 
-        ''' Components are selected as "Name-1@Assembly".
+        ''' Components are selected as "Name-1@Assembly", an item of one as "Item@Name-1@Assembly" when the component's
+        ''' document holds that item.
         Friend Overrides Function SelectItem(ByVal strName As String, ByVal strType As String, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal blnAppend As Boolean) As Boolean
             If MyBase.SelectItem(strName, strType, x, y, z, blnAppend) Then Return True
             Dim strComponent As String = strName.Split("@"c)(0)
-            Dim strPart As String = If(strName.Contains("@"), strName.Substring(strName.IndexOf("@"c) + 1), "")
             For Each strHave As String In m_colComponents
+                Dim intAt As Integer = strName.IndexOf("@" & strHave & "@", StringComparison.OrdinalIgnoreCase)
                 If strName.StartsWith(strHave & "@", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(strComponent, strHave, StringComparison.OrdinalIgnoreCase) OrElse
-                   strPart.StartsWith(strHave & "@", StringComparison.OrdinalIgnoreCase) Then
+                   (intAt > 0 AndAlso ComponentDoc(strHave).NamedItem(strName.Substring(0, intAt)) IsNot Nothing) Then
                     Selection.Selected.Add(strName)
                     SelectedNames.Add(strName)
                     Return True
                 End If
             Next
             Return False
+        End Function
+
+        ''' The document of an inserted component: the open one, else the one its file holds.
+        Private Function ComponentDoc(ByVal strComponent As String) As ModelDoc2
+            Dim strFile As String = m_colFiles(strComponent)
+            Dim objDoc As ModelDoc2 = App.FindDoc(strFile)
+            If objDoc Is Nothing Then
+                objDoc = New PartDoc(App, Fmt.BaseName(strFile))
+                objDoc.ReadText(File.ReadAllLines(strFile))
+            End If
+            Return objDoc
         End Function
 
         ''' Inserts each file at its transform (16 numbers each); a missing file gives Nothing.
