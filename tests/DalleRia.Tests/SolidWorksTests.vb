@@ -17,8 +17,10 @@ Public Class SolidWorksTests
     Private ReadOnly m_strDir As String = Path.Combine(Path.GetTempPath(), "swtest" & Guid.NewGuid().ToString("N").Substring(0, 8))
     Private ReadOnly m_objMessages As New MessageBoxCatcher
     Private ReadOnly m_colMessages As List(Of String) = m_objMessages.Texts
+    Private ReadOnly m_objStart As ProgramStart
 
-    Public Sub New()
+    Public Sub New(ByVal objStart As ProgramStart)
+        m_objStart = objStart
         If DalleRia.DefaultGTX.objSpurAssy.colAssyPositions.Count = 0 Then DalleRia.DefaultGTX.CreateAssemblies()
         Directory.CreateDirectory(m_strDir)
     End Sub
@@ -44,6 +46,11 @@ Public Class SolidWorksTests
         GetType(DraviRix.frmCreateModels).GetMethod("OK_Button_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.btnOK, EventArgs.Empty})
     End Sub
 
+    ''' <summary>A click on a menu item of the input window: its handler runs.</summary>
+    Private Shared Sub ClickMenu(ByVal strHandler As String)
+        GetType(Form1).GetMethod(strHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(DalleRia.My.MyProject.Forms.Form1, {Nothing, EventArgs.Empty})
+    End Sub
+
     Private Shared Function CAD() As SldWorks.SldWorks
         Return DraviRix.CadRoutines.GetCAD()
     End Function
@@ -63,11 +70,18 @@ Public Class SolidWorksTests
         Throw New Xunit.Sdk.XunitException("no parameter " & strName)
     End Function
 
-    ''' <summary>Saves the spur design through the input window's save; 001 wants a "\" in the design's name.</summary>
+    ''' <summary>The designs as a fresh start leaves them: what other tests changed since counts as unchanged.</summary>
+    Private Sub FreshStart()
+        For Each c As Object In DalleRia.Default1.colGears
+            If Not m_objStart.ChangedAtStart.Contains(c) Then c.IsDirty = False
+        Next
+    End Sub
+
+    ''' <summary>Saves the spur design through the input window's save.</summary>
     Private Sub SaveSpurDesign()
         DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSpurAssy
         Dim f1 As Form1 = DalleRia.My.MyProject.Forms.Form1
-        GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f1, {m_strDir & "/\SpurAssembly01.gtx"})
+        GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f1, {Path.Combine(m_strDir, "SpurAssembly01.gtx")})
     End Sub
 
     ''' <summary>Runs the dialog's create-all with the assembly (existing parts rebuilt); parts go to folder & "\" & name.</summary>
@@ -127,11 +141,9 @@ Public Class SolidWorksTests
 
     <Fact>
     Public Sub CreateAllBuildsTheAssemblyWithMates()
+        ' A fresh start, the spur design saved to a folder.
+        FreshStart()
         SaveSpurDesign()
-        ' The other default designs count as saved too.
-        For Each c As Object In DalleRia.Default1.colGears
-            If c IsNot DalleRia.DefaultGTX.objSpurGear1 AndAlso c IsNot DalleRia.DefaultGTX.objSpurGear2 Then c.IsDirty = False
-        Next
         CreateSpurAssembly()
         Assert.Empty(m_colMessages)
 
@@ -150,10 +162,8 @@ Public Class SolidWorksTests
     Public Sub CreateAllNeedsASavedDesign()
         Dim assy As AssemblyGTX = DalleRia.DefaultGTX.objSpurAssy
         ' A changed component: the user is asked to save, nothing is built.
+        FreshStart()
         SaveSpurDesign()
-        For Each c As Object In DalleRia.Default1.colGears
-            c.IsDirty = False
-        Next
         DalleRia.DefaultGTX.objSpurGear2.IsDirty = True
         CreateSpurAssembly()
         Assert.Equal(1, m_colMessages.Count)
@@ -231,5 +241,126 @@ Public Class SolidWorksTests
         Dim strWheel As String = ActiveText("wheel.SLDPRT")
         Assert.Contains("feature Worm01_wheel revolve ", strWheel)
         Assert.Matches("feature HobSide1 cavity of Cutter-1@InterimAssy( \+ Cutter-\d+@InterimAssy){19}" & vbCrLf, strWheel)
+        ' The cut and its copy half a turn round, then that pair for each of the 60 tooth spaces about the wheel's axis.
+        Assert.Matches("feature HobSide2 circular-pattern count=2 spacing=3.141592654 of Axis2\(mark 1\) \+ HobSide1\(mark 4\)", strWheel)
+        Assert.Matches("feature PatternWorm01 circular-pattern count=60 .*of Axis1 \+ HobSide2\(mark 4\)", strWheel)
+    End Sub
+
+    ''' <summary>A new drawing in the stand-in with its view active, as the note jobs want it open.</summary>
+    Private Shared Sub NewDrawing()
+        Dim sw As SldWorks.SldWorks = CAD()
+        sw.NewDocument(sw.GetDocumentTemplate(3, "", 0, 0, 0), 0, 0, 0)
+    End Sub
+
+    <Fact>
+    Public Sub GearAndSplineNotesGiveTheirTables()
+        ' The gear of the spur pair, then the internal spline of the spline joint, each the active position of its tab.
+        Try
+            NewDrawing()
+            Dialog(DalleRia.DefaultGTX.objSpurGear2, DalleRia.DefaultGTX.objAPSpurGear2)
+            DraviRix.CadRoutines.InsertAnnotationsGearAssemblyNote(False)
+            DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSplineAssy
+            Dialog(DalleRia.DefaultGTX.objSplineINT, DalleRia.DefaultGTX.objAPSplineINT)
+            DraviRix.CadRoutines.InsertAnnotationsSplineAssembly(False)
+        Finally
+            DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSpurAssy
+        End Try
+        Assert.Empty(m_colMessages)
+        Dim strText As String = ActiveText("notes.SLDDRW")
+        ' Label and values side by side: the pinion's 18 teeth against the gear's 28.
+        Assert.Contains("table rows=11 columns=2", strText)
+        Assert.Matches("(?i)  number of teeth:\t18 +28\r\n", strText)
+        Assert.Contains("table rows=8 columns=2", strText)
+        Assert.Matches("(?i)  spline:\tINTERNAL +EXTERNAL\r\n", strText)
+    End Sub
+
+    <Fact>
+    Public Sub DxfTeethHaveTheirFlanks()
+        Dim strFile As String = Path.Combine(m_strDir, "teeth.dxf")
+        Dim enmTooth = DalleRia.Default1.objOptions.Tooth_Creation
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim dlg As SaveFileDialog = DalleRia.DefaultGTX.objDraviRix.SaveFileDialog1
+        ' The save dialog gets the file name typed and Save pressed.
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim cbo As ComboBox = GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg)
+                                 If cbo Is Nothing OrElse cbo.FindForm() Is Nothing OrElse Not cbo.FindForm().Visible Then Exit Sub
+                                 tmr.Stop()
+                                 cbo.Text = strFile
+                                 CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                             End Sub
+        Try
+            DalleRia.Default1.objOptions.Tooth_Creation = Options.enmToothCreation.With_Arcs
+            Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
+            tmr.Start()
+            ClickMenu("mnuToolsSolidWorksDXFTeeth_Click")
+        Finally
+            tmr.Dispose()
+            DalleRia.Default1.objOptions.Tooth_Creation = enmTooth
+        End Try
+        ' 18 teeth, each its tip arc and the arcs of its flank.
+        Dim intArcs As Integer = File.ReadAllLines(strFile).Count(Function(l) l = "ARC")
+        Assert.Equal(0, intArcs Mod 18)
+        Assert.True(intArcs > 18 * 2, intArcs & " arcs")
+    End Sub
+
+    <Fact>
+    Public Sub AnnotationsOfTheSelectedAnnotationGiveTheTable()
+        Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
+        NewDrawing()
+        ' Tools > Annotation Selector puts the pinion's annotation in the grid; then Tools > SolidWorks annotations.
+        ClickMenu("mnuToolsAnnotationSelector_Click")
+        Assert.Same(DalleRia.DefaultGTX.objSpurGear1.Annotation, DalleRia.DefaultGTX.objDraviRix.grdData.SelectedObject)
+        ClickMenu("mnuToolsSolidWorksAnnotations_Click")
+        Assert.Empty(m_colMessages)
+        Assert.Matches("(?i)  number of teeth:?\t\$PRPSHEET:""Number of Teeth""\r\n", ActiveText("annotations.SLDDRW"))
+    End Sub
+
+    <Fact>
+    Public Sub PlanetsAreMatedOnTheCarrierPlateAxes()
+        ' The plate templates are opened beside the running program, the runner's folder here.
+        Dim strTemplates As String = Path.Combine(Application.StartupPath, "Documents", "SolidWorks files")
+        Dim blnCopied As Boolean = Not Directory.Exists(strTemplates)
+        Directory.CreateDirectory(strTemplates)
+        For Each strFile As String In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(frmDalnoNex).Assembly.Location), "Documents", "SolidWorks files"))
+            File.Copy(strFile, Path.Combine(strTemplates, Path.GetFileName(strFile)), True)
+        Next
+        Dim objAssy As AssemblyGTX = DalleRia.DefaultGTX.objSpurAssy
+        Dim objPC As PlanetCarrier = DalleRia.DefaultGTX.objPlanetCarrier
+        Dim apCarrier As DraviRixSE.AssyPosition = DalleRia.DefaultGTX.objAPPlanetCarrier
+        Dim enmType = DalleRia.DefaultGTX.objAPSpurGear2.Gear_Type, enmMode = objAssy.PlanetMode, intPlanets As Integer = objAssy.intPlanets, strCarrier As String = apCarrier.strComponentName
+        Dim strGear As String = Path.Combine(m_strDir, "SpurGear2.SLDPRT"), strPlate As String = ""
+        ' Four planets (the gear of the pair) round the sun, on a carrier.
+        apCarrier.strComponentName = objPC.strName
+        DalleRia.Default1.colGears.Add(objPC)
+        objAssy.PlanetMode = Options.PlanetMode.Figure_1
+        objAssy.intPlanets = 4
+        DalleRia.DefaultGTX.objAPSpurGear2.Gear_Type = Spur.GearType.Revolving_Driver
+        DalleRia.DefaultGTX.objSpurGear1.strPath = m_strDir & "/"
+        Try
+            Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1).ModifyCarrierPlate(CAD(), Nothing, "", DalleRia.DefaultGTX.objSpurGear1, objPC, DalleRia.DefaultGTX.objAPSpurGear1, 0.0254, strPlate)
+            DraviRix.CadRoutines.CreatePartInCad(DalleRia.DefaultGTX.objSpurGear2, DalleRia.DefaultGTX.objAPSpurGear2, strGear, 0)
+            Dim objCadAssy As Object = DraviRix.CadRoutines.StartNewAssembly(CAD(), "in")
+            DraviRix.CadRoutines.SaveCadAssembly(objCadAssy, Path.Combine(m_strDir, "Planets"))
+            DraviRix.CadRoutines.AddComponentToAssembly(CAD(), objCadAssy, Path.Combine(m_strDir, strPlate & ".SLDPRT"), "Default", 0, 0, 0, 0, "Z"c)
+            For k As Integer = 1 To 4
+                DraviRix.CadRoutines.AddComponentToAssembly(CAD(), objCadAssy, strGear, "Default", 0, 0, 0, 0, "Z"c)
+            Next
+            DraviRix.CadRoutines.AddCadPlanet1ToCarrierMate(objCadAssy, 0, DalleRia.DefaultGTX.objAPSpurGear2, "Planets", apCarrier, "-1@Planets")
+        Finally
+            DalleRia.DefaultGTX.objSpurGear1.strPath = ""
+            DalleRia.DefaultGTX.objAPSpurGear2.Gear_Type = enmType
+            objAssy.intPlanets = intPlanets
+            objAssy.PlanetMode = enmMode
+            DalleRia.Default1.colGears.Remove(DalleRia.Default1.colGears.Count)
+            apCarrier.strComponentName = strCarrier
+            If blnCopied Then Directory.Delete(strTemplates, True)
+        End Try
+        Assert.Empty(m_colMessages)
+        ' Planet k on the plate's axis k + 1.
+        Dim strText As String = ActiveText("planets.SLDASM")
+        For k As Integer = 1 To 4
+            Assert.Contains($"between Axis1@SpurGear2-{k}@Planets + Axis{k + 1}@Planet_Carrier-1@Planets" & vbCrLf, strText)
+        Next
     End Sub
 End Class

@@ -10,6 +10,9 @@ Imports DalnoNex
 ''' and shows the input window Form1.
 ''' </summary>
 Public Class ProgramStart
+    ''' <summary>The components that count as changed right after the start.</summary>
+    Public ReadOnly ChangedAtStart As New List(Of Object)
+
     Public Sub New()
         ' Under the test runner the entry assembly is the runner; the program reads its own version
         ' (licence files, registration pictures) through My.Application.Info.
@@ -25,6 +28,9 @@ Public Class ProgramStart
         Dim h As IntPtr = DalleRia.My.MyProject.Forms.frmRegistration.Handle
         DalleRia.My.MyProject.Forms.frmDalnoNex.Show()
         Application.DoEvents()
+        For Each c As Object In Default1.colGears
+            If c.IsDirty Then ChangedAtStart.Add(c)
+        Next
     End Sub
 End Class
 
