@@ -294,7 +294,12 @@ Partial Public Class frmSizing
         Dim strFilePath As String = System.IO.Path.Combine(Application.StartupPath, "Documents", "Sizing Manual.pdf")
         If System.IO.File.Exists(strFilePath) Then
             Try
-                System.Diagnostics.Process.Start(strFilePath)
+                ' Where there is no shell to open a document (Mono on Linux), the desktop's opener does.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    System.Diagnostics.Process.Start("xdg-open", """" & strFilePath & """")
+                Else
+                    System.Diagnostics.Process.Start(strFilePath)
+                End If
             Catch ex As Exception
                 MessageBox.Show("The sizing manual could not be displayed.", "DraviRixSE", MessageBoxButtons.OK)
             End Try
