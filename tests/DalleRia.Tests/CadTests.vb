@@ -40,8 +40,8 @@ Public Class CadTests
             Return {L.Xs, L.Ys, L.Xe, L.Ye}
         ElseIf TypeOf objE Is ArcByCSECI Then
             Dim A As ArcByCSECI = objE
-            If A.Direction = 1 Then Return {A.Xs, A.Ys, A.Xe, A.Ye}
-            Return {A.Xe, A.Ye, A.Xs, A.Ys}
+            ' Direction only says which way round (1 counter-clockwise); an arc runs from its start.
+            Return {A.Xs, A.Ys, A.Xe, A.Ye}
         End If
         Dim d() As Double = CType(objE, SplineCI).DB
         Dim n As Integer = If(CType(objE, SplineCI).Is2d, 2, 3)

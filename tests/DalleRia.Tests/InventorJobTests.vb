@@ -323,6 +323,16 @@ Public Class InventorJobTests
                 Assert.InRange(r, 0.775 - 0.0001, 1.0 + 0.0001)
             Next
         Next
+        ' Between the spaces, 18 arcs about the axis on the tip circle, each over the top land:
+        ' 2 (s / d + inv α − inv α_a) with s = π / 20, d = 1.8 in, α = 20° and cos α_a = 0.9 cos α / 1.
+        Dim Inv = Function(a As Double) Math.Tan(a) - a
+        Dim dblLand As Double = 2 * (Math.PI / 20 / 1.8 + Inv(Math.PI / 9) - Inv(Math.Acos(0.9 * Math.Cos(Math.PI / 9)))) * 180 / Math.PI
+        Dim colTip = colTooth.Where(Function(e) e("0") = "ARC" AndAlso Val(e("10")) = 0 AndAlso Val(e("20")) = 0).ToList
+        Assert.Equal(18, colTip.Count)
+        For Each e In colTip
+            Assert.Equal(1.0, Val(e("40")), 6)
+            Assert.InRange((Val(e("51")) - Val(e("50")) + 360) Mod 360, dblLand - 0.001, dblLand + 0.001)
+        Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
     End Sub
     ''' <summary>

@@ -68,7 +68,7 @@ Public Class ModelTests
             g.Addendum_Modification_Coefficient = "0.3"
             Dim db() As Double = g.myDB
 
-            ' One tooth space centred on +X; the list starts on the tip circle, on the +Y flank.
+            ' One tooth space centred on +X; the list starts on the tip circle, on the −Y flank.
             Dim rb As Double = 18 * 2 / 2 * Cos(20 * Deg)
             Dim s As Double = (PI / 2 + 2 * 0.3 * Tan(20 * Deg)) * 2
             Dim theta0 As Double = PI / 18 - s / 36 - Inv(20 * Deg)   ' half the space, on the base circle
@@ -81,7 +81,7 @@ Public Class ModelTests
                 Dim t As Double = Sqrt((r / rb) ^ 2 - 1)
                 Dim xi As Double = rb * (Cos(t) + t * Sin(t)), yi As Double = rb * (Sin(t) - t * Cos(t))
                 Assert.Equal(xi * Cos(theta0) - yi * Sin(theta0), db(k), 5)
-                Assert.Equal(xi * Sin(theta0) + yi * Cos(theta0), db(k + 1), 5)
+                Assert.Equal(-(xi * Sin(theta0) + yi * Cos(theta0)), db(k + 1), 5)
                 n += 1
             Next
             Assert.True(n >= 8, "flank points above the form circle: " & n)

@@ -21,7 +21,7 @@ Partial Public Module DrawRoutines
         F.SetOffset(X, Y, Z)
         Dim intPts As Integer = db.Length \ 2
         ReDim pts(intPts - 1)
-        Dim xFirst, yFirst, xLast, yLast, xPrev, yPrev, x0First, y0First As Double
+        Dim xFirst, yFirst, xLast, yLast, xPrev, yPrev, x0Last, y0Last As Double
         For h As Integer = 0 To intTeeth - 1
             Dim a As Double = h / intTeeth * PI * 2 + myAP.sngMateCompensateAngle
             For k As Integer = 0 To intPts - 1
@@ -34,15 +34,15 @@ Partial Public Module DrawRoutines
             Next
             If pts.Length > 1 Then g.DrawCurve(myPen, pts, 0)
             ' Tooth h - 1 lies 2π / N further on (the rotation above is by -a), so the arc runs up
-            ' from this tooth's first point to the previous tooth's last point.
+            ' from this tooth's last point (its +Y tip) to the previous tooth's first point.
             If h = 0 Then
-                x0First = xFirst : y0First = yFirst
+                x0Last = xLast : y0Last = yLast
             Else
-                DrawArc3dByCSE(g, myPen, chrAxis, xFirst + X, yFirst + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
+                DrawArc3dByCSE(g, myPen, chrAxis, xLast + X, yLast + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
             End If
-            xPrev = xLast : yPrev = yLast
+            xPrev = xFirst : yPrev = yFirst
         Next
-        If intTeeth > 1 Then DrawArc3dByCSE(g, myPen, chrAxis, x0First + X, y0First + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
+        If intTeeth > 1 Then DrawArc3dByCSE(g, myPen, chrAxis, x0Last + X, y0Last + Y, xPrev + X, yPrev + Y, X, Y, 0, 0, Z, sngEW, sngNS, 0, 5, dblScale, 1)
     End Sub
 
     ''' <summary>

@@ -67,7 +67,8 @@ Partial Public Class Spur
             .Ye = db(1)
             .Xc = 0
             .Yc = 0
-            .Direction = 1
+            ' External outlines end on +Y, so their arc back to the start runs clockwise.
+            .Direction = If(m_intKind = ExternalInternalRack.Internal, 1, -1)
             .DimOrient(0) = EntitiesCI.DimensionOrient.Concentric
             .DimensionPartner(0) = 0
             If m_intKind = ExternalInternalRack.Internal Then

@@ -4,10 +4,10 @@ Imports System.Math
 
 ''' <summary>
 ''' Tooth outline generators for Spur, SplineInternal and SplineExternal. An outline is a flat
-''' x, y list of one tooth space centred on the +X axis: it starts at the tip circle on the +Y
+''' x, y list of one tooth space centred on the +X axis: it starts at the tip circle on the −Y
 ''' flank, runs down that flank and its root fillet to the middle of the root (the middle point of
-''' the list, y = 0) and back up the mirrored flank to the tip circle on −Y (the sizing outline,
-''' blnDense, runs the other way round). The point count is therefore odd. Racks and face gears get the five-point rack layout instead (root corner,
+''' the list, y = 0) and back up the mirrored flank to the tip circle on +Y (internal teeth run
+''' the other way round, except in the sizing outline, blnDense). The point count is therefore odd. Racks and face gears get the five-point rack layout instead (root corner,
 ''' pitch point, tip-round centre, tip-round start, tip corner; pitch line at x = 0, tip towards −x).
 ''' </summary>
 Public Module ToothGeometry
@@ -130,10 +130,12 @@ Public Module ToothGeometry
 
         ' half runs from the root middle to the tip on the +x side of a space centred on +Y.
         ' Turned by −90° (x, y) → (y, −x) it is the −Y flank of a space centred on +X.
-        ' blnDense (sizing) lists the outline the other way round, from the tip on −Y: SpurSizing
-        ' turns it half a pitch clockwise and reads the second half as the flank of the tooth
-        ' then centred on +X, which is the +Y flank.
-        Dim sgn As Double = If(blnDense, -1.0#, 1.0#)
+        ' The outline lists that flank from the tip down, then the mirrored +Y flank up: the DXF
+        ' export turns each space a pitch on and joins its first point to the previous space's
+        ' last by the top land; SpurSizing turns it half a pitch clockwise and reads the second
+        ' half as the flank of the tooth then centred on +X, the +Y flank. Internal teeth outside
+        ' sizing start on +Y, the order the DXF export and the screen read for them.
+        Dim sgn As Double = If(blnDense Or Not T.internal, -1.0#, 1.0#)
         Dim n As Integer = half.Count
         ReDim db((2 * n - 1) * 2 - 1)
         Dim k As Integer = 0
