@@ -256,6 +256,19 @@ Public Class InventorJobTests
     End Sub
 
     <Fact>
+    Public Sub TheXyFileOfAnUnsavedDesignGoesToMyDocuments()
+        Dim strFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), DefaultGTX.objSpurGear1.strName & ".txt")
+        DefaultGTX.tabDalnoNexSelectedIndex = 0
+        m_colAnswers.Enqueue("Yes")
+        Try
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.TXT, Nothing, False, "")
+            Assert.Equal(DefaultGTX.objSpurGear1.myDB.Length \ 2, File.ReadAllLines(strFile).Length)
+        Finally
+            File.Delete(strFile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SetCustomInfoAddsAPropertyOnceAndOverwritesItAfterwards()
         Dim objDoc As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
         CadRoutines.SetCustomInfo(objDoc, "Face Width", "str", "1.000in", 0, "New")

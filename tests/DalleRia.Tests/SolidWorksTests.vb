@@ -72,6 +72,7 @@ Public Class SolidWorksTests
 
     ''' <summary>Runs the dialog's create-all with the assembly (existing parts rebuilt); parts go to folder & "\" & name.</summary>
     Private Sub CreateSpurAssembly()
+        Dim strPath As String = DalleRia.DefaultGTX.objSpurGear1.strPath
         DalleRia.DefaultGTX.objSpurGear1.strPath = m_strDir & "/"
         DalleRia.DefaultGTX.objSpurGear2.strPath = m_strDir & "/"
         Try
@@ -80,8 +81,8 @@ Public Class SolidWorksTests
             frm.cboModelCreate.SelectedIndex = 1
             ClickCreate(frm)
         Finally
-            DalleRia.DefaultGTX.objSpurGear1.strPath = ""
-            DalleRia.DefaultGTX.objSpurGear2.strPath = ""
+            DalleRia.DefaultGTX.objSpurGear1.strPath = strPath
+            DalleRia.DefaultGTX.objSpurGear2.strPath = strPath
         End Try
     End Sub
 

@@ -12,7 +12,7 @@ Public MustInherit Class ComponentBase
 
     Protected m_intUnits As ciUnits = ciUnits.Inches
     Protected m_strName As String = ""
-    Protected m_strPath As String = ""
+    Protected m_strPath As String = "File Not Saved"
     Protected m_strInternalID As String = Guid.NewGuid.ToString
     Protected m_blnLocked As Boolean
     Protected m_blnIsDirty As Boolean

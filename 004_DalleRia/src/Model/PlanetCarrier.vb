@@ -12,7 +12,7 @@ Imports DalleRia.OrderedPropertyGrid
 Public Class PlanetCarrier
 
     Private m_strName As String = ""
-    Private m_strPath As String = ""
+    Private m_strPath As String = "File Not Saved"
     Private m_intUnits As ciUnits = ciUnits.Inches
     Private m_dblCarrierOD As Double = 0
     Private m_dblCarrierThickness As Double = 0.25
