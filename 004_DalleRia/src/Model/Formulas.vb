@@ -120,21 +120,22 @@ Public Module Formulas
     Public Function ArcForDXFfrom3Points(ByVal p1 As PointF, ByVal p2 As PointF, ByVal p3 As PointF) As Double()
         Dim r(4) As Double
         Dim ax As Double = p1.X, ay As Double = p1.Y
-        Dim bx As Double = p2.X, by As Double = p2.Y
-        Dim cx As Double = p3.X, cy As Double = p3.Y
-        Dim d As Double = 2.0# * (ax * (by - cy) + bx * (cy - ay) + cx * (ay - by))
+        ' p2 and p3 measured from p1, so that nearly collinear points keep their digits and the
+        ' centre comes out on the side they turn to.
+        Dim bx As Double = p2.X - ax, by As Double = p2.Y - ay
+        Dim cx As Double = p3.X - ax, cy As Double = p3.Y - ay
+        ' d is twice the signed area p1→p2→p3: its sign tells the turning direction.
+        Dim d As Double = 2.0# * (bx * cy - by * cx)
         If Abs(d) < 1.0E-300 Then Return r
-        Dim a2 As Double = ax * ax + ay * ay, b2 As Double = bx * bx + by * by, c2 As Double = cx * cx + cy * cy
-        Dim xc As Double = (a2 * (by - cy) + b2 * (cy - ay) + c2 * (ay - by)) / d
-        Dim yc As Double = (a2 * (cx - bx) + b2 * (ax - cx) + c2 * (bx - ax)) / d
+        Dim b2 As Double = bx * bx + by * by, c2 As Double = cx * cx + cy * cy
+        Dim xc As Double = ax + (cy * b2 - by * c2) / d
+        Dim yc As Double = ay + (bx * c2 - cx * b2) / d
         r(0) = xc
         r(1) = yc
         r(2) = Sqrt((ax - xc) ^ 2 + (ay - yc) ^ 2)
         Dim a1 As Double = CalculateLineAngle(xc, yc, ax, ay)
-        Dim a3 As Double = CalculateLineAngle(xc, yc, cx, cy)
-        ' The sign of the cross product p1→p2→p3 tells the turning direction.
-        Dim cross As Double = (bx - ax) * (cy - ay) - (by - ay) * (cx - ax)
-        If cross > 0 Then
+        Dim a3 As Double = CalculateLineAngle(xc, yc, p3.X, p3.Y)
+        If d > 0 Then
             r(3) = a1
             r(4) = a3
         Else
