@@ -94,6 +94,17 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub InternalSplineOutlineRepeatsNoPoint()
+        Dim SI As SplineInternal = DefaultGTX.objSplineINT
+        SI.Recalculate = True
+        Dim db() As Double = SI.myDB
+        ' The default spline's fillet meets the root in its middle, where the root arc has no length.
+        For k As Integer = 2 To db.Length - 2 Step 2
+            Assert.False(db(k) = db(k - 2) AndAlso db(k + 1) = db(k - 1), "point " & k \ 2 & " repeats the one before")
+        Next
+    End Sub
+
+    <Fact>
     Public Sub BevelPitchAnglesSplitTheShaftAngleByTheToothRatio()
         Dim b1 As Bevel = DefaultGTX.objBevel01, b2 As Bevel = DefaultGTX.objBevel02
         Dim ap2 As AssyPosition = DefaultGTX.objAPBevel02

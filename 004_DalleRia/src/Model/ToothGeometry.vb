@@ -291,7 +291,7 @@ Public Module ToothGeometry
         Dim Rc As Double = T.rRoot + sgn * rho
         Dim cx As Double = Rc * Sin(beta), cy As Double = Rc * Cos(beta)
         DistToPoly(poly, Rc, beta, foot)
-        AddRootArc(T, half, beta, nRoot)
+        If beta > 0 Then AddRootArc(T, half, beta, nRoot) ' at beta = 0 the fillet starts on the root middle
         ' Arc around the centre from the root contact to the flank contact, the short way.
         Dim a0 As Double = Atan2(T.rRoot * Cos(beta) - cy, T.rRoot * Sin(beta) - cx)
         Dim a1 As Double = Atan2(foot(1) - cy, foot(0) - cx)
