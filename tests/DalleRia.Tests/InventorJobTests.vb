@@ -348,6 +348,19 @@ Public Class InventorJobTests
         Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
     End Sub
+
+    <Fact>
+    Public Sub TheSprocketRevolveDxfPutsItsLinesOnLayerZero()
+        DefaultGTX.tabDalnoNexSelectedIndex = 2
+        m_strSaveAs = Path.Combine(m_strDir, "Revolve.dxf")
+        m_colAnswers.Enqueue("No")
+        DefaultGTX.objDraviRix.subCreateDXF()
+        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, "Revolve.dxf"))
+        ' Group code 8 names an entity's layer; DXF's default layer is "0".
+        Dim colLayers = Enumerable.Range(0, strLines.Length \ 2).Where(Function(i) strLines(2 * i).Trim = "8").Select(Function(i) strLines(2 * i + 1)).ToList
+        Assert.NotEmpty(colLayers)
+        Assert.All(colLayers, Sub(l) Assert.Equal("0", l))
+    End Sub
     ''' <summary>
     ''' CreateAll behind its licence check, for a default pair: each part made and saved, the
     ''' assembly started in the units of colGears(2) (the component CreateAll takes them from) and

@@ -77,7 +77,7 @@ Public MustInherit Class SketchEntityCI
     Private m_DimensionName() As String = {"", "", ""}
     Private m_DimX(2) As Double
     Private m_DimY(2) As Double
-    Private m_Layer As String = ""
+    Private m_Layer As String = "0"
     Private m_Construction As Boolean
 
     Public Property Restraint(ByVal i As Integer) As EntitiesCI.Restraints
