@@ -339,6 +339,19 @@ Public Class InventorJobTests
     End Sub
 
     <Fact>
+    Public Sub TheXyFileOfAnUnsavedDesignGoesToMyDocuments()
+        Dim strFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), DefaultGTX.objSpurGear1.strName & ".txt")
+        DefaultGTX.tabDalnoNexSelectedIndex = 0
+        m_colAnswers.Enqueue("Yes")
+        Try
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.TXT, Nothing, False, "")
+            Assert.Equal(DefaultGTX.objSpurGear1.myDB.Length \ 2, File.ReadAllLines(strFile).Length)
+        Finally
+            File.Delete(strFile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SetCustomInfoAddsAPropertyOnceAndOverwritesItAfterwards()
         Dim objDoc As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
         CadRoutines.SetCustomInfo(objDoc, "Face Width", "str", "1.000in", 0, "New")
@@ -410,7 +423,30 @@ Public Class InventorJobTests
                 Assert.InRange(r, 0.775 - 0.0001, 1.0 + 0.0001)
             Next
         Next
+        ' Between the spaces, 18 arcs about the axis on the tip circle, each over the top land:
+        ' 2 (s / d + inv α − inv α_a) with s = π / 20, d = 1.8 in, α = 20° and cos α_a = 0.9 cos α / 1.
+        Dim Inv = Function(a As Double) Math.Tan(a) - a
+        Dim dblLand As Double = 2 * (Math.PI / 20 / 1.8 + Inv(Math.PI / 9) - Inv(Math.Acos(0.9 * Math.Cos(Math.PI / 9)))) * 180 / Math.PI
+        Dim colTip = colTooth.Where(Function(e) e("0") = "ARC" AndAlso Val(e("10")) = 0 AndAlso Val(e("20")) = 0).ToList
+        Assert.Equal(18, colTip.Count)
+        For Each e In colTip
+            Assert.Equal(1.0, Val(e("40")), 6)
+            Assert.InRange((Val(e("51")) - Val(e("50")) + 360) Mod 360, dblLand - 0.001, dblLand + 0.001)
+        Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
+    End Sub
+
+    <Fact>
+    Public Sub TheSprocketRevolveDxfPutsItsLinesOnLayerZero()
+        DefaultGTX.tabDalnoNexSelectedIndex = 2
+        m_strSaveAs = Path.Combine(m_strDir, "Revolve.dxf")
+        m_colAnswers.Enqueue("No")
+        DefaultGTX.objDraviRix.subCreateDXF()
+        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, "Revolve.dxf"))
+        ' Group code 8 names an entity's layer; DXF's default layer is "0".
+        Dim colLayers = Enumerable.Range(0, strLines.Length \ 2).Where(Function(i) strLines(2 * i).Trim = "8").Select(Function(i) strLines(2 * i + 1)).ToList
+        Assert.NotEmpty(colLayers)
+        Assert.All(colLayers, Sub(l) Assert.Equal("0", l))
     End Sub
     ''' <summary>
     ''' CreateAll behind its licence check, for a default pair: each part made and saved, the

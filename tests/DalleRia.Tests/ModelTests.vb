@@ -68,7 +68,7 @@ Public Class ModelTests
             g.Addendum_Modification_Coefficient = "0.3"
             Dim db() As Double = g.myDB
 
-            ' One tooth space centred on +X; the list starts on the tip circle, on the +Y flank.
+            ' One tooth space centred on +X; the list starts on the tip circle, on the −Y flank.
             Dim rb As Double = 18 * 2 / 2 * Cos(20 * Deg)
             Dim s As Double = (PI / 2 + 2 * 0.3 * Tan(20 * Deg)) * 2
             Dim theta0 As Double = PI / 18 - s / 36 - Inv(20 * Deg)   ' half the space, on the base circle
@@ -81,7 +81,7 @@ Public Class ModelTests
                 Dim t As Double = Sqrt((r / rb) ^ 2 - 1)
                 Dim xi As Double = rb * (Cos(t) + t * Sin(t)), yi As Double = rb * (Sin(t) - t * Cos(t))
                 Assert.Equal(xi * Cos(theta0) - yi * Sin(theta0), db(k), 5)
-                Assert.Equal(xi * Sin(theta0) + yi * Cos(theta0), db(k + 1), 5)
+                Assert.Equal(-(xi * Sin(theta0) + yi * Cos(theta0)), db(k + 1), 5)
                 n += 1
             Next
             Assert.True(n >= 8, "flank points above the form circle: " & n)
@@ -91,6 +91,17 @@ Public Class ModelTests
             g.Units = u
             g.dblDiametralPitch = p
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub InternalSplineOutlineRepeatsNoPoint()
+        Dim SI As SplineInternal = DefaultGTX.objSplineINT
+        SI.Recalculate = True
+        Dim db() As Double = SI.myDB
+        ' The default spline's fillet meets the root in its middle, where the root arc has no length.
+        For k As Integer = 2 To db.Length - 2 Step 2
+            Assert.False(db(k) = db(k - 2) AndAlso db(k + 1) = db(k - 1), "point " & k \ 2 & " repeats the one before")
+        Next
     End Sub
 
     <Fact>
