@@ -104,7 +104,6 @@ Partial Public Class frmDalnoNex
             Else
                 rectClip = New Rectangle(5, 26, Me.Width - 10, Me.Height - 34)
             End If
-            g.SetClip(rectClip, CombineMode.Intersect)
             ' These are the sngX and sngY fields. Inside the part loop they are hidden by
             ' locals of the same names that hold part positions.
             sngX = g.DpiX
@@ -119,6 +118,7 @@ Partial Public Class frmDalnoNex
             ' From here on every width and coordinate is in inches, which is why pixel amounts
             ' are divided by DpiX.
             g.PageUnit = GraphicsUnit.Inch
+            g.SetClip(New RectangleF(rectClip.X / g.DpiX, rectClip.Y / g.DpiY, rectClip.Width / g.DpiX, rectClip.Height / g.DpiY), CombineMode.Intersect)
             ' Both offsets are divided by DpiX, the vertical one included. For example,
             ' sngZeroX = 400 px at 96 DPI moves the origin 4.1667 in.
             g.TranslateTransform(sngZeroX(intTabNum) / g.DpiX, sngZeroY(intTabNum) / g.DpiX)
@@ -1084,7 +1084,7 @@ Partial Public Class frmDalnoNex
                             If Default1.objOptions.Show_Over_Under_Pins And Not (p79S.External_Internal_Rack = Spur.ExternalInternalRack.Rack) And Not (p79S.External_Internal_Rack = Spur.ExternalInternalRack.Face) Then
                                 With p79S
                                     Dim j2 As Double
-                                    j2 = GetOverPinMeasurement(.dblPressureAngle, .intNumberOfTeeth,
+                                    j2 = GetPinCentreRadius(.dblPressureAngle, .intNumberOfTeeth,
                                                                .dblPitchDiameter, .dblPinDiameter,
                                                                .dblToothThickness, .dblNormalPitch,
                                                                .dblNormalPressureAngle, .dblHelicalAngle,
@@ -1417,7 +1417,7 @@ Partial Public Class frmDalnoNex
                             With p789
                                 ' Splines have no helix, so the pressure angle doubles as the
                                 ' normal pressure angle and the helix angle is 0.
-                                j1 = GetOverPinMeasurement(.dblPressureAngle, .intNumberOfTeeth, .dblPitchDiameter, .dblPinDiameter,
+                                j1 = GetPinCentreRadius(.dblPressureAngle, .intNumberOfTeeth, .dblPitchDiameter, .dblPinDiameter,
                                                                .dblToothThickness, .dblNormalPitch, .dblPressureAngle, 0, .dblCirclePitch,
                                                                False, True, 0)
 
@@ -1635,7 +1635,7 @@ Partial Public Class frmDalnoNex
                             With p790
                                 Dim j0 As Double
 
-                                j0 = GetOverPinMeasurement(.dblPressureAngle, .intNumberOfTeeth, .dblPitchDiameter, .dblPinDiameter,
+                                j0 = GetPinCentreRadius(.dblPressureAngle, .intNumberOfTeeth, .dblPitchDiameter, .dblPinDiameter,
                                                            .dblToothThickness, .dblNormalPitch, .dblPressureAngle, 0, .dblCirclePitch,
                                                            True, True, 0)
 

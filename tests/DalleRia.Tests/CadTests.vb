@@ -155,23 +155,21 @@ Public Class CadTests
 
     <Fact>
     Public Sub TheScreenDrawingOfTheSpurPairShowsEachGearsTeeth()
-        Using bmp As New Bitmap(600, 400), g As Graphics = Graphics.FromImage(bmp), pen As New Pen(Color.Black)
-            g.Clear(Color.White)
-            ' As picScreen_Paint sets up: inch page units, the origin moved by pixels / DpiX.
-            g.PageUnit = GraphicsUnit.Inch
-            g.TranslateTransform(150 / g.DpiX, 200 / g.DpiX)
-            pen.Width = 2 / g.DpiX
-            For Each ap As AssyPosition In DefaultGTX.objSpurAssy.colAssyPositions
-                Dim s As Spur = ap.objComponent
-                pen.Color = s.Part_Color
-                Dim pts() As PointF = Nothing
-                DrawRoutines.DrawSpurExternalTeeth(g, s, ap, pen, pts, s.myDB(False, True), ap.dblX, -ap.dblY, ap.dblZ, "Z"c, 0, 0, 1)
-            Next
-            ' Scale 1: an inch of the model is an inch of the page. Pinion: outside radius (18 + 2) / 10 / 2
-            ' = 1 in at the origin; gear: (28 + 2) / 10 / 2 = 1.5 in, (18 + 28) / 10 / 2 = 2.3 in to the right.
-            Dim dpi As Double = g.DpiX
-            Assert.Equal(18, Spaces(bmp, 150, 200, 1 * dpi, DefaultGTX.objSpurGear1.Part_Color))
-            Assert.Equal(28, Spaces(bmp, 150 + 2.3 * dpi, 200, 1.5 * dpi, DefaultGTX.objSpurGear2.Part_Color))
+        ' As the graphics window paints the spur tab (picScreen_Paint: its clip, inch page units, the
+        ' origin moved to sngZeroX, sngZeroY px); an inch of the model is cI inches of the page.
+        Dim f As frmDalnoNex = DefaultGTX.objDraviRix
+        Assert.Same(DefaultGTX.objSpurAssy, Default1.objAssemblyDraviRix)
+        Dim enmQuality As Drawing2D.SmoothingMode = Default1.objOptions.Image_Quality
+        Default1.objOptions.Image_Quality = Drawing2D.SmoothingMode.None       ' lines in their own colour
+        Using bmp As New Bitmap(f.picScreen.Width, f.picScreen.Height), g As Graphics = Graphics.FromImage(bmp)
+            f.picScreen.DrawToBitmap(bmp, New Rectangle(Point.Empty, bmp.Size))
+            Default1.objOptions.Image_Quality = enmQuality
+            ' Pinion: outside radius (18 + 2) / 10 / 2 = 1 in at the origin; gear: (28 + 2) / 10 / 2
+            ' = 1.5 in, (18 + 28) / 10 / 2 = 2.3 in to the right.
+            Dim k As Double = f.cI(DefaultGTX.iSpur) * g.DpiX
+            Dim x0 As Double = f.sngZeroX(DefaultGTX.iSpur), y0 As Double = f.sngZeroY(DefaultGTX.iSpur)
+            Assert.Equal(18, Spaces(bmp, x0, y0, 1 * k, DefaultGTX.objSpurGear1.Part_Color))
+            Assert.Equal(28, Spaces(bmp, x0 + 2.3 * k, y0, 1.5 * k, DefaultGTX.objSpurGear2.Part_Color))
         End Using
     End Sub
 

@@ -30,6 +30,27 @@ Public Module Tolerance
             Return dblRackDepth + yc + dPin / 2
         End If
         If z < 1 Or d <= 0 Then Return 0
+        Dim R As Double = GetPinCentreRadius(dblPA, z, d, dPin, s, dblPn, dblPAn, dblHelix, dblCircularPitch, blnInternal, blnHelix, dblRackDepth)
+        Dim span As Double = 2 * R
+        If z Mod 2 <> 0 Then span = 2 * R * Cos(PI / (2 * z))
+        If blnInternal Then Return span - dPin
+        Return span + dPin
+    End Function
+
+    ''' <summary>
+    ''' Radius of the pin centre (the involute roll angle above), where the screen drawing places the
+    ''' pin; same arguments as GetOverPinMeasurement, racks excepted.
+    ''' </summary>
+    Public Function GetPinCentreRadius(ByVal dblPA As Double, ByVal z As Integer, ByVal d As Double, ByVal dPin As Double,
+                                       ByVal s As Double, ByVal dblPn As Double, ByVal dblPAn As Double, ByVal dblHelix As Double,
+                                       ByVal dblCircularPitch As Double, ByVal blnInternal As Boolean, ByVal blnHelix As Boolean,
+                                       ByVal dblRackDepth As Double) As Double
+        Dim at As Double = dblPA * PI / 180
+        Dim an As Double = dblPAn * PI / 180
+        Dim beta As Double = 0
+        If blnHelix Then beta = dblHelix * PI / 180
+        If an <= 0 Then an = at
+        If z < 1 Or d <= 0 Then Return 0
         Dim invA As Double = Tan(at) - at
         Dim pinTerm As Double = dPin / (d * Cos(beta) * Cos(an))
         Dim invPhi As Double
@@ -39,11 +60,7 @@ Public Module Tolerance
             invPhi = s / d + invA + pinTerm - PI / z
         End If
         Dim phi As Double = Formulas.Involute(invPhi)
-        Dim R As Double = d * Cos(at) / (2 * Cos(phi))
-        Dim span As Double = 2 * R
-        If z Mod 2 <> 0 Then span = 2 * R * Cos(PI / (2 * z))
-        If blnInternal Then Return span - dPin
-        Return span + dPin
+        Return d * Cos(at) / (2 * Cos(phi))
     End Function
 
     ''' <summary>ISO 286 IT11 of diameter d (mm), in mm: the H11 upper deviation DIN 5482 adds to the minimum.</summary>
