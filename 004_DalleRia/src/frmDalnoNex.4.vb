@@ -444,10 +444,12 @@ Partial Public Class frmDalnoNex
 
     ''' <summary>
     ''' The base method is not called, so the form's MouseWheel event is not raised either.
+    ''' Where the wheel reaches the window with the focus (a plain MouseEventArgs) instead of the
+    ''' picture under the mouse, it is passed to the picture's zoom.
     ''' </summary>
     Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
         ' Prevent Zooming.
-        DirectCast(e, HandledMouseEventArgs).Handled = True
+        If TypeOf e Is HandledMouseEventArgs Then DirectCast(e, HandledMouseEventArgs).Handled = True Else picScreen_MouseWheel(picScreen, e)
     End Sub
 
     Public Sub IsometricCI()
