@@ -253,7 +253,7 @@ Partial Public Class Bevel
         If myAP.Mate_Type = MateType.Gear Then
             Dim apParent As AssyPosition = myAP.objParentAssyPosition
             If apParent IsNot Nothing AndAlso TypeOf apParent.objComponent Is Bevel Then
-                dblShaft = apParent.dblSumofPitchAngles
+                dblShaft = myAP.dblSumofPitchAngles
                 apOrigin = apParent
             End If
         End If
