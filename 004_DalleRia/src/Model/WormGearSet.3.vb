@@ -266,7 +266,7 @@ Partial Public Class WormGearSet
     ''' <summary>
     ''' Wireframe of the set: the worm along X at the position (ends, outside and root cylinders and
     ''' one pitch helix per thread) and the wheel about Z one centre distance below it (side faces,
-    ''' throat and pitch circles and one mark per tooth, turned by the rotation).
+    ''' throat and pitch circles, one mark per tooth across the face and the teeth in the mid plane).
     ''' </summary>
     Public Shared Sub DrawWormGearSet(ByVal objW As WormGearSet, ByVal myAP As AssyPosition, ByVal g As Graphics, ByVal myPen As Pen,
                                       ByVal sngEW As Single, ByVal sngNS As Single, ByVal Rotation As Single, ByVal Scale As Single)
@@ -319,11 +319,24 @@ Partial Public Class WormGearSet
                 Dim a As Double = 2 * PI * i / w.intNumberOfTeeth
                 colWheel.Add(SegmentWF(rW * Cos(a - dblTwist), rW * Sin(a - dblTwist), -hb, rW * Cos(a + dblTwist), rW * Sin(a + dblTwist), hb))
             Next
+            ' The teeth in the mid plane: flanks at the pressure angle from the root to the throat,
+            ' half a circular pitch thick at the pitch circle.
+            Dim rRoot As Double = rW - w.dblDedendum + w.dblAddModWheel, rTip As Double = w.dblThroatDiameter / 2
+            Dim outline As New List(Of Double())
+            For i As Integer = 0 To w.intNumberOfTeeth - 1
+                Dim a As Double = 2 * PI * i / w.intNumberOfTeeth
+                For Each rs As Double() In {New Double() {rRoot, -1}, New Double() {rTip, -1}, New Double() {rTip, 1}, New Double() {rRoot, 1}}
+                    Dim h As Double = (w.dblCirclePitch / 4 - (rs(0) - rW) * Tan(w.dblPressureAngle * Rad)) / rs(0)
+                    outline.Add(New Double() {rs(0) * Cos(a + rs(1) * h), rs(0) * Sin(a + rs(1) * h), 0})
+                Next
+            Next
+            outline.Add(outline(0))
+            colWheel.Add(outline)
         End If
         For Each pts As List(Of Double()) In colWheel
             Dim moved As New List(Of Double())
             For Each p As Double() In pts
-                moved.Add(New Double() {p(0), p(1) - C, p(2)})
+                moved.Add(New Double() {p(0), p(1) + C, p(2)})
             Next
             colP.Add(moved)
         Next
