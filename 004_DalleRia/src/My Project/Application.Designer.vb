@@ -19,7 +19,7 @@ Namespace My
             ' The splash runs on this thread (frmDalnoNex_Load hides it), not on the framework's
             ' splash thread.
             Global.DalleRia.frmSplashScreen.Show()
-            Global.DalleRia.frmSplashScreen.Refresh()
+            Global.System.Windows.Forms.Application.DoEvents()
             ' The default instance of frmDalnoNex is the window DefaultGTX.objDraviRix holds.
             Global.DalleRia.My.MyProject.Forms.m_frmDalnoNex = Global.DalleRia.DefaultGTX.objDraviRix
             Global.DalleRia.StartupOptions.Load()
