@@ -608,13 +608,13 @@ Public Class frmRegistration
 
     Public Function RegImageFilePath() As String
         If objRegistration.strPictureLocation = "" Then
-            Return System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\" & RegImageName()
+            Return System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & Path.DirectorySeparatorChar & RegImageName()
         Else
-            Return objRegistration.strPictureLocation & "\" & RegImageName()
+            Return objRegistration.strPictureLocation & Path.DirectorySeparatorChar & RegImageName()
         End If
     End Function
     Public Function RegImageFilePathAlternative() As String
-        Return System.Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\" & RegImageName()
+        Return System.Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & Path.DirectorySeparatorChar & RegImageName()
     End Function
 
     Function RegImagePresent() As Boolean
