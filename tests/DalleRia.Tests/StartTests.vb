@@ -202,6 +202,38 @@ Public Class StartTests
             DefaultGTX.objDraviRix.EnableDalnoNex(False)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PickingFigure5PlacesTheWholePlanetarySet()
+        Dim pic As PictureIndexerKC = Module1.picPlanetaryFigure
+        Dim assy As AssemblyGTX = DefaultGTX.objSpurAssy
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            Module1.objPlanetarySetup.intFigure = 2
+            ClickPIX(pic.Left + pic.Width - 10, pic.Top + pic.Height \ 2)        ' 2 → 5
+            Assert.Equal(Options.PlanetMode.Figure_5, assy.PlanetMode)
+            ' sun, planet 1 on it, planet 2 on planet 1's shaft, the fixed ring about the sun, the carrier
+            Assert.Same(DefaultGTX.objAPSpurGear1, assy.apSun)
+            Assert.Same(DefaultGTX.objAPSpurGear2, assy.apPlanet_1)
+            Assert.Same(DefaultGTX.objAPSpurGear3, assy.apPlanet_2)
+            Assert.Same(DefaultGTX.objAPSpurGear4, assy.apRing)
+            Assert.Same(DefaultGTX.objAPPlanetCarrier, assy.apPlanet_Carrier)
+            Assert.Equal(2.3, DefaultGTX.objAPSpurGear3.dblX, 6)
+            Assert.Equal(0, DefaultGTX.objAPSpurGear4.dblX, 6)
+            ' the ring meshes planet 2 at the sun's centre distance: (64 - 18) / 10 / 2 = (18 + 28) / 10 / 2
+            Assert.Equal(Spur.ExternalInternalRack.Internal, DefaultGTX.objSpurGear4.External_Internal_Rack)
+            Assert.Equal(64, DefaultGTX.objSpurGear4.intNumberOfTeeth)
+            Assert.Equal(3, assy.dblPlanetPositions.Length)
+            Assert.Equal(9, DefaultGTX.objAPSpurGear1.GetPlanetAssemblyNoteText().Length)
+            ' back to figure 2: the pair alone
+            ClickPIX(pic.Left + 10, pic.Top + pic.Height \ 2)
+            Assert.Equal(2, assy.colAssyPositions.Count)
+            Assert.Null(assy.apSun)
+        Finally
+            Module1.objPlanetarySetup.intFigure = 0
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+        End Try
+    End Sub
 End Class
 
 ''' <summary>Closes the message boxes a job opens (each runs its own loop) and keeps their texts, so a test fails instead of waiting.</summary>

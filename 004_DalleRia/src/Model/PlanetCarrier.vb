@@ -156,6 +156,14 @@ Public Class PlanetCarrier
         End Set
     End Property
 
+    ''' <summary>The diameter zoom to fit reads from every component: here the plate's outside diameter.</summary>
+    <Browsable(False)>
+    Public ReadOnly Property dblPitchDiameter As Double
+        Get
+            Return dblCarrierOD
+        End Get
+    End Property
+
     <Browsable(False)>
     Public Property dblCarrierThickness As Double
         Get

@@ -434,6 +434,7 @@ Public Class PlanetarySetup
         End Get
         Set(ByVal value As Short)
             Default1.objAssemblyDraviRix.Mode_Planet = CType(value, Options.PlanetMode)
+            DefaultGTX.SetUpPlanetaryFigure()
         End Set
     End Property
 End Class

@@ -1,0 +1,68 @@
+Partial Module DefaultGTX
+
+    ''' <summary>
+    ''' Sets the spur assembly up for the planetary figure just picked (PlanetarySetup.intFigure).
+    ''' Figure_5: sun SpurGear1 (follower), planet 1 SpurGear2 on it, planet 2 SpurGear3 on planet
+    ''' 1's shaft, the fixed internal ring SpurGear4 on planet 2 and the driving carrier, each with
+    ''' its planetary role; the planet count stays objSpurAssy.intPlanets. Picking another figure
+    ''' takes gear 3, gear 4 and the carrier out again and leaves the pinion and gear as they were.
+    ''' </summary>
+    Public Sub SetUpPlanetaryFigure()
+        If objAssemblyDraviRix IsNot objSpurAssy Then Exit Sub
+        Dim blnSetUp As Boolean = objSpurAssy.colAssyPositions.Contains(objAPSpurGear3.strName)
+        Dim blnFigure5 As Boolean = objSpurAssy.PlanetMode = Options.PlanetMode.Figure_5
+        If blnSetUp = blnFigure5 Then Exit Sub
+        Dim colParts As Collection() = {objSpurAssy.colAssyComponents, colGears}
+        If Not blnFigure5 Then
+            For Each objPart As Object In New Object() {objSpurGear3, objSpurGear4, objPlanetCarrier}
+                For Each col As Collection In colParts
+                    col.Remove(objPart.strName)
+                Next
+            Next
+            For Each ap As AssyPosition In New AssyPosition() {objAPSpurGear3, objAPSpurGear4, objAPPlanetCarrier}
+                objSpurAssy.colAssyPositions.Remove(ap.strName)
+            Next
+            objAPSpurGear1.Gear_Type = Spur.GearType.Follower
+            objAPSpurGear2.Gear_Type = Spur.GearType.Follower
+            Exit Sub
+        End If
+
+        ' Planet 2 and the ring take the pinion's units, pitch and pressure angle; the ring closes
+        ' the set: (z1 + z2) / 2P = (z4 - z3) / 2P.
+        For Each s As Spur In New Spur() {objSpurGear3, objSpurGear4}
+            s.Units = objSpurGear1.Units
+            s.dblDiametralPitch = objSpurGear1.dblDiametralPitch
+            s.dblPressureAngle = objSpurGear1.dblPressureAngle
+        Next
+        objSpurGear3.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth
+        objSpurGear4.External_Internal_Rack = Spur.ExternalInternalRack.Internal
+        objSpurGear4.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth + objSpurGear2.intNumberOfTeeth + objSpurGear3.intNumberOfTeeth
+
+        objAPSpurGear3.strComponentName = objSpurGear3.strName
+        objAPSpurGear3.strMate = objAPSpurGear2.strName
+        objAPSpurGear3.Mate_Type = MateType.Shaft
+        objAPSpurGear3.dblZ = -(objSpurGear2.dblFaceWidth + objSpurGear3.dblFaceWidth) / 2
+        objAPSpurGear4.strComponentName = objSpurGear4.strName
+        objAPSpurGear4.strMate = objAPSpurGear3.strName
+        objAPSpurGear4.Mate_Type = MateType.Gear
+        objAPPlanetCarrier.strComponentName = objPlanetCarrier.strName
+        objAPPlanetCarrier.Mate_Type = MateType.None
+        objAPPlanetCarrier.dblZ = (objSpurGear1.dblFaceWidth + objPlanetCarrier.dblCarrierThickness) / 2
+
+        objAPSpurGear1.Gear_Type = Spur.GearType.Sun_Follower
+        objAPSpurGear2.Gear_Type = Spur.GearType.Planet_Revolving_Follower
+        objAPSpurGear3.Gear_Type = Spur.GearType.Revolving_Follower
+        objAPSpurGear4.Gear_Type = Spur.GearType.Ring_Gear_Fixed
+        objAPPlanetCarrier.Gear_Type = Spur.GearType.Planet_Carrier_Driver
+
+        For Each objPart As Object In New Object() {objSpurGear3, objSpurGear4, objPlanetCarrier}
+            For Each col As Collection In colParts
+                col.Add(objPart, objPart.strName)
+            Next
+        Next
+        For Each ap As AssyPosition In New AssyPosition() {objAPSpurGear3, objAPSpurGear4, objAPPlanetCarrier}
+            objSpurAssy.colAssyPositions.Add(ap, ap.strName)
+        Next
+    End Sub
+
+End Module
