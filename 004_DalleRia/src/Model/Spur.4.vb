@@ -105,11 +105,14 @@ Partial Public Class Spur
                 If Abs(dblCross) < 0.0000000001 Then
                     F.Add(NewLine(x1, y1, x3, y3))
                 Else
-                    Dim d As Double = 2 * (x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2))
+                    ' the centre from the second and third point measured from the first, as in
+                    ' ArcForDXFfrom3Points, so nearly collinear points keep their digits
+                    Dim bx As Double = x2 - x1, by As Double = y2 - y1, cx As Double = x3 - x1, cy As Double = y3 - y1
+                    Dim d As Double = 2 * dblCross, b2 As Double = bx * bx + by * by, c2 As Double = cx * cx + cy * cy
                     Dim A As New ArcByCSECI
                     A.Xs = x1 : A.Ys = y1 : A.Xe = x3 : A.Ye = y3
-                    A.Xc = ((x1 * x1 + y1 * y1) * (y2 - y3) + (x2 * x2 + y2 * y2) * (y3 - y1) + (x3 * x3 + y3 * y3) * (y1 - y2)) / d
-                    A.Yc = ((x1 * x1 + y1 * y1) * (x3 - x2) + (x2 * x2 + y2 * y2) * (x1 - x3) + (x3 * x3 + y3 * y3) * (x2 - x1)) / d
+                    A.Xc = x1 + (cy * b2 - by * c2) / d
+                    A.Yc = y1 + (bx * c2 - cx * b2) / d
                     A.Direction = If(dblCross > 0, 1, -1)
                     F.Add(A)
                 End If
