@@ -190,14 +190,14 @@ Partial Public Class SplineInternal
         Return RootAndFit.Flat_Root_Side_Fit
       Else
         ' This getter rewrites m_intFit when the stored fit does not belong to the current
-        ' standard. SAE fits map to minor-diameter fit, and flat-root fits map to SAE no-load.
+        ' standard. SAE fits map to fillet root side fit, and the involute fits map to SAE no-load.
         If Me.Standard = InternationalStandard.SAE Then
-          If Me.m_intFit = CInt(RootAndFit.Flat_Root_Side_Fit) Or Me.m_intFit = CInt(RootAndFit.Flat_Root_Major_Diameter_Fit) Or Me.m_intFit = CInt(RootAndFit.Flat_Root_Minor_Diameter_Fit) Then
+          If Me.m_intFit = CInt(RootAndFit.Flat_Root_Side_Fit) Or Me.m_intFit = CInt(RootAndFit.Flat_Root_Major_Diameter_Fit) Or Me.m_intFit = CInt(RootAndFit.Fillet_Root_Side_Fit) Then
             Me.m_intFit = CInt(RootAndFit.SAE_To_Slide_No_Load)
           End If
         Else
           If Me.m_intFit = CInt(RootAndFit.SAE_To_Slide_No_Load) Or Me.m_intFit = CInt(RootAndFit.SAE_To_Slide_With_Load) Or Me.m_intFit = CInt(RootAndFit.SAE_To_Drive_To_Slide) Then
-            Me.m_intFit = CInt(RootAndFit.Flat_Root_Minor_Diameter_Fit)
+            Me.m_intFit = CInt(RootAndFit.Fillet_Root_Side_Fit)
           End If
         End If
 

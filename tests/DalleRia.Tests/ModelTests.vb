@@ -150,7 +150,7 @@ Public Class ModelTests
     End Sub
 
     <Fact>
-    Public Sub AnsiB92FlatRootSideFitSplineDiameters()
+    Public Sub AnsiB92SplineDiametersInEachFit()
         Dim se As SplineExternal = DefaultGTX.objSplineEXT, si As SplineInternal = DefaultGTX.objSplineINT
         Dim pe = se.dblDiametralPitch, zE = se.intNumberOfTeeth, zI = si.intNumberOfTeeth
         Dim active = Default1.objAssemblyDraviRix
@@ -169,7 +169,24 @@ Public Class ModelTests
             Assert.Equal((24 - 1.35) / 12.0, se.dblMinorDiameterMax, 9)   ' Dre = (N − 1.35)/P
             Assert.Equal((24 - 1) / 12.0, si.dblMinorDiameterMin, 9)      ' Di = (N − 1)/P
             Assert.Equal((24 + 1.35) / 12.0, si.dblMajorDiameterMin, 9)   ' Dri = (N + 1.35)/P
+
+            ' N = 30, P = 8: the shaft's minor diameter per fit, fillet root (N − 1.8)/P, flat root side
+            ' and major diameter fit (N − 1.35)/P, below the hub's minor diameter; both take one fillet.
+            se.Number_of_teeth = 30
+            si.Number_of_teeth = 30
+            se.Pitch_Diametral = "8"
+            For Each t In {Tuple.Create(SplineInherit.RootAndFit.Fillet_Root_Side_Fit, 3.525),
+                           Tuple.Create(SplineInherit.RootAndFit.Flat_Root_Side_Fit, 3.58125),
+                           Tuple.Create(SplineInherit.RootAndFit.Flat_Root_Major_Diameter_Fit, 3.58125)}
+                se.Root_and_Fit = t.Item1
+                si.Root_and_Fit = t.Item1
+                Assert.Equal(t.Item2, se.dblMinorDiameterMax, 9)
+                Assert.True(se.dblMinorDiameterMax < si.dblMinorDiameterMin, t.Item1.ToString)
+                Assert.Equal(si.dblFilletCoef, se.dblFilletCoef, 9)
+            Next
         Finally
+            se.Root_and_Fit = SplineInherit.RootAndFit.Flat_Root_Side_Fit
+            si.Root_and_Fit = SplineInherit.RootAndFit.Flat_Root_Side_Fit
             se.Pitch_Diametral = pe.ToString(Globalization.CultureInfo.InvariantCulture)
             se.Number_of_teeth = zE
             si.Number_of_teeth = zI

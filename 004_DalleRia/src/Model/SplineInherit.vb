@@ -39,7 +39,7 @@ Public MustInherit Class SplineInherit
     Public Enum RootAndFit
         Flat_Root_Side_Fit = 1
         Flat_Root_Major_Diameter_Fit = 2
-        Flat_Root_Minor_Diameter_Fit = 0
+        Fillet_Root_Side_Fit = 0
         SAE_To_Slide_No_Load = 3
         SAE_To_Slide_With_Load = 4
         SAE_To_Slide_Under_Load = 5
@@ -129,7 +129,7 @@ Public MustInherit Class SplineInherit
 
     ''' <summary>
     ''' DIN 5480 knows side fit and major diameter fit only, DIN 5482 side fit only; SAE splines take
-    ''' SAE fits and the involute standards the flat-root fits.
+    ''' SAE fits and the involute standards the fillet and flat root fits.
     ''' </summary>
     <Category("a Standard"), PropertyOrder(501), Description("Defines the root and fit for the component.")>
     Public Property Root_and_Fit() As RootAndFit
@@ -143,7 +143,7 @@ Public MustInherit Class SplineInherit
                 Case InternationalStandard.SAE
                     If m_intFit <= RootAndFit.Flat_Root_Major_Diameter_Fit Then m_intFit = RootAndFit.SAE_To_Slide_No_Load
                 Case Else
-                    If m_intFit > RootAndFit.Flat_Root_Major_Diameter_Fit Then m_intFit = RootAndFit.Flat_Root_Minor_Diameter_Fit
+                    If m_intFit > RootAndFit.Flat_Root_Major_Diameter_Fit Then m_intFit = RootAndFit.Fillet_Root_Side_Fit
             End Select
             Return CType(m_intFit, RootAndFit)
         End Get
