@@ -261,7 +261,7 @@ Partial Public Class AssyPosition
                         intHighTeeth = xThis
                         intLowTeeth = xMate
                     End If
-                    Return Format(dblRPM * intLowTeeth, "0.0")
+                    Return Format(dblRPM * xThis, "0.0")
                 End If
             End If
             Return "N/A"
@@ -348,7 +348,7 @@ Partial Public Class AssyPosition
             arrFactors = GetCommonFactorsBevelINT()
             ' Same reduction as the spur case, using the factor list from
             ' GetCommonFactorsBevelINT.
-            Return (dblRPM * intLowTeeth * arrFactors(arrFactors.Length - 1)) / (intHighTeeth * intLowTeeth)
+            Return (dblRPM * xThis * arrFactors(arrFactors.Length - 1)) / (intHighTeeth * intLowTeeth)
         End If
         Return 0
     End Function

@@ -229,6 +229,38 @@ Public Class SizingTests
     End Sub
 
     <Fact>
+    Public Sub ABevelPairGivesTheHuntingFiguresOfTheSpurPairOfItsTeeth()
+        ' 20:30 at 1200 rpm on the 20: the 30 turns at 800 rpm, 800 * 30 = 24000 teeth mesh a minute,
+        ' and a tooth pair meets again after 20 * 30 / 10 meshes: 24000 / 60 = 400 cpm.
+        MakeDefaults()
+        Dim objSaved As Object = Default1.objAssemblyDraviRix
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2
+        Dim b1 As Bevel = DefaultGTX.objBevel01, b2 As Bevel = DefaultGTX.objBevel02
+        Dim z() As Integer = {g1.intNumberOfTeeth, g2.intNumberOfTeeth, b1.intNumberOfTeeth, b2.intNumberOfTeeth}
+        Dim strRpm() As String = {DefaultGTX.objAPSpurGear1.RPM, DefaultGTX.objAPBevel01.RPM}
+        Try
+            Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+            g1.intNumberOfTeeth = 20 : g2.intNumberOfTeeth = 30
+            DefaultGTX.objAPSpurGear1.RPM = "1200"
+            Assert.Equal("24000.0", DefaultGTX.objAPSpurGear2.Hunting_Mesh_Cycle_Spur)
+            Assert.Equal(400, DefaultGTX.objAPSpurGear2.GetFrequencySpur(), 9)
+            Default1.objAssemblyDraviRix = DefaultGTX.objBevelAssy
+            b1.intNumberOfTeeth = 20 : b2.intNumberOfTeeth = 30
+            DefaultGTX.objAPBevel01.RPM = "1200"
+            Assert.Equal("24000.0", DefaultGTX.objAPBevel02.Hunting_Mesh_Cycle_Bevel)
+            Assert.Equal(400, DefaultGTX.objAPBevel02.GetFrequencyBevel(), 9)
+        Finally
+            DefaultGTX.objAPBevel01.RPM = strRpm(1)
+            b1.intNumberOfTeeth = z(2) : b2.intNumberOfTeeth = z(3)
+            DefaultGTX.objAPBevel02.SetBevelPair()
+            Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+            DefaultGTX.objAPSpurGear1.RPM = strRpm(0)
+            g1.intNumberOfTeeth = z(0) : g2.intNumberOfTeeth = z(1)
+            Default1.objAssemblyDraviRix = objSaved
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AChainPositionGivesTheLengthOfItsChain()
         MakeDefaults()
         Dim objSaved As Object = Default1.objAssemblyDraviRix
