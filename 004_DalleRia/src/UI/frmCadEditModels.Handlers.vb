@@ -172,9 +172,9 @@ Partial Public Class frmCadEditModels
         Dim typComponent As Type = objComponent.GetType
         If colInfo.ContainsKey("Units") Then
             If colInfo("Units") = "mm" Then
-                objComponent.Units = ciUnits.Metric
+                If objComponent.Units <> ciUnits.Metric Then objComponent.Units = ciUnits.Metric
             Else
-                objComponent.Units = ciUnits.Inches
+                If objComponent.Units <> ciUnits.Inches Then objComponent.Units = ciUnits.Inches
             End If
         End If
 
