@@ -100,23 +100,23 @@ Partial Public Class GearBelt
                 col.Add(NewLineCI(W, rb, -W, rb))
             Case FlangeCreation.Single_Cast_Flange
                 Dim xi As Double = -W + t
-                col.Add(NewLineCI(-W, rb, -W, Rf))
+                col.Add(NamedLineCI(NewLineCI(-W, rb, -W, Rf), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide1"))
                 col.Add(NewLineCI(-W, Rf, xi - rFillet, Rf))
                 col.Add(NewArcCI(xi - rFillet, Rf - rFillet, xi - rFillet, Rf, xi, Rf - rFillet, -1))
                 col.Add(NewLineCI(xi, Rf - rFillet, xi, R))
-                col.Add(NewLineCI(xi, R, W, R))
-                col.Add(NewLineCI(W, R, W, rb))
+                col.Add(NamedLineCI(NamedLineCI(NewLineCI(xi, R, W, R), 0, EntitiesCI.DimensionOrient.Vertical, "GearBeltOutsideDiameter"), 1, EntitiesCI.DimensionOrient.Horizontal, "GearBeltToothWidth1"))
+                col.Add(NamedLineCI(NewLineCI(W, R, W, rb), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide2"))
                 col.Add(NewLineCI(W, rb, -W, rb))
             Case FlangeCreation.Cast_Flange
-                col.Add(NewLineCI(-W, rb, -W, Rf))
+                col.Add(NamedLineCI(NewLineCI(-W, rb, -W, Rf), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide1"))
                 col.Add(NewLineCI(-W, Rf, -tw - rFillet, Rf))
                 col.Add(NewArcCI(-tw - rFillet, Rf - rFillet, -tw - rFillet, Rf, -tw, Rf - rFillet, -1))
                 col.Add(NewLineCI(-tw, Rf - rFillet, -tw, R))
-                col.Add(NewLineCI(-tw, R, tw, R))
-                col.Add(NewLineCI(tw, R, tw, Rf - rFillet))
+                col.Add(NamedLineCI(NamedLineCI(NewLineCI(-tw, R, tw, R), 0, EntitiesCI.DimensionOrient.Vertical, "GearBeltOutsideDiameter"), 1, EntitiesCI.DimensionOrient.Horizontal, "GearBeltToothWidth1"))
+                col.Add(NamedLineCI(NewLineCI(tw, R, tw, Rf - rFillet), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltToothWidth2"))
                 col.Add(NewArcCI(tw + rFillet, Rf - rFillet, tw, Rf - rFillet, tw + rFillet, Rf, -1))
                 col.Add(NewLineCI(tw + rFillet, Rf, W, Rf))
-                col.Add(NewLineCI(W, Rf, W, rb))
+                col.Add(NamedLineCI(NewLineCI(W, Rf, W, rb), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide2"))
                 col.Add(NewLineCI(W, rb, -W, rb))
             Case Else 'Standard_Flange: flange plates with a bent lip, relief grooves under the belt edges
                 Dim s As Double = t
@@ -124,21 +124,21 @@ Partial Public Class GearBelt
                 Dim dg As Double = 0.5 * dblGrooveDepth
                 Dim g As Double = 0.5 * t
                 col.Add(NewLineCI(W, rb, -W, rb))
-                col.Add(NewLineCI(-W, rb, -W, Rl))
+                col.Add(NamedLineCI(NewLineCI(-W, rb, -W, Rl), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide1"))
                 col.Add(NewLineCI(-W, Rl, -W - s, Rf))
-                col.Add(NewLineCI(-W - s, Rf, -W - s + t, Rf))
+                col.Add(NamedLineCI(NewLineCI(-W - s, Rf, -W - s + t, Rf), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltFlange1OutsideWidth"))
                 col.Add(NewLineCI(-W - s + t, Rf, -tw, Rl))
                 col.Add(NewLineCI(-tw, Rl, -tw, R - dg))
-                col.Add(NewLineCI(-tw, R - dg, -tw + g, R - dg))
+                col.Add(NamedLineCI(NewLineCI(-tw, R - dg, -tw + g, R - dg), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltToothWidth1"))
                 col.Add(NewLineCI(-tw + g, R - dg, -tw + g, R))
-                col.Add(NewLineCI(-tw + g, R, tw - g, R))
+                col.Add(NamedLineCI(NewLineCI(-tw + g, R, tw - g, R), 0, EntitiesCI.DimensionOrient.Vertical, "GearBeltOutsideDiameter"))
                 col.Add(NewLineCI(tw - g, R, tw - g, R - dg))
                 col.Add(NewLineCI(tw - g, R - dg, tw, R - dg))
-                col.Add(NewLineCI(tw, R - dg, tw, Rl))
+                col.Add(NamedLineCI(NewLineCI(tw, R - dg, tw, Rl), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltToothWidth2"))
                 col.Add(NewLineCI(tw, Rl, W + s - t, Rf))
                 col.Add(NewLineCI(W + s - t, Rf, W + s, Rf))
-                col.Add(NewLineCI(W + s, Rf, W, Rl))
-                col.Add(NewLineCI(W, Rl, W, rb))
+                col.Add(NamedLineCI(NewLineCI(W + s, Rf, W, Rl), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltFlange2OutsideWidth"))
+                col.Add(NamedLineCI(NewLineCI(W, Rl, W, rb), 0, EntitiesCI.DimensionOrient.Horizontal, "GearBeltSide2"))
         End Select
         Return col
     End Function
