@@ -243,7 +243,7 @@ Partial Public Class AssyPosition
         Dim strReturn() As String = {""}
         ' Label and colon fill the first 37 characters: the drawing-note table cuts its cells there.
         Dim padnar As Short = 37
-        Dim padwid As Short = 14
+        Dim padwid As Short = 30
         Dim objMe As Object = objComponent
         If Not (TypeOf objMe Is SplineInternal OrElse TypeOf objMe Is SplineExternal) Then Return strReturn
         Dim apMate As AssyPosition = GetMySplineMateAP()
