@@ -73,7 +73,7 @@ Partial Public Module DrawRoutines
     ''' the major cylinder.
     ''' </summary>
     Public Sub DrawExtSplineCyclinder3d(ByVal g As Graphics, ByVal objSpline As Object, ByVal myAP As AssyPosition, ByVal penEdge As Pen, ByVal penSide As Pen, ByVal chrAxis As Char, ByVal sngEW As Single, ByVal sngNS As Single, ByVal sngScale As Single)
-        DrawBlank(g, myAP, penEdge, penSide, chrAxis, objSpline.dblMajorDiameter, objSpline.dblMinorDiameter, objSpline.dblFaceWidth, 0, 0, sngEW, sngNS, sngScale / objSpline.Inch)
+        DrawBlank(g, myAP, penEdge, penSide, chrAxis, objSpline.dblMajorDiameterMax, objSpline.dblMinorDiameter, objSpline.dblFaceWidth, 0, 0, sngEW, sngNS, sngScale / objSpline.Inch)
     End Sub
 
     Private Sub DrawBlank(ByVal g As Graphics, ByVal myAP As AssyPosition, ByVal penEdge As Pen, ByVal penSide As Pen, ByVal chrAxis As Char, ByVal dblDia1 As Double, ByVal dblDia2 As Double, ByVal dblFaceWidth As Double, ByVal dblShaftAngle As Double, ByVal dblCrossShaftAngle As Double, ByVal sngEW As Single, ByVal sngNS As Single, ByVal dblScale As Double)
@@ -103,6 +103,8 @@ Partial Public Module DrawRoutines
     ''' and it faces the viewer.
     ''' </summary>
     Public Sub DrawHub(ByVal g As Graphics, ByVal objComp As Object, ByVal myAP As AssyPosition, ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal sngEW As Single, ByVal sngNS As Single, ByVal sngScale As Single, ByVal myPen As Pen, ByVal intShade As Integer)
+        ' An external spline is a shaft: it has no hub to draw.
+        If Not TypeOf objComp Is HubBore Then Exit Sub
         Dim dblScale As Double = sngScale / objComp.Inch
         Dim w As Double = objComp.dblFaceWidth / 2
         Dim dblBore As Double = objComp.dblBore(objComp)
