@@ -335,6 +335,7 @@ Partial Public Class frmDalnoNex
             .mnuFile.Enabled = blnEnable
             .mnuDalnoNexPRO.Enabled = blnEnable
             .mnuTools.Enabled = blnEnable
+            .mnuCAD.Enabled = blnEnable
         End With
     End Sub
 

@@ -309,7 +309,7 @@ Public Class SolidWorksTests
     Public Sub AnnotationsOfTheSelectedAnnotationGiveTheTable()
         Dialog(DalleRia.DefaultGTX.objSpurGear1, DalleRia.DefaultGTX.objAPSpurGear1)
         NewDrawing()
-        ' Tools > Annotation Selector puts the pinion's annotation in the grid; then Tools > SolidWorks annotations.
+        ' CAD > Annotation Selector puts the pinion's annotation in the grid; then Tools > SolidWorks annotations.
         ClickMenu("mnuToolsAnnotationSelector_Click")
         Assert.Same(DalleRia.DefaultGTX.objSpurGear1.Annotation, DalleRia.DefaultGTX.objDraviRix.grdData.SelectedObject)
         ClickMenu("mnuToolsSolidWorksAnnotations_Click")

@@ -117,6 +117,7 @@ Public Class StartTests
         Assert.False(Main.PIX.Enabled)
         Assert.False(Main.mnuFile.Enabled)
         Assert.False(Main.mnuTools.Enabled)
+        Assert.False(Main.mnuCAD.Enabled)
         Assert.False(Main.mnuDalnoNexPRO.Enabled)
         ' the registration stays reachable
         Assert.True(Main.mnuHelp.Enabled)

@@ -41,6 +41,7 @@ Partial Class Form1
     Friend WithEvents mnuToolsSolidWorksAnnotations As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsSaveDefaultAnnotation As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsAnnotationSelector As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCAD As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDalnoNexPRO As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuPROEditCADModels As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuToolsInventorAnnotations As System.Windows.Forms.ToolStripMenuItem
@@ -88,6 +89,7 @@ Partial Class Form1
         Me.mnuToolsSolidWorksAnnotations = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsSaveDefaultAnnotation = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsAnnotationSelector = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCAD = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDalnoNexPRO = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuPROEditCADModels = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuToolsInventorAnnotations = New System.Windows.Forms.ToolStripMenuItem()
@@ -110,7 +112,7 @@ Partial Class Form1
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFile, Me.mnuTools, Me.mnuDalnoNexPRO, Me.mnuHelp})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFile, Me.mnuTools, Me.mnuCAD, Me.mnuDalnoNexPRO, Me.mnuHelp})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(450, 24)
@@ -130,7 +132,7 @@ Partial Class Form1
         Me.mnuFileExit.Text = "E&xit"
         Me.mnuTools.Name = "mnuTools"
         Me.mnuTools.Text = "&Tools"
-        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, Me.mnuToolsAddendumModification, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsInventorAnnotations, Me.mnuToolsInventorPlanetNote, Me.mnuToolsInventorGearNote, Me.mnuToolsInventorSplineNote, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, Me.mnuToolsSolidWorksPlanetNote, Me.mnuToolsSolidWorksGearNote, Me.mnuToolsSolidWorksSplineNote, Me.mnuToolsSolidWorksDXFTeeth, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
+        Me.mnuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsSizing, Me.mnuToolsAddendumModification, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsCreateXYExcel, Me.mnuToolsCreateXYText, Me.mnuToolsCreateXYCSV, Me.mnuToolsCreateXYZSurfaceFileText, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsReverseAnimationDirection, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsInventorTooth, Me.mnuToolsInventorActive, Me.mnuToolsInventorAll, Me.mnuToolsInventorAnnotations, Me.mnuToolsInventorPlanetNote, Me.mnuToolsInventorGearNote, Me.mnuToolsInventorSplineNote, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSolidWorks, Me.mnuToolsSolidWorksAnnotations, Me.mnuToolsSolidWorksPlanetNote, Me.mnuToolsSolidWorksGearNote, Me.mnuToolsSolidWorksSplineNote, Me.mnuToolsSolidWorksDXFTeeth, New System.Windows.Forms.ToolStripSeparator(), Me.mnuToolsSaveDefaultAnnotation})
         Me.mnuToolsSizing.Name = "mnuToolsSizing"
         Me.mnuToolsSizing.Text = "Spur/Helical &Sizing..."
         Me.mnuToolsAddendumModification.Name = "mnuToolsAddendumModification"
@@ -152,16 +154,18 @@ Partial Class Form1
         Me.mnuToolsInventorAll.Name = "mnuToolsInventorAll"
         Me.mnuToolsInventorAll.Text = "Inventor: create all..."
         Me.mnuToolsCadAssemblyTemplate.Name = "mnuToolsCadAssemblyTemplate"
-        Me.mnuToolsCadAssemblyTemplate.Text = "Inventor assembly template..."
+        Me.mnuToolsCadAssemblyTemplate.Text = "Assembly template file..."
         Me.mnuToolsCadPartTemplate.Name = "mnuToolsCadPartTemplate"
-        Me.mnuToolsCadPartTemplate.Text = "Inventor part template..."
+        Me.mnuToolsCadPartTemplate.Text = "Part template file..."
         Me.mnuToolsSolidWorks.Name = "mnuToolsSolidWorks"
         Me.mnuToolsSolidWorks.Text = "SolidWorks: create models..."
         Me.mnuToolsSolidWorksAnnotations.Name = "mnuToolsSolidWorksAnnotations"
         Me.mnuToolsSolidWorksAnnotations.Text = "SolidWorks: insert annotations"
         Me.mnuToolsSaveDefaultAnnotation.Name = "mnuToolsSaveDefaultAnnotation"
         Me.mnuToolsSaveDefaultAnnotation.Text = "Save default annotations"
-        Me.mnuTools.DropDownItems.Add(Me.mnuToolsAnnotationSelector)
+        Me.mnuCAD.Name = "mnuCAD"
+        Me.mnuCAD.Text = "&CAD"
+        Me.mnuCAD.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuToolsAnnotationSelector, Me.mnuToolsCadAssemblyTemplate, Me.mnuToolsCadPartTemplate})
         Me.mnuToolsAnnotationSelector.Name = "mnuToolsAnnotationSelector"
         Me.mnuToolsAnnotationSelector.Text = "Annotation Selector"
         Me.mnuDalnoNexPRO.Name = "mnuDalnoNexPRO"
