@@ -207,17 +207,36 @@ Public Class StartTests
             Assert.True(grd.Top > Module1.picPlanetaryFigure.Top + Module1.picPlanetaryFigure.Height)
             Assert.Same(DefaultGTX.objSpurGear1, grd.SelectedObject)
             ' the grid commits a typed entry through its item's SetValue
-            Dim root As GridItem = grd.SelectedGridItem
-            While root.Parent IsNot Nothing
-                root = root.Parent
-            End While
-            Dim item As GridItem = root.GridItems.Cast(Of GridItem).SelectMany(Function(c) c.GridItems.Cast(Of GridItem)).Single(Function(i) i.Label = "Pitch_Diametral_Normal")
+            Dim ItemOf = Function(strLabel As String) As GridItem
+                               Dim root As GridItem = grd.SelectedGridItem
+                               While root.Parent IsNot Nothing
+                                   root = root.Parent
+                               End While
+                               Return root.GridItems.Cast(Of GridItem).SelectMany(Function(c) c.GridItems.Cast(Of GridItem)).Single(Function(i) i.Label = strLabel)
+                           End Function
+            Dim item As GridItem = ItemOf("Pitch_Diametral_Normal")
             item.GetType.GetMethod("SetValue").Invoke(item, New Object() {"8", Nothing})
             Assert.Equal(8, Val(DefaultGTX.objSpurGear1.Pitch_Diametral_Normal), 6)
             ' recalculated and shown in the fields: major (18 + 2) / 8
             Assert.Equal(2.5, Val(DefaultGTX.objSpurGear1.Diameter_Major), 3)
             Assert.Equal(DefaultGTX.objSpurGear1.Diameter_Major, Module1.txtSpurMajorDiameterp.Text)
+
+            ' the second part picked in the active part list: the 28-tooth gear, active on its position, in the grid
+            Dim cbo As ComboBoxKC = Main.cboActiveComponent
+            Assert.True(cbo.Top < grd.Top)
+            ClickPIX(cbo.Left + cbo.Width \ 2, cbo.Top + cbo.Height \ 2)
+            Dim mnuDrop As ContextMenuStrip = GetType(Form1).GetProperty("mnuDrop", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
+            Assert.Equal({"SpurGear1", "SpurGear2"}, mnuDrop.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+            GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mnuDrop, {New ToolStripItemClickedEventArgs(mnuDrop.Items(1))})
+            Assert.Same(DefaultGTX.objSpurGear2, Default1.objActiveComponent)
+            Assert.Same(DefaultGTX.objAPSpurGear2, Default1.objActivePosition)
+            Assert.Same(DefaultGTX.objSpurGear2, grd.SelectedObject)
+            Assert.Equal("28", CStr(ItemOf("Number_of_teeth").Value))
+            Assert.Equal(DefaultGTX.objAPSpurGear2.strName, Main.cboActivePosition.Text)
         Finally
+            Default1.objActiveComponent = DefaultGTX.objSpurGear1
+            Default1.objActivePosition = DefaultGTX.objAPSpurGear1
+            grd.SelectedObject = DefaultGTX.objSpurGear1
             DefaultGTX.objSpurGear1.Pitch_Diametral_Normal = "10"
             Default1.RecalculateALL()
             Main.ResetValuesAll()

@@ -30,6 +30,10 @@ Public Class Form1
         .Alignment = StringFormatFlags.DirectionVertical, .MouseOverText = "Properties of the active part"}
     Private SideRetactor1 As New SideRetactor With {.Top = 26, .Width = 15, .Height = 30}
     Private m_intExpandedWidth As Integer = 0
+    ' the active part lists heading the property grid section: the shown assembly's components and its positions
+    Private lblActivePart As New LabelKC With {.Left = X_LABEL, .Width = 200, .Height = 20, .Text = "Active Part / Position"}
+    Friend cboActiveComponent As New ComboBoxKC With {.Left = X_P, .Width = W_BOX, .Height = 20, .PropertyName = "cboActiveComponent", .MouseOverText = "Active part"}
+    Friend cboActivePosition As New ComboBoxKC With {.Left = X_G, .Width = W_BOX, .Height = 20, .PropertyName = "cboActivePosition", .MouseOverText = "Active assembly position"}
     Private m_objGridPart As Object
 
     Private Shared ReadOnly m_strTabs() As String = {"Spur_Helical", "Bevel", "Sprocket", "Gear_Belt", "Belt_Pulley", "Worm_Gear_Set", "Splines", "Cycloidal", "Elliptical", "Options"}
@@ -156,6 +160,9 @@ Public Class Form1
             col.Add(cboDalnoNexTabs, After:=1)
             col.Add(btnGridSection)
             col.Add(SideRetactor1)
+            col.Add(lblActivePart)
+            col.Add(cboActiveComponent)
+            col.Add(cboActivePosition)
         Next
         btnLastExpansionButtonPushed = btnGridSection.UniqueName
     End Sub
@@ -327,11 +334,14 @@ Public Class Form1
     Private Sub PlaceGridSection()
         Dim grd As PropertyGrid = frmDalnoNex.grdData
         If objActiveComponent Is Nothing AndAlso grd.SelectedObject Is Nothing Then SetActiveAssembly(objAssemblyDraviRix)
+        FillActivePartLists()
         Dim yTop As Integer = 0
         For Each ctl As Object In CurrentCollection()
-            If ctl IsNot btnGridSection AndAlso ctl IsNot SideRetactor1 Then yTop = Math.Max(yTop, ctl.Top + ctl.Height)
+            If ctl IsNot btnGridSection AndAlso ctl IsNot SideRetactor1 AndAlso ctl IsNot lblActivePart AndAlso ctl IsNot cboActiveComponent AndAlso ctl IsNot cboActivePosition Then yTop = Math.Max(yTop, ctl.Top + ctl.Height)
         Next
         yTop += 8
+        lblActivePart.Top = CShort(yTop) : cboActiveComponent.Top = CShort(yTop) : cboActivePosition.Top = CShort(yTop)
+        yTop += ROW
         Dim blnOpen As Boolean = btnLastExpansionButtonPushed = btnGridSection.UniqueName
         Dim intH As Integer = 100
         If blnOpen Then intH = Math.Max(intH, Math.Min(GRID_H, Screen.FromControl(Me).WorkingArea.Bottom - Top - (Height - PIX.Height) - yTop - 8))
@@ -342,6 +352,43 @@ Public Class Form1
         grd.Visible = blnOpen And m_intExpandedWidth = 0
         ClientSize = New Size(ClientSize.Width, ClientSize.Height - PIX.Height + yTop + intH + 8)
         SideRetactor1.Left = CShort(PIX.ClientSize.Width - SideRetactor1.Width - 2)
+    End Sub
+
+    ''' <summary>Refills the active part lists from the shown assembly; each shows the active pick.</summary>
+    Private Sub FillActivePartLists()
+        cboActiveComponent.Items.Clear()
+        cboActivePosition.Items.Clear()
+        If objAssemblyDraviRix Is Nothing Then Exit Sub
+        For Each objC As Object In objAssemblyDraviRix.colAssyComponents
+            cboActiveComponent.Items.Add(objC.strName)
+        Next
+        For Each ap As AssyPosition In objAssemblyDraviRix.colAssyPositions
+            cboActivePosition.Items.Add(ap.strName)
+        Next
+        cboActiveComponent.Text = If(objActiveComponent Is Nothing, "", objActiveComponent.strName)
+        cboActivePosition.Text = If(objActivePosition Is Nothing, "", objActivePosition.strName)
+    End Sub
+
+    ''' <summary>A part picked in its list becomes the active component, its position the active position; grdData shows it.</summary>
+    Private Sub PickComponent(ByVal objC As Object)
+        If objC Is Nothing Then Exit Sub
+        objActiveComponent = objC
+        For Each ap As AssyPosition In objAssemblyDraviRix.colAssyPositions
+            If ap.objComponent Is objC Then objActivePosition = ap : Exit For
+        Next
+        frmDalnoNex.grdData.SelectedObject = objC
+        ResetValuesAll()
+        frmDalnoNex.picScreen.Refresh()
+    End Sub
+
+    ''' <summary>A position picked in its list becomes the active position, its part the active component; grdData shows the position.</summary>
+    Private Sub PickPosition(ByVal ap As AssyPosition)
+        If ap Is Nothing Then Exit Sub
+        objActivePosition = ap
+        If ap.objComponent IsNot Nothing Then objActiveComponent = ap.objComponent
+        frmDalnoNex.grdData.SelectedObject = ap
+        ResetValuesAll()
+        frmDalnoNex.picScreen.Refresh()
     End Sub
 
     Public Sub ResetValuesAll()
@@ -546,7 +593,7 @@ Public Class Form1
     Private Sub OpenDropDown(ByVal cbo As ComboBoxKC)
         mnuDrop.Items.Clear()
         m_DropControl = cbo
-        If cbo Is cboDalnoNexTabs Then
+        If cbo Is cboDalnoNexTabs OrElse cbo Is cboActiveComponent OrElse cbo Is cboActivePosition Then
             For Each s As Object In cbo.Items
                 mnuDrop.Items.Add(Replace(CStr(s), "_", " ")).Tag = s
             Next
@@ -571,6 +618,10 @@ Public Class Form1
         Dim s As String = CStr(e.ClickedItem.Tag)
         If cbo Is cboDalnoNexTabs Then
             SelectTab(CShort(Array.IndexOf(m_strTabs, s)))
+        ElseIf cbo Is cboActiveComponent Then
+            PickComponent(GetComponentByName(s))
+        ElseIf cbo Is cboActivePosition Then
+            PickPosition(GetAPbyName(s))
         Else
             WriteValue(cbo, s)
         End If

@@ -89,15 +89,20 @@ Partial Public Class frmDalnoNex
     End Function
 
     ''' <summary>
-    ''' Refreshes what shows the active part after a component or mate change: "CURRENT" puts the
-    ''' active component in the grid, "ACTIVEASSEMBLYPOSITION" the active position.
+    ''' Refills the input window's active part lists after a component or mate change, keeping the
+    ''' pick: "CURRENT" keeps a picked position in the grid, with its component active, and else
+    ''' puts the active component there; "ACTIVEASSEMBLYPOSITION" puts the active position there.
     ''' </summary>
     Public Sub UpdateActivePartLists(ByVal strMode As String)
         Select Case UCase(strMode)
             Case "ACTIVEASSEMBLYPOSITION"
                 grdData.SelectedObject = Default1.objActivePosition
             Case Else
-                grdData.SelectedObject = Default1.objActiveComponent
+                If Default1.objActivePosition IsNot Nothing AndAlso grdData.SelectedObject Is Default1.objActivePosition Then
+                    If Default1.objActivePosition.objComponent IsNot Nothing Then Default1.objActiveComponent = Default1.objActivePosition.objComponent
+                Else
+                    grdData.SelectedObject = Default1.objActiveComponent
+                End If
         End Select
         grdData.Refresh()
         Form1.ResetValuesAll()
