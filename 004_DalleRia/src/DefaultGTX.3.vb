@@ -62,6 +62,9 @@ Partial Module DefaultGTX
                 objSpurAssy.colAssyComponents.Add(objSpurGear2)
                 objAPSpurGear1.strComponentName = objSpurGear1.strName
                 objAPSpurGear2.strComponentName = objSpurGear2.strName
+                ' It is a design not saved yet: Save asks for its file.
+                objSpurAssy.strFullAssyName = Path.GetFileName(FN)
+                objSpurAssy.strAssyPath = ""
 
                 tabDalnoNexSelectedIndex = 0
                 UpdateTABs()

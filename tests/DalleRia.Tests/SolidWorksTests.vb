@@ -31,6 +31,7 @@ Public Class SolidWorksTests
             .strFullAssyName = "SpurAssembly01"
             .strAssyPath = ""
         End With
+        DalleRia.DefaultGTX.objSpurGear1.strPath = "File Not Saved" : DalleRia.DefaultGTX.objSpurGear2.strPath = "File Not Saved"
         Directory.Delete(m_strDir, True)
     End Sub
 

@@ -303,6 +303,8 @@ Public Class StartTests
         DefaultGTX.objSpurAssy.colAssyComponents.Clear()
         DefaultGTX.objSpurAssy.colAssyComponents.Add(keep(1)) : DefaultGTX.objSpurAssy.colAssyComponents.Add(keep(2))
         DefaultGTX.objAPSpurGear1.strComponentName = "SpurGear1" : DefaultGTX.objAPSpurGear2.strComponentName = "SpurGear2"
+        DefaultGTX.objSpurAssy.strFullAssyName = "SpurAssembly01" : DefaultGTX.objSpurAssy.strAssyPath = ""
+        DefaultGTX.objSpurGear1.strPath = "File Not Saved" : DefaultGTX.objSpurGear2.strPath = "File Not Saved"
         DefaultGTX.objDraviRix.colGearsRedo()
         Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
         DefaultGTX.tabDalnoNexSelectedIndex = DefaultGTX.iSpur
@@ -313,6 +315,7 @@ Public Class StartTests
     <Fact>
     Public Sub OpenShowsAndSavesTheSavedDesign()
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaOpen.gtx")
+        Dim strWorm As String = Path.Combine(Path.GetTempPath(), "DalleRiaWorm.gtx")
         Dim keep() As Object = {DefaultGTX.objSpurAssy, DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear1, DefaultGTX.objAPSpurGear2}
         Dim save As MethodInfo = GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance)
         DefaultGTX.objDraviRix.EnableDalnoNex(True)
@@ -335,9 +338,22 @@ Public Class StartTests
             Main.OpenAssembly(strFile)
             Assert.Equal(22, DefaultGTX.objSpurGear1.intNumberOfTeeth)
             Assert.Equal(28, DefaultGTX.objSpurGear2.intNumberOfTeeth)
+            ' its parts are in its folder, where their XY files go
+            Assert.Equal(Path.GetDirectoryName(strFile), DefaultGTX.objSpurGear2.strPath)
+
+            ' the worm tab shown, File > Save writes the worm set to its own file and leaves the spur design's as it was
+            Dim strSpur As String = File.ReadAllText(strFile)
+            DefaultGTX.objWormAssy.strFullAssyName = strWorm             ' saved there before
+            GetType(Form1).GetMethod("SelectTab", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, New Object() {DefaultGTX.iWormGear})
+            Assert.Equal("DalleRiaWorm", Main.GetAssemblyName())
+            Main.mnuFileSave.PerformClick()
+            Assert.Equal(strSpur, File.ReadAllText(strFile))
+            Assert.Contains("WormGearSet", File.ReadAllText(strWorm))
         Finally
+            DefaultGTX.objWormAssy.strFullAssyName = "WormGearAssembly01" : DefaultGTX.objWormAssy.strAssyPath = ""
+            DefaultGTX.objWorm01.strPath = "File Not Saved"
             RestoreSpurPair(keep)
-            File.Delete(strFile)
+            File.Delete(strFile) : File.Delete(strWorm)
         End Try
     End Sub
 

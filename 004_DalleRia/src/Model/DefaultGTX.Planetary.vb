@@ -6,11 +6,14 @@ Partial Module DefaultGTX
     ''' 1's shaft, the fixed internal ring SpurGear4 on planet 2 and the driving carrier, each with
     ''' its planetary role; the planet count stays objSpurAssy.intPlanets. Picking another figure
     ''' takes gear 3, gear 4 and the carrier out again and leaves the pinion and gear as they were.
+    ''' Called again after each edit, the ring keeps closing the set.
     ''' </summary>
     Public Sub SetUpPlanetaryFigure()
         If objAssemblyDraviRix IsNot objSpurAssy Then Exit Sub
         Dim blnSetUp As Boolean = objSpurAssy.colAssyPositions.Contains(objAPSpurGear3.strName)
         Dim blnFigure5 As Boolean = objSpurAssy.PlanetMode = Options.PlanetMode.Figure_5
+        ' z4 = z1 + z2 + z3, see below
+        If blnSetUp And blnFigure5 Then objSpurGear4.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth + objSpurGear2.intNumberOfTeeth + objSpurGear3.intNumberOfTeeth
         If blnSetUp = blnFigure5 Then Exit Sub
         Dim colParts As Collection() = {objSpurAssy.colAssyComponents, colGears}
         If Not blnFigure5 Then

@@ -24,7 +24,6 @@ Public Class Form1
     Private WithEvents mnuDrop As New ContextMenuStrip
     Private m_ToolTip As New ToolTip
     Private m_strLastTip As String = ""
-    Private m_strAssyFile As String = ""
     ' the property grid section below the fields, and the arrow that retracts the window
     Private btnGridSection As New SideButtonKC With {.UniqueName = "btnGridSection", .Text = "Properties", .Width = 16,
         .Alignment = StringFormatFlags.DirectionVertical, .MouseOverText = "Properties of the active part"}
@@ -262,6 +261,7 @@ Public Class Form1
     End Sub
 
     Private Sub RefreshAll()
+        DefaultGTX.SetUpPlanetaryFigure()
         Default1.RecalculateALL()
         DefaultGTX.UpdateTABs()
         ResetValuesAll()
@@ -599,11 +599,10 @@ Public Class Form1
         Return "DalleRiaOptions.xml"
     End Function
 
-    ''' <summary>Name of the open assembly, drawn under the tab combo.</summary>
+    ''' <summary>Name of the shown assembly, drawn under the tab combo.</summary>
     Public Function GetAssemblyName() As String
         If objAssemblyDraviRix Is Nothing Then Return ""
-        If m_strAssyFile <> "" Then Return Path.GetFileNameWithoutExtension(m_strAssyFile)
-        Return objAssemblyDraviRix.strFullAssyName
+        Return objAssemblyDraviRix.strSimpleAssyName
     End Function
 
     ''' <summary>Opens a design saved as .gtx (SOAP of the assembly with its positions and components).</summary>
@@ -630,9 +629,18 @@ Public Class Form1
 
         Dim intTab As Short = TakeOverAssembly(assy)
         frmDalnoNex.colGearsRedo()
-        m_strAssyFile = strFile
+        ' Figure_5's planet 2, ring and carrier are in colGears under their names, as its pick puts them.
+        If intTab = iSpur AndAlso assy.colAssyComponents.Count > 4 Then
+            For Each objPart As Object In New Object() {objSpurGear3, objSpurGear4, objPlanetCarrier}
+                colGears.Add(objPart, objPart.strName)
+            Next
+        End If
         assy.strAssyPath = Path.GetDirectoryName(strFile)
         assy.strFullAssyName = strFile
+        ' Its components are in its folder.
+        For Each objComponent As Object In assy.colAssyComponents
+            objComponent.strPath = assy.strAssyPath
+        Next
         SelectTab(intTab)
     End Sub
 
@@ -646,6 +654,9 @@ Public Class Form1
             objSpurGear1 = C.Item(1) : objAPSpurGear1 = P.Item(1)
             If C.Count > 1 Then objSpurGear2 = C.Item(2)
             If P.Count > 1 Then objAPSpurGear2 = P.Item(2)
+            ' Figure_5 adds planet 2, the ring and the carrier (SetUpPlanetaryFigure)
+            If C.Count > 4 Then objSpurGear3 = C.Item(3) : objSpurGear4 = C.Item(4) : objPlanetCarrier = C.Item(5)
+            If P.Count > 4 Then objAPSpurGear3 = P.Item(3) : objAPSpurGear4 = P.Item(4) : objAPPlanetCarrier = P.Item(5)
             objActiveSpur = objSpurGear1
             Return iSpur
         ElseIf TypeOf first Is Bevel Then
@@ -693,11 +704,11 @@ Public Class Form1
                 Dim sf As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
                 sf.Serialize(fs, objAssemblyDraviRix)
             End Using
-            m_strAssyFile = strFile
             objAssemblyDraviRix.strAssyPath = Path.GetDirectoryName(strFile)
             objAssemblyDraviRix.strFullAssyName = strFile
-            ' Its components are saved with it.
+            ' Its components are saved with it, in its folder.
             For Each objComponent As Object In objAssemblyDraviRix.colAssyComponents
+                objComponent.strPath = objAssemblyDraviRix.strAssyPath
                 objComponent.IsDirty = False
             Next
         Catch ex As Exception
@@ -724,11 +735,12 @@ Public Class Form1
         End Using
     End Sub
 
+    ''' <summary>Saves the shown assembly to its own file; one never saved has a name without a folder, and is saved as.</summary>
     Private Sub mnuFileSave_Click(sender As Object, e As EventArgs) Handles mnuFileSave.Click
-        If m_strAssyFile = "" Then
+        If Not Path.IsPathRooted(objAssemblyDraviRix.strFullAssyName) Then
             mnuFileSaveAs_Click(sender, e)
         Else
-            SaveAssembly(m_strAssyFile)
+            SaveAssembly(objAssemblyDraviRix.strFullAssyName)
         End If
     End Sub
 
