@@ -625,15 +625,6 @@ Partial Public Class AssyPosition
         objB1.dblPitchAngle = dbla
         objB2.dblPitchAngle = m_dblSumofPitchAngles - dbla
 
-        If objB1.dblPitchAngle <= 90 Then
-            ' The face angle is the pitch angle plus the mate's dedendum angle. Above 90 deg this
-            ' wraps by -90, for objB1 only.
-            objB1.dblFaceAngle = objB1.dblPitchAngle + objB2.dblDedendumAngle
-        Else
-            objB1.dblFaceAngle = objB1.dblPitchAngle - 90 + objB2.dblDedendumAngle
-        End If
-        objB2.dblFaceAngle = objB2.dblPitchAngle + objB1.dblDedendumAngle
-
         '********this substituion includes bevelgear tags
         Dim objBevel1 As Bevel
         Dim objBevel2 As Bevel
@@ -765,6 +756,14 @@ Partial Public Class AssyPosition
                 objBevel1.dblToothThickness = objBevel1.dblCirclePitch - dblToothThickness * objBevel1.Inch - objBevel1.dblBacklash
             End If
         End If
+        If objB1.dblPitchAngle <= 90 Then
+            ' The face angle is the pitch angle plus the mate's dedendum angle. Above 90 deg this
+            ' wraps by -90, for objB1 only.
+            objB1.dblFaceAngle = objB1.dblPitchAngle + objB2.dblDedendumAngle
+        Else
+            objB1.dblFaceAngle = objB1.dblPitchAngle - 90 + objB2.dblDedendumAngle
+        End If
+        objB2.dblFaceAngle = objB2.dblPitchAngle + objB1.dblDedendumAngle
         ' Both gears are flagged in every path that gets past the Free_Form check.
         objBevel1.blnBevelRecalculate = True
         objBevel2.blnBevelRecalculate = True

@@ -121,6 +121,8 @@ Public Class ModelTests
                 Dim d2 As Double = Atan2(Sin(sigma * Deg), 40 / 30 + Cos(sigma * Deg)) / Deg
                 Assert.Equal(d2, b2.dblPitchAngle, 6)
                 Assert.Equal(sigma - d2, b1.dblPitchAngle, 6)
+                ' face angle: pitch angle plus the mate's dedendum angle at the addenda just set
+                Assert.Equal(b2.dblPitchAngle + b1.dblDedendumAngle, b2.dblFaceAngle, 6)
             Next
         Finally
             ap2.Sum_of_Pitch_Angles = "90"
