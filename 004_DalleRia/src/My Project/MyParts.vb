@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace Global.DraviRix.My
 
-    ''' <summary>My.Computer, My.Application, My.Forms and My.Settings of the program for code in DraviRix.</summary>
+    ''' <summary>My.Computer, My.Application and My.Forms of the program for code in DraviRix.</summary>
     <Global.Microsoft.VisualBasic.HideModuleName()>
     Friend Module MyProject
 
@@ -22,12 +22,6 @@ Namespace Global.DraviRix.My
         Friend ReadOnly Property Forms() As Global.DalleRia.My.MyProject.MyForms
             Get
                 Return Global.DalleRia.My.MyProject.Forms
-            End Get
-        End Property
-
-        Friend ReadOnly Property Settings() As Global.DalleRia.My.MySettings
-            Get
-                Return Global.DalleRia.My.MySettings.Default
             End Get
         End Property
     End Module
@@ -36,7 +30,7 @@ End Namespace
 
 Namespace Global.DraviRixSE.My
 
-    ''' <summary>My.Computer, My.Application, My.Forms and My.Settings of the program for code in DraviRixSE.</summary>
+    ''' <summary>My.Computer and My.Forms of the program for code in DraviRixSE.</summary>
     <Global.Microsoft.VisualBasic.HideModuleName()>
     Friend Module MyProject
 
@@ -46,21 +40,9 @@ Namespace Global.DraviRixSE.My
             End Get
         End Property
 
-        Friend ReadOnly Property Application() As Global.DalleRia.My.MyApplication
-            Get
-                Return Global.DalleRia.My.MyProject.Application
-            End Get
-        End Property
-
         Friend ReadOnly Property Forms() As Global.DalleRia.My.MyProject.MyForms
             Get
                 Return Global.DalleRia.My.MyProject.Forms
-            End Get
-        End Property
-
-        Friend ReadOnly Property Settings() As Global.DalleRia.My.MySettings
-            Get
-                Return Global.DalleRia.My.MySettings.Default
             End Get
         End Property
     End Module
@@ -69,31 +51,13 @@ End Namespace
 
 Namespace Global.DalnoNex.My
 
-    ''' <summary>My.Computer, My.Application, My.Forms and My.Settings of the program for code in DalnoNex.</summary>
+    ''' <summary>My.Forms of the program for code in DalnoNex.</summary>
     <Global.Microsoft.VisualBasic.HideModuleName()>
     Friend Module MyProject
-
-        Friend ReadOnly Property Computer() As Global.DalleRia.My.MyComputer
-            Get
-                Return Global.DalleRia.My.MyProject.Computer
-            End Get
-        End Property
-
-        Friend ReadOnly Property Application() As Global.DalleRia.My.MyApplication
-            Get
-                Return Global.DalleRia.My.MyProject.Application
-            End Get
-        End Property
 
         Friend ReadOnly Property Forms() As Global.DalleRia.My.MyProject.MyForms
             Get
                 Return Global.DalleRia.My.MyProject.Forms
-            End Get
-        End Property
-
-        Friend ReadOnly Property Settings() As Global.DalleRia.My.MySettings
-            Get
-                Return Global.DalleRia.My.MySettings.Default
             End Get
         End Property
     End Module
