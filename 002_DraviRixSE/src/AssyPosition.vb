@@ -289,13 +289,10 @@ Partial Public Class AssyPosition
             Return strComponentName
         End Get
         Set(ByVal value As String)
-            ' The sentinel entry is matched case-insensitively. After the dialog, the last gear in
-            ' colGears is taken as the new one. If colGears is empty the component name is left
-            ' unchanged.
+            ' The sentinel entry is matched case-insensitively. After the dialog closed with OK, the
+            ' last gear in colGears is the new one; cancelled, the component name is left unchanged.
             If UCase(value) = UCase("<add new component>") Then
-                frmAddNewComponent.ShowDialog()
-
-                If colGears.Count > 0 Then
+                If frmAddNewComponent.ShowDialog() = DialogResult.OK Then
                     Dim objGear = colGears.Item(colGears.Count)
                     If Not objGear Is Nothing Then
                         strComponentName = objGear.strname

@@ -305,11 +305,19 @@ Public Class StartTests
             Assert.Equal(64, DefaultGTX.objSpurGear4.intNumberOfTeeth)
             Assert.Equal(3, assy.dblPlanetPositions.Length)
             Assert.Equal(9, DefaultGTX.objAPSpurGear1.GetPlanetAssemblyNoteText().Length)
+            ' pitch 12 typed on the sun: planet 2 and the ring follow, the ring meshes it at (64 - 18) / 12 / 2
+            Dim txt As TextBoxKC = Module1.txtSpurDiametralPitchNormal
+            ClickPIX(txt.Left + txt.Width \ 2, txt.Top + txt.Height \ 2)
+            Dim box As TextBox = Main.PIX.Controls.OfType(Of TextBox).Single
+            box.SelectedText = "12"
+            Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+            Assert.Equal(46 / 24, DefaultGTX.objAPSpurGear4.dblCenterDistanceActual, 6)
             ' back to figure 2: the pair alone
             ClickPIX(pic.Left + 10, pic.Top + pic.Height \ 2)
             Assert.Equal(2, assy.colAssyPositions.Count)
             Assert.Null(assy.apSun)
         Finally
+            DefaultGTX.objSpurGear1.dblDiametralPitch = 10 : DefaultGTX.objSpurGear2.dblDiametralPitch = 10
             Module1.objPlanetarySetup.intFigure = 0
             DefaultGTX.objDraviRix.EnableDalnoNex(False)
         End Try
@@ -342,11 +350,16 @@ Public Class StartTests
         Try
             DefaultGTX.objSpurGear1.Number_of_teeth = "22"
             save.Invoke(Main, New Object() {strFile})           ' what File > Save As writes
+            ' saved again unchanged, the file stays the same: it holds its own name and folder
+            Dim bytes() As Byte = File.ReadAllBytes(strFile)
+            Main.mnuFileSave.PerformClick()
+            Assert.Equal(bytes, File.ReadAllBytes(strFile))
             DefaultGTX.objSpurGear1.Number_of_teeth = "19"
             Main.OpenAssembly(strFile)
 
-            ' the saved 22 : 28 pair is the active design, on the input window and on the screen at (22 + 28) / 2P
+            ' the saved 22 : 28 pair is the active design, with no pending change, on the input window and on the screen at (22 + 28) / 2P
             Assert.NotSame(keep(1), DefaultGTX.objSpurGear1)
+            Assert.False(DefaultGTX.objSpurGear1.IsDirty)
             Assert.Same(DefaultGTX.objSpurAssy, Default1.objAssemblyDraviRix)
             Assert.Same(DefaultGTX.objSpurGear1, Default1.objActiveComponent)
             Assert.Equal("22", Module1.txtSpurNumberOfTeethp.strValue)

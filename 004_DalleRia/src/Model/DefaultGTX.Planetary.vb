@@ -6,13 +6,22 @@ Partial Module DefaultGTX
     ''' 1's shaft, the fixed internal ring SpurGear4 on planet 2 and the driving carrier, each with
     ''' its planetary role; the planet count stays objSpurAssy.intPlanets. Picking another figure
     ''' takes gear 3, gear 4 and the carrier out again and leaves the pinion and gear as they were.
-    ''' Called again after each edit, the ring keeps closing the set.
+    ''' Called again after each edit, planet 2 and the ring keep the sun's units, pitch and pressure
+    ''' angle, and the ring keeps closing the set.
     ''' </summary>
     Public Sub SetUpPlanetaryFigure()
         If objAssemblyDraviRix IsNot objSpurAssy Then Exit Sub
         Dim blnSetUp As Boolean = objSpurAssy.colAssyPositions.Contains(objAPSpurGear3.strName)
         Dim blnFigure5 As Boolean = objSpurAssy.PlanetMode = Options.PlanetMode.Figure_5
+        ' Planet 2 and the ring take the sun's units, pitch and pressure angle at each recalculation;
         ' z4 = z1 + z2 + z3, see below
+        If blnFigure5 Then
+            For Each s As Spur In New Spur() {objSpurGear3, objSpurGear4}
+                s.Units = objSpurGear1.Units
+                s.dblDiametralPitch = objSpurGear1.dblDiametralPitch
+                s.dblPressureAngle = objSpurGear1.dblPressureAngle
+            Next
+        End If
         If blnSetUp And blnFigure5 Then objSpurGear4.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth + objSpurGear2.intNumberOfTeeth + objSpurGear3.intNumberOfTeeth
         If blnSetUp = blnFigure5 Then Exit Sub
         Dim colParts As Collection() = {objSpurAssy.colAssyComponents, colGears}
@@ -30,13 +39,7 @@ Partial Module DefaultGTX
             Exit Sub
         End If
 
-        ' Planet 2 and the ring take the pinion's units, pitch and pressure angle; the ring closes
-        ' the set: (z1 + z2) / 2P = (z4 - z3) / 2P.
-        For Each s As Spur In New Spur() {objSpurGear3, objSpurGear4}
-            s.Units = objSpurGear1.Units
-            s.dblDiametralPitch = objSpurGear1.dblDiametralPitch
-            s.dblPressureAngle = objSpurGear1.dblPressureAngle
-        Next
+        ' The ring closes the set: (z1 + z2) / 2P = (z4 - z3) / 2P.
         objSpurGear3.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth
         objSpurGear4.External_Internal_Rack = Spur.ExternalInternalRack.Internal
         objSpurGear4.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth + objSpurGear2.intNumberOfTeeth + objSpurGear3.intNumberOfTeeth

@@ -751,10 +751,6 @@ Public Class Form1
 
     Private Sub SaveAssembly(ByVal strFile As String)
         Try
-            Using fs As New FileStream(strFile, FileMode.Create)
-                Dim sf As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
-                sf.Serialize(fs, objAssemblyDraviRix)
-            End Using
             objAssemblyDraviRix.strAssyPath = Path.GetDirectoryName(strFile)
             objAssemblyDraviRix.strFullAssyName = strFile
             ' Its components are saved with it, in its folder.
@@ -762,6 +758,10 @@ Public Class Form1
                 objComponent.strPath = objAssemblyDraviRix.strAssyPath
                 objComponent.IsDirty = False
             Next
+            Using fs As New FileStream(strFile, FileMode.Create)
+                Dim sf As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
+                sf.Serialize(fs, objAssemblyDraviRix)
+            End Using
         Catch ex As Exception
             MessageBox.Show("Could not save " & strFile & vbCrLf & ex.Message, "DalleRia", MessageBoxButtons.OK)
         End Try
