@@ -13,8 +13,7 @@ Partial Module DefaultGTX
         If objAssemblyDraviRix IsNot objSpurAssy Then Exit Sub
         Dim blnSetUp As Boolean = objSpurAssy.colAssyPositions.Contains(objAPSpurGear3.strName)
         Dim blnFigure5 As Boolean = objSpurAssy.PlanetMode = Options.PlanetMode.Figure_5
-        ' Planet 2 and the ring take the sun's units, pitch and pressure angle at each recalculation;
-        ' z4 = z1 + z2 + z3, see below
+        ' Planet 2 and the ring take the sun's units, pitch and pressure angle at each recalculation.
         If blnFigure5 Then
             For Each s As Spur In New Spur() {objSpurGear3, objSpurGear4}
                 s.Units = objSpurGear1.Units
@@ -22,6 +21,7 @@ Partial Module DefaultGTX
                 s.dblPressureAngle = objSpurGear1.dblPressureAngle
             Next
         End If
+        ' z4 = z1 + z2 + z3, see below
         If blnSetUp And blnFigure5 Then objSpurGear4.intNumberOfTeeth = objSpurGear1.intNumberOfTeeth + objSpurGear2.intNumberOfTeeth + objSpurGear3.intNumberOfTeeth
         If blnSetUp = blnFigure5 Then Exit Sub
         Dim colParts As Collection() = {objSpurAssy.colAssyComponents, colGears}
