@@ -33,6 +33,7 @@ Partial Module CadRoutines
             ' drawn.
             If Not (mAxis.Xs = 0 And mAxis.Ys = 0 And mAxis.Zs = 0 And mAxis.Xe = 0 And mAxis.Ye = 0 And mAxis.Ze = 0) Then
                 objRevolveEntity = CreateLineCI(objPart, objSketch, mAxis.Xs, mAxis.Ys, mAxis.Zs, Nothing, mAxis.Xe, mAxis.Ye, mAxis.Ze, Nothing, mUnits, mAxis.Construction)
+                objRevolveEntity.LineType = LineTypeEnum.kDashDottedLineType
                 For intCons = 0 To 2
                     mRestraint = mAxis.Restraint(intCons)
                     Select Case mRestraint

@@ -323,12 +323,12 @@ Partial Public Class frmCadEditModels
 
         If blnWarning Then
             ' The axis line is kept so the redrawn profile has its centerline, while all other
-            ' geometry is removed first.
+            ' geometry is removed first; the redraw draws no second axis.
             DeleteSketchEntities(objCadPart, objSketch, True)
             Dim myPart = GearBelt.PartCAD(myAP, False)
             ' The profile is recomputed for this assembly position before drawing, so the redraw
             ' may differ from the geometry used by the updates above.
-            CadRoutines.DrawSketch(objCadPart, myPart.SketchRevolveBase.SketchCI.Entities, 9, objSketch, Nothing, strSketchName, myPart.SketchRevolveBase.Axis, dblConvert, 0, False)
+            CadRoutines.DrawSketch(objCadPart, myPart.SketchRevolveBase.SketchCI.Entities, 9, objSketch, Nothing, strSketchName, Nothing, dblConvert, 0, False)
         End If
 
         ' An empty string is returned both after a normal update and after a redraw.

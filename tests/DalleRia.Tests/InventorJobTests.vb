@@ -161,8 +161,8 @@ Public Class InventorJobTests
         End Try
     End Sub
 
-    ''' <summary>Makes the part, opens the edit window on it, changes the component and presses Update; the part as saved.</summary>
-    Private Function UpdatedPart(ByVal objC As Object, ByVal ap As AssyPosition, ByVal Change As Action, ByVal Undo As Action) As String
+    ''' <summary>Makes the part, opens the edit window on it, changes the component and presses Update (then Reload, Change2 and Update again where given); the part as saved.</summary>
+    Private Function UpdatedPart(ByVal objC As Object, ByVal ap As AssyPosition, ByVal Change As Action, ByVal Undo As Action, Optional ByVal Change2 As Action = Nothing) As String
         Dim f As New frmCadEditModels
         Try
             Assert.True(CadRoutines.CreatePartInCad(objC, ap, Path.Combine(m_strDir, objC.strName & ".ipt"), 0))
@@ -171,6 +171,11 @@ Public Class InventorJobTests
             Assert.Same(objC, f.grdEditModels.SelectedObject)
             Change()
             f.btnUpdateCAD.PerformClick()
+            If Change2 IsNot Nothing Then
+                f.btnReload.PerformClick()
+                Change2()
+                f.btnUpdateCAD.PerformClick()
+            End If
             Return Saved(m_objCad.ActiveDocument, "Edited.ipt")
         Finally
             Undo()
@@ -179,10 +184,11 @@ Public Class InventorJobTests
     End Function
 
     <Fact>
-    Public Sub UpdatingAPinionSprocketOrSplinePartWritesTheNewValuesIntoItsSketch()
+    Public Sub UpdatingAPinionSprocketSplineOrGearBeltPulleyPartWritesTheNewValuesIntoItsSketch()
         Dim enmTooth = Default1.objOptions.Tooth_Creation
         Dim g As Spur = DefaultGTX.objSpurGear1, s As Sprocket = DefaultGTX.objSprocket01, e As SplineExternal = DefaultGTX.objSplineEXT
         Dim strFace As String = g.Face_Width, intSprocket As Integer = s.Number_of_Teeth, intSpline As Integer = e.intNumberOfTeeth
+        Dim b As GearBelt = DefaultGTX.objGearBelt01, enmFlange As GearBelt.FlangeCreation = b.Flange_Creation, strPitch As String = b.Belt_Pitch, intBelt As Integer = b.Number_of_Teeth
         Try
             ' The editor reads the tooth flank back as one spline.
             Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute
@@ -198,9 +204,24 @@ Public Class InventorJobTests
             ' 30 spline teeth of pitch 16/32: major diameter (30 + 1) / 16 in.
             strText = UpdatedPart(e, DefaultGTX.objAPSplineEXT, Sub() e.intNumberOfTeeth = 30, Sub() e.intNumberOfTeeth = intSpline)
             Assert.Equal(31 / 16 / 2 * 2.54, Dimension(strText, "OutsideRadius"), 6)
+            ' A pulley of each flange type updated XL 20 -> L 20, reloaded, -> H 24: the revolve sketch of a fresh H 24 part, its axis first.
+            Dim Revolve = Function(strPart As String) String.Join(vbCrLf, Regex.Matches(Regex.Match(strPart, "sketch SketchRevolve" & b.strName & " .*?\r\n(?=\S)", RegexOptions.Singleline).Value, "  (line|dimension) .*").Cast(Of Match).Select(Function(m) m.Value.TrimEnd))
+            For Each enm As GearBelt.FlangeCreation In [Enum].GetValues(GetType(GearBelt.FlangeCreation))
+                b.Flange_Creation = enm : b.Belt_Pitch = "H" : b.Number_of_Teeth = 24
+                Assert.True(CadRoutines.CreatePartInCad(b, DefaultGTX.objAPGearBelt01, Path.Combine(m_strDir, "Fresh.ipt"), 0))
+                Dim strFresh As String = Revolve(Saved(m_objCad.ActiveDocument, "Fresh.ipt"))
+                Assert.StartsWith("  line (0,0)-(2.54,0) construction", strFresh)
+                b.Belt_Pitch = "XL" : b.Number_of_Teeth = 20
+                strText = UpdatedPart(b, DefaultGTX.objAPGearBelt01, Sub() b.Belt_Pitch = "L", Sub() b.Belt_Pitch = strPitch,
+                                      Sub()
+                                          b.Belt_Pitch = "H" : b.Number_of_Teeth = 24
+                                      End Sub)
+                Assert.Equal(strFresh, Revolve(strText))
+            Next
             Assert.Equal("", String.Join(" | ", m_colMessages))
         Finally
             Default1.objOptions.Tooth_Creation = enmTooth
+            b.Flange_Creation = enmFlange : b.Belt_Pitch = strPitch : b.Number_of_Teeth = intBelt
         End Try
     End Sub
 
