@@ -442,7 +442,8 @@ Partial Public Class frmDalnoNex
 #End Region
     ''' <summary>
     ''' Lets the user pick the assembly template. The start folder is built from this application's
-    ''' major version number. Options are saved even when the dialog is cancelled.
+    ''' major version number. Options are saved even when the dialog is cancelled, and the Options
+    ''' tab's button shows the template now set.
     ''' </summary>
     Public Sub btnOptionsCadAssemblyTemplate_Click()
         OpenFileDialog1.CheckFileExists = True
@@ -456,6 +457,7 @@ Partial Public Class frmDalnoNex
             objOptions.strTemplateFileAssembly = OpenFileDialog1.FileName
         End If
         SaveOptionsGTX()
+        Form1.ResetValue(colControlsOptions)
     End Sub
     ''' <summary>
     ''' The same as the assembly template picker, but for the part template.
@@ -472,6 +474,7 @@ Partial Public Class frmDalnoNex
             objOptions.strTemplateFilePart = OpenFileDialog1.FileName
         End If
         SaveOptionsGTX()
+        Form1.ResetValue(colControlsOptions)
     End Sub
     ''' <summary>
     ''' Exports DXF for the selected tab. blnCreatingModel stays True for the whole export and is

@@ -259,6 +259,42 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub OptionsTabTemplateButtonShowsTheTemplateAndAClickPicksAnother()
+        Dim btn As ButtonTxtKC = Main.btnOptionsCadPartTemplate
+        Dim strOld As String = Default1.objOptions.strTemplateFilePart, strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaPart.ipt")
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim dlg As OpenFileDialog = DefaultGTX.objDraviRix.OpenFileDialog1
+        Dim tmrDialog As New Timer With {.Interval = 50}
+        ' the file dialog: the template's name typed and Open pressed
+        AddHandler tmrDialog.Tick, Sub()
+                                       Dim cbo As ComboBox = GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dlg)
+                                       If cbo.FindForm() Is Nothing OrElse Not cbo.FindForm().Visible Then Exit Sub
+                                       cbo.Text = strFile
+                                       CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+                                   End Sub
+        Dim SelectTab = Sub(intTab As Short) GetType(Form1).GetMethod("SelectTab", flags).Invoke(Main, New Object() {intTab})
+        DefaultGTX.objDraviRix.EnableDalnoNex(True)
+        Try
+            File.WriteAllText(strFile, "")
+            Default1.objOptions.strTemplateFilePart = "Old.ipt"
+            SelectTab(DefaultGTX.iOptions)
+            Assert.Equal({"Part Template File", "Old.ipt"}, {btn.Text1, btn.Text2})
+            Assert.Contains(Main.btnOptionsCadAssemblyTemplate, Module1.colControlsOptions.Cast(Of Object))
+            tmrDialog.Start()
+            ClickPIX(btn.Left + btn.Width \ 2, btn.Top + btn.Height \ 2)
+            Assert.Equal(strFile, Default1.objOptions.strTemplateFilePart)      ' the template the next part starts from
+            Assert.Equal(strFile, btn.Text2)
+        Finally
+            tmrDialog.Dispose()
+            Default1.objOptions.strTemplateFilePart = strOld
+            DefaultGTX.SaveOptionsGTX()
+            SelectTab(DefaultGTX.iSpur)
+            DefaultGTX.objDraviRix.EnableDalnoNex(False)
+            File.Delete(strFile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClickOnThePlanetaryPictureStepsTheFigure()
         Dim pic As PictureIndexerKC = Module1.picPlanetaryFigure
         Dim y As Integer = pic.Top + pic.Height \ 2

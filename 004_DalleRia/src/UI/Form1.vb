@@ -33,6 +33,9 @@ Public Class Form1
     Private lblActivePart As New LabelKC With {.Left = X_LABEL, .Width = 200, .Height = 20, .Text = "Active Part / Position"}
     Friend cboActiveComponent As New ComboBoxKC With {.Left = X_P, .Width = W_BOX, .Height = 20, .PropertyName = "cboActiveComponent", .MouseOverText = "Active part"}
     Friend cboActivePosition As New ComboBoxKC With {.Left = X_G, .Width = W_BOX, .Height = 20, .PropertyName = "cboActivePosition", .MouseOverText = "Active assembly position"}
+    ' the Options tab's template buttons: what each picks, and on the second line the template file now set
+    Friend btnOptionsCadAssemblyTemplate As New ButtonTxtKC With {.UniqueName = "btnOptionsCadAssemblyTemplate", .Text1 = "Assembly Template File", .PropertyName = "strTemplateFileAssembly"}
+    Friend btnOptionsCadPartTemplate As New ButtonTxtKC With {.UniqueName = "btnOptionsCadPartTemplate", .Text1 = "Part Template File", .PropertyName = "strTemplateFilePart"}
     Private m_objGridPart As Object
 
     Private Shared ReadOnly m_strTabs() As String = {"Spur_Helical", "Bevel", "Sprocket", "Gear_Belt", "Belt_Pulley", "Worm_Gear_Set", "Splines", "Cycloidal", "Elliptical", "Options"}
@@ -153,6 +156,11 @@ Public Class Form1
         Next
         chkTetherGraphicsForm.Text = "Tether_Graphics_Form" : chkTetherGraphicsForm.PropertyName = "Tether_Graphics_Form"
         chkConstrainInvoluteSketch.Text = "Constrain_Involute_Sketch" : chkConstrainInvoluteSketch.PropertyName = "Constrain_Involute_Sketch"
+        For Each btn As ButtonTxtKC In New ButtonTxtKC() {btnOptionsCadAssemblyTemplate, btnOptionsCadPartTemplate}
+            btn.Left = X_LABEL : btn.Top = CShort(y) : btn.Width = X_G + W_BOX - X_LABEL : btn.Height = 40
+            Bind(btn, O)
+            c.Add(btn) : y += 46
+        Next
 
         For Each col As Collection In TabCollections()
             col.Add(lblFormTitle, Before:=1)
@@ -314,6 +322,8 @@ Public Class Form1
                 CType(ctl, NumericUpDownBoxKC).strValue = If(v Is Nothing, "0", v.ToString)
             ElseIf TypeOf ctl Is ComboBoxKC Then
                 CType(ctl, ComboBoxKC).Text = If(v Is Nothing, "", v.ToString)
+            ElseIf TypeOf ctl Is ButtonTxtKC Then
+                CType(ctl, ButtonTxtKC).Text2 = If(v Is Nothing, "", v.ToString)
             ElseIf TypeOf ctl Is TextBoxKC Then
                 CType(ctl, TextBoxKC).Text = If(v Is Nothing, "", v.ToString)
                 ' a field whose property has no setter is shown read-only
@@ -490,6 +500,10 @@ Public Class Form1
             PlaceGridSection()
         ElseIf hit Is SideRetactor1 Then
             RetractOrExpand()
+        ElseIf hit Is btnOptionsCadAssemblyTemplate Then
+            frmDalnoNex.btnOptionsCadAssemblyTemplate_Click()
+        ElseIf hit Is btnOptionsCadPartTemplate Then
+            frmDalnoNex.btnOptionsCadPartTemplate_Click()
         End If
         PIX.Invalidate()
     End Sub
