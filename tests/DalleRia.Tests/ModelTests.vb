@@ -173,7 +173,8 @@ Public Class ModelTests
             Assert.Equal((24 + 1.35) / 12.0, si.dblMajorDiameterMin, 9)   ' Dri = (N + 1.35)/P
 
             ' N = 30, P = 8: the shaft's minor diameter per fit, fillet root (N − 1.8)/P, flat root side
-            ' and major diameter fit (N − 1.35)/P, below the hub's minor diameter; both take one fillet.
+            ' and major diameter fit (N − 1.35)/P, below the hub's minor diameter; both take one fillet,
+            ' and the hub's dedendum reaches its major diameter.
             se.Number_of_teeth = 30
             si.Number_of_teeth = 30
             se.Pitch_Diametral = "8"
@@ -185,6 +186,7 @@ Public Class ModelTests
                 Assert.Equal(t.Item2, se.dblMinorDiameterMax, 9)
                 Assert.True(se.dblMinorDiameterMax < si.dblMinorDiameterMin, t.Item1.ToString)
                 Assert.Equal(si.dblFilletCoef, se.dblFilletCoef, 9)
+                Assert.Equal(si.dblMajorDiameterMin, si.dblPitchDiameter + 2 * si.dblDedendum, 9)
             Next
         Finally
             se.Root_and_Fit = SplineInherit.RootAndFit.Flat_Root_Side_Fit

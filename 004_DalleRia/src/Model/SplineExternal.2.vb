@@ -48,7 +48,7 @@ Partial Public Class SplineExternal
                     End Select
                 Case InternationalStandard.ANSI_Diametral_B92_1_1996
                     If dblPressureAngle <= 30.01 Then
-                        If intFit = FitType.Standard_Root_Side_Fit Then Return 0.9
+                        If intFit = RootAndFit.Fillet_Root_Side_Fit Then Return 0.9
                         Return 0.675
                     ElseIf dblPressureAngle <= 37.51 Then
                         Return 0.8
@@ -57,7 +57,7 @@ Partial Public Class SplineExternal
                     End If
                 Case InternationalStandard.ANSI_Module_B92_2M_1980_R1989, InternationalStandard.JIS_B_1603
                     If dblPressureAngle <= 30.01 Then
-                        If intFit = FitType.Standard_Root_Side_Fit Then Return 0.9
+                        If intFit = RootAndFit.Fillet_Root_Side_Fit Then Return 0.9
                         Return 0.75
                     ElseIf dblPressureAngle <= 37.51 Then
                         Return 0.7
@@ -84,7 +84,7 @@ Partial Public Class SplineExternal
             Select Case Standard
                 Case InternationalStandard.ANSI_Diametral_B92_1_1996
                     If Tolerance_Class <> enumTolerance_Class.No_Class Then
-                        If dblPressureAngle <= 30.001 AndAlso intFit <> FitType.Standard_Root_Side_Fit Then
+                        If dblPressureAngle <= 30.001 AndAlso intFit <> RootAndFit.Fillet_Root_Side_Fit Then
                             m_dblFilletCoef = 0.133
                         Else
                             m_dblFilletCoef = 0.34
@@ -108,7 +108,7 @@ Partial Public Class SplineExternal
 
     Private Function ModuleFilletCoef() As Double
         If dblPressureAngle <= 30.001 Then
-            If intFit = FitType.Standard_Root_Side_Fit Then Return 0.4
+            If intFit = RootAndFit.Fillet_Root_Side_Fit Then Return 0.4
             Return 0.2
         ElseIf dblPressureAngle <= 37.501 Then
             Return 0.3

@@ -47,10 +47,12 @@ Public MustInherit Class SplineInherit
         SAE_Permanent = 7
     End Enum
 
+    ''' <summary>The rows as the internal spline's tables name them: Flat_Root_Side_Fit is row 0, the
+    ''' fillet root (0.9, N + 1.8), Standard_Root_Side_Fit row 1, the flat root side fit (0.675, N + 1.35).</summary>
     Public Enum FitType
-        Flat_Root_Side_Fit = 1
+        Flat_Root_Side_Fit = 0
         Major_Diameter_Fit = 2
-        Standard_Root_Side_Fit = 0
+        Standard_Root_Side_Fit = 1
     End Enum
 
     Public Enum TeethToPattern
