@@ -442,8 +442,10 @@ Partial Module CadRoutines
     Public Sub DrawDxfArcBy3Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal Layer As String, ByVal intEntityNumber As Short, ByVal mySW As IO.TextWriter)
         ' This expression is twice the signed area of the triangle through the three points. Zero
         ' means they are collinear, e.g. (0,0),(1,1),(2,2), and no circle passes through them, so
-        ' a line from the first to the third point is written. Only an exact zero takes this path.
-        If x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2) = 0.0 Then
+        ' a line from the first to the third point is written. So are points that turn collinear as
+        ' the Single points the arc is fitted on, for which ArcForDXFfrom3Points gives radius 0.
+        If x1 * (y2 - y3) + x2 * (y3 - y1) + x3 * (y1 - y2) = 0.0 OrElse
+           ArcForDXFfrom3Points(New PointF(CSng(x1), CSng(y1)), New PointF(CSng(x2), CSng(y2)), New PointF(CSng(x3), CSng(y3)))(2) = 0 Then
             DrawDxfLine(x1, y1, x3, y3, Layer, intEntityNumber, mySW)
         Else
             ' PointF holds Single values, so the coordinates keep only about seven significant

@@ -388,16 +388,11 @@ Public Class InventorJobTests
         Assert.Matches("Lobes: +""Lobes""", strNotes(2))
     End Sub
 
-    <Fact>
-    Public Sub ThePinionDxfHoldsTheBoreAndEveryToothBetweenRootAndTipCircles()
-        DefaultGTX.tabDalnoNexSelectedIndex = 0
-        m_strSaveAs = Path.Combine(m_strDir, "Pinion.dxf")
-        m_colAnswers.Enqueue("No")
-        DefaultGTX.objDraviRix.subCreateDXF()
-        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, "Pinion.dxf"))
+    ''' <summary>The entities of the DXF file strName as group code / value pairs.</summary>
+    Private Function DxfEntities(ByVal strName As String) As List(Of Dictionary(Of String, String))
+        Dim strLines() As String = File.ReadAllLines(Path.Combine(m_strDir, strName))
         Assert.Equal({" 0", "SECTION", " 2", "ENTITIES"}, strLines.Take(4).ToArray)
         Assert.Equal({" 0", "ENDSEC", " 0", "EOF"}, strLines.Where(Function(l) l <> "").Reverse.Take(4).Reverse.ToArray)
-        ' Entities as group code / value pairs.
         Dim colEntities As New List(Of Dictionary(Of String, String))
         For j As Integer = 4 To strLines.Length - 2 Step 2
             Dim strCode As String = strLines(j).Trim, strValue As String = strLines(j + 1).Trim
@@ -407,6 +402,31 @@ Public Class InventorJobTests
                 colEntities(colEntities.Count - 1)(strCode) = strValue
             End If
         Next
+        Return colEntities
+    End Function
+
+    ''' <summary>The tooth outline is one closed chain: each entity ends where the next one starts.</summary>
+    Private Shared Sub AssertClosedChain(ByVal colTooth As List(Of Dictionary(Of String, String)))
+        Assert.DoesNotContain(colTooth, Function(e) e("0") = "ARC" AndAlso Val(e("40")) = 0)
+        Dim Ends = Function(e As Dictionary(Of String, String)) As Double()
+                       If e("0") = "LINE" Then Return {Val(e("10")), Val(e("20")), Val(e("11")), Val(e("21"))}
+                       Dim r As Double = Val(e("40")), a As Double = Val(e("50")) * Math.PI / 180, b As Double = Val(e("51")) * Math.PI / 180
+                       Return {Val(e("10")) + r * Math.Cos(a), Val(e("20")) + r * Math.Sin(a), Val(e("10")) + r * Math.Cos(b), Val(e("20")) + r * Math.Sin(b)}
+                   End Function
+        For i As Integer = 0 To colTooth.Count - 1
+            Dim p = Ends(colTooth(i)), q = Ends(colTooth((i + 1) Mod colTooth.Count))
+            Dim dblGap As Double = {0, 2}.Min(Function(m) {0, 2}.Min(Function(n) Math.Sqrt((p(m) - q(n)) ^ 2 + (p(m + 1) - q(n + 1)) ^ 2)))
+            Assert.True(dblGap < 0.00001, "gap " & dblGap & " after entity " & i)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ThePinionDxfHoldsTheBoreAndEveryToothBetweenRootAndTipCircles()
+        DefaultGTX.tabDalnoNexSelectedIndex = 0
+        m_strSaveAs = Path.Combine(m_strDir, "Pinion.dxf")
+        m_colAnswers.Enqueue("No")
+        DefaultGTX.objDraviRix.subCreateDXF()
+        Dim colEntities = DxfEntities("Pinion.dxf")
         ' The 0.5 in bore about the axis.
         Dim objBore = colEntities.Single(Function(e) e("0") = "CIRCLE")
         Assert.Equal("Bore", objBore("8"))
@@ -434,6 +454,20 @@ Public Class InventorJobTests
             Assert.InRange((Val(e("51")) - Val(e("50")) + 360) Mod 360, dblLand - 0.001, dblLand + 0.001)
         Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
+        AssertClosedChain(colTooth)
+
+        ' An 8-tooth shaft (P 16, 30°) has flank points that turn collinear as Single: the writer
+        ' takes its line there, so its outline too is one closed chain.
+        Dim se As SplineExternal = DefaultGTX.objSplineEXT, zE As Integer = se.intNumberOfTeeth
+        Try
+            se.Number_of_teeth = 8
+            m_strSaveAs = Path.Combine(m_strDir, "Shaft.dxf")
+            m_colAnswers.Enqueue("No")
+            DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.DXF, se, True, se.strName)
+        Finally
+            se.Number_of_teeth = zE
+        End Try
+        AssertClosedChain(DxfEntities("Shaft.dxf").Where(Function(e) e.ContainsKey("8") AndAlso e("8") = "Tooth").ToList)
     End Sub
 
     <Fact>
