@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
@@ -380,6 +380,7 @@ Public Class StartTests
     Public Sub OpenShowsAndSavesTheSavedDesign()
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaOpen.gtx")
         Dim strWorm As String = Path.Combine(Path.GetTempPath(), "DalleRiaWorm.gtx")
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "DalleRiaFolder.gtx")
         Dim keep() As Object = {DefaultGTX.objSpurAssy, DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear1, DefaultGTX.objAPSpurGear2}
         Dim save As MethodInfo = GetType(Form1).GetMethod("SaveAssembly", BindingFlags.NonPublic Or BindingFlags.Instance)
         DefaultGTX.objDraviRix.EnableDalnoNex(True)
@@ -391,6 +392,14 @@ Public Class StartTests
             Main.mnuFileSave.PerformClick()
             Assert.Equal(bytes, File.ReadAllBytes(strFile))
             DefaultGTX.objSpurGear1.Number_of_teeth = "19"
+            ' a save that fails (the name is a folder) leaves the design's name and its change unsaved
+            Directory.CreateDirectory(strFolder)
+            Using mb As New MessageBoxCatcher
+                save.Invoke(Main, New Object() {strFolder})
+                Assert.Single(mb.Texts)
+            End Using
+            Assert.Equal(strFile, DefaultGTX.objSpurAssy.strFullAssyName)
+            Assert.True(DefaultGTX.objSpurGear1.IsDirty)
             Main.OpenAssembly(strFile)
 
             ' the saved 22 : 28 pair is the active design, with no pending change, on the input window and on the screen at (22 + 28) / 2P
@@ -422,7 +431,40 @@ Public Class StartTests
             DefaultGTX.objWormAssy.strFullAssyName = "WormGearAssembly01" : DefaultGTX.objWormAssy.strAssyPath = ""
             DefaultGTX.objWorm01.strPath = "File Not Saved"
             RestoreSpurPair(keep)
-            File.Delete(strFile) : File.Delete(strWorm)
+            File.Delete(strFile) : File.Delete(strWorm) : Directory.Delete(strFolder)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AComponentAddedAtAPositionWithOKIsTakenAndCountsAsChanged()
+        Dim ap = DefaultGTX.objAPSpurGear2
+        Dim intParts As Integer = Default1.colGears.Count
+        Dim strAnswer As String = "Cancel"
+        Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As frmAddNewComponent In Application.OpenForms.OfType(Of frmAddNewComponent).Where(Function(x) x.Visible).ToList()
+                                         If strAnswer = "OK" Then f.btnOK.PerformClick() Else f.btnCancel.PerformClick()
+                                     Next
+                                 End Sub
+            tmr.Start()
+            ' cancelled, the position keeps its part
+            ap.Component_at_this_location = ComponentList.strAddNew
+            Assert.Equal(DefaultGTX.objSpurGear2.strName, ap.strComponentName)
+            Assert.Equal(intParts, Default1.colGears.Count)
+            strAnswer = "OK"
+            ap.Component_at_this_location = ComponentList.strAddNew
+        End Using
+        Dim objNew As Object = Default1.colGears(intParts + 1)
+        Try
+            Assert.Equal(objNew.strName, ap.strComponentName)
+            Assert.Same(objNew, DefaultGTX.objSpurAssy.colAssyComponents(DefaultGTX.objSpurAssy.colAssyComponents.Count))
+            ' not in the design file until the design is saved
+            Assert.True(objNew.IsDirty)
+        Finally
+            ap.strComponentName = DefaultGTX.objSpurGear2.strName
+            Default1.colGears.Remove(intParts + 1)
+            DefaultGTX.objSpurAssy.colAssyComponents.Remove(DefaultGTX.objSpurAssy.colAssyComponents.Count)
         End Try
     End Sub
 

@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Runtime.Serialization
 Imports System.Runtime.Serialization.Formatters.Soap
 
@@ -765,14 +765,15 @@ Public Class Form1
 
     Private Sub SaveAssembly(ByVal strFile As String)
         Try
-            objAssemblyDraviRix.strAssyPath = Path.GetDirectoryName(strFile)
-            objAssemblyDraviRix.strFullAssyName = strFile
-            ' Its components are saved with it, in its folder.
-            For Each objComponent As Object In objAssemblyDraviRix.colAssyComponents
-                objComponent.strPath = objAssemblyDraviRix.strAssyPath
-                objComponent.IsDirty = False
-            Next
+            ' The design takes the file's name and folder only once the file is open for writing.
             Using fs As New FileStream(strFile, FileMode.Create)
+                objAssemblyDraviRix.strAssyPath = Path.GetDirectoryName(strFile)
+                objAssemblyDraviRix.strFullAssyName = strFile
+                ' Its components are saved with it, in its folder.
+                For Each objComponent As Object In objAssemblyDraviRix.colAssyComponents
+                    objComponent.strPath = objAssemblyDraviRix.strAssyPath
+                    objComponent.IsDirty = False
+                Next
                 Dim sf As New SoapFormatter(Nothing, New StreamingContext(StreamingContextStates.File))
                 sf.Serialize(fs, objAssemblyDraviRix)
             End Using

@@ -51,6 +51,8 @@ Public Class frmAddNewComponent
             Case "Elliptical" : objNew = New Elliptical(strName)
             Case Else : objNew = New Spur(strName)
         End Select
+        ' Not in a design file until the design is saved.
+        objNew.IsDirty = True
         colGears.Add(objNew)
         If objAssemblyDraviRix IsNot Nothing Then objAssemblyDraviRix.colAssyComponents.Add(objNew)
         DialogResult = DialogResult.OK
