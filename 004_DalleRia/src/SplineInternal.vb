@@ -109,7 +109,7 @@ Partial Public Class SplineInternal
 
 #Region " Standard "
 
-  <Category("a Standard"), PropertyOrder(500)>
+  <Category("a Standard"), PropertyOrder(500), Browsable(True)>
   <DescriptionAttribute("Defines the international standard for the component.")>
   Overloads Property Standard() As InternationalStandard
     Get

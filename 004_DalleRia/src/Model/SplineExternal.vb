@@ -163,7 +163,7 @@ Partial Public Class SplineExternal
 
 #Region "Standard"
 
-    <Category("a Standard"), PropertyOrder(500), Description("Defines the international standard for the component.")>
+    <Category("a Standard"), PropertyOrder(500), Browsable(True), Description("Defines the international standard for the component.")>
     Public Overloads Property Standard() As InternationalStandard
         Get
             If m_strStandard = InternationalStandard.DIN_5482 Then
