@@ -323,6 +323,7 @@ Public Class StartTests
     Public Sub PickingFigure5PlacesTheWholePlanetarySet()
         Dim pic As PictureIndexerKC = Module1.picPlanetaryFigure
         Dim assy As AssemblyGTX = DefaultGTX.objSpurAssy
+        Dim grd As PropertyGrid = DefaultGTX.objDraviRix.grdData
         DefaultGTX.objDraviRix.EnableDalnoNex(True)
         Try
             Module1.objPlanetarySetup.intFigure = 2
@@ -348,11 +349,40 @@ Public Class StartTests
             box.SelectedText = "12"
             Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
             Assert.Equal(46 / 24, DefaultGTX.objAPSpurGear4.dblCenterDistanceActual, 6)
+            ' sun and planet 1 set to mm in the property grid, then back to inches: all four mesh, planet 2
+            ' and the ring beside planet 1 at -(1 + 1) / 2 in, the carrier behind the sun at (1 + 0.25) / 2 in
+            Dim SetUnits = Sub(strUnits As String)
+                               For Each g As Spur In {DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2}
+                                   grd.SelectedObject = g
+                                   Dim root As GridItem = grd.SelectedGridItem
+                                   While root.Parent IsNot Nothing
+                                       root = root.Parent
+                                   End While
+                                   Dim item As GridItem = root.GridItems.Cast(Of GridItem).SelectMany(Function(c) c.GridItems.Cast(Of GridItem)).Single(Function(i) i.Label = "Units")
+                                   item.GetType.GetMethod("SetValue").Invoke(item, New Object() {strUnits, Nothing})
+                               Next
+                           End Sub
+            For Each k As Double In {25.4, 1}
+                SetUnits(If(k = 1, "Inches", "Metric"))
+                Assert.Equal(46 / 24 * k, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)
+                Assert.Equal(46 / 24 * k, DefaultGTX.objAPSpurGear4.dblCenterDistanceActual, 6)
+                Assert.Equal(-k, DefaultGTX.objAPSpurGear3.dblZ, 6)
+                Assert.Equal(-k, DefaultGTX.objAPSpurGear4.dblZ, 6)
+                Assert.Equal(0.625 * k, DefaultGTX.objAPPlanetCarrier.dblZ, 6)
+            Next
             ' back to figure 2: the pair alone
             ClickPIX(pic.Left + 10, pic.Top + pic.Height \ 2)
             Assert.Equal(2, assy.colAssyPositions.Count)
             Assert.Null(assy.apSun)
+            ' Figure_5 picked with metric gears: the carrier in mm, behind the sun
+            SetUnits("Metric")
+            ClickPIX(pic.Left + pic.Width - 10, pic.Top + pic.Height \ 2)        ' 2 → 5
+            Assert.Equal(0.625 * 25.4, DefaultGTX.objAPPlanetCarrier.dblZ, 6)
         Finally
+            For Each o As Object In {DefaultGTX.objSpurGear1, DefaultGTX.objSpurGear2, DefaultGTX.objSpurGear3, DefaultGTX.objSpurGear4, DefaultGTX.objPlanetCarrier}
+                o.Units = ciUnits.Inches
+            Next
+            grd.SelectedObject = DefaultGTX.objSpurGear1
             DefaultGTX.objSpurGear1.dblDiametralPitch = 10 : DefaultGTX.objSpurGear2.dblDiametralPitch = 10
             Module1.objPlanetarySetup.intFigure = 0
             DefaultGTX.objDraviRix.EnableDalnoNex(False)
