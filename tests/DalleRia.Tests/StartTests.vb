@@ -234,8 +234,8 @@ Public Class StartTests
             Assert.Equal("28", CStr(ItemOf("Number_of_teeth").Value))
             Assert.Equal(DefaultGTX.objAPSpurGear2.strName, Main.cboActivePosition.Text)
 
-            ' a new shaft's and hub's standard picked in their rows: DIN 5480 makes them metric; the hub
-            ' m 2, 16 teeth, minor m z - 2 x m - 0.9 m with x = -0.45
+            ' a new shaft's and hub's standard picked in their rows: DIN 5480 makes them metric, both
+            ' m 2, 16 teeth; the hub's minor m z - 2 x m - 0.9 m with x = -0.45
             Dim se As New SplineExternal("SplineEXT"), si As New SplineInternal("SplineINT")
             For Each s As SplineInherit In {se, si}
                 grd.SelectedObject = s
@@ -244,6 +244,7 @@ Public Class StartTests
                 Assert.Equal(ciUnits.Metric, s.Units)
             Next
             Assert.Equal("DIN 5480-N35x2x30x16x8H", si.Designation)
+            Assert.Equal("DIN 5480-W35x2x30x16x8f", se.Designation)
             Assert.Equal(32, si.dblMinorDiameterMin, 9)
         Finally
             Default1.objActiveComponent = DefaultGTX.objSpurGear1

@@ -178,8 +178,8 @@ Partial Public Class SplineExternal
             If blnLocked Then Exit Property
             If m_strStandard <> InternationalStandard.DIN_5480 And value = InternationalStandard.DIN_5480 Then
                 If Not Formulas.blnDINTeethCheck(dblModule, CShort(intNumberOfTeeth)) Then
-                    dblDiametralPitch = 25.4 / 1.25
-                    intNumberOfTeeth = 18
+                    dblDiametralPitch = 12.7
+                    intNumberOfTeeth = 16
                 End If
                 m_dblAddModCoef = 0.45
             ElseIf m_strStandard <> InternationalStandard.SAE And value = InternationalStandard.SAE Then
