@@ -101,7 +101,7 @@ Partial Public Class SplineInternal
         .dblDedendum *= intInch
       End If
 
-      .dblBlankDiameter *= intInch
+      m_dblBlankDiameter *= intInch
     End With
   End Sub
 
@@ -160,15 +160,17 @@ Partial Public Class SplineInternal
         value = InternationalStandard.DIN_5480 Or _
         value = InternationalStandard.DIN_5482 Or _
         value = InternationalStandard.JIS_B_1603 Then
-        ' For DIN 5480 and 5482 the Units setter refuses, so no lengths are rescaled. The Units
-        ' getter then forces Metric.
-        If Units = ciUnits.Inches Then
-          Me.Units = ciUnits.Metric
+        ' The stored units change here and the lengths are rescaled, since the Units setter
+        ' refuses DIN 5480 and 5482 and the getter forces their units.
+        If m_intUnits = ciUnits.Inches Then
+          m_intUnits = ciUnits.Metric
+          SwitchUnits(m_intUnits)
         End If
       Else
         If value = InternationalStandard.SAE Then
-          If Units = ciUnits.Metric Then
-            Me.Units = ciUnits.Inches
+          If m_intUnits = ciUnits.Metric Then
+            m_intUnits = ciUnits.Inches
+            SwitchUnits(m_intUnits)
           End If
         End If
       End If

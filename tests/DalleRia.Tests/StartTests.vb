@@ -246,6 +246,12 @@ Public Class StartTests
             Assert.Equal("DIN 5480-N35x2x30x16x8H", si.Designation)
             Assert.Equal("DIN 5480-W35x2x30x16x8f", se.Designation)
             Assert.Equal(32, si.dblMinorDiameterMin, 9)
+            ' the hub's face width follows its units: 1 in is 25.4 mm
+            Assert.Equal(25.4, si.dblFaceWidth, 4)
+            ' a 3 in blank picked to DIN 5482 is 76.2 mm, not rescaled after the standard's floor for a small blank
+            Dim si2 As New SplineInternal("SplineINT2") With {.dblBlankDiameter = 3}
+            grd.SelectedObject = si2 : item = ItemOf("Standard") : item.GetType.GetMethod("SetValue").Invoke(item, New Object() {"DIN_5482", Nothing})
+            Assert.Equal(76.2, si2.dblBlankDiameter, 4)
         Finally
             Default1.objActiveComponent = DefaultGTX.objSpurGear1
             Default1.objActivePosition = DefaultGTX.objAPSpurGear1
