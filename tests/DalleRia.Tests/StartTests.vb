@@ -460,11 +460,20 @@ Public Class StartTests
             Assert.Equal("28", Module1.txtSpurNumberOfTeethg.strValue)
             Assert.Same(DefaultGTX.objSpurGear2, DefaultGTX.objAPSpurGear2.objComponent)
             Assert.Equal(50 / 20, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)
-            ' File > Save writes it, not the 19-tooth pinion it replaced
+            ' three spurs added, the last one at position 2: File > Save writes it, not the 19-tooth pinion it
+            ' replaced, and the opened design holds all five, its 20-tooth spur at (22 + 20) / 2P
+            For i As Integer = 1 To 3
+                Dim sp As New Spur("Spur0" & i) With {.intNumberOfTeeth = 20}
+                Default1.colGears.Add(sp) : DefaultGTX.objSpurAssy.colAssyComponents.Add(sp)
+                DefaultGTX.objAPSpurGear2.strComponentName = sp.strName
+            Next
             Main.mnuFileSave.PerformClick()
             Main.OpenAssembly(strFile)
             Assert.Equal(22, DefaultGTX.objSpurGear1.intNumberOfTeeth)
             Assert.Equal(28, DefaultGTX.objSpurGear2.intNumberOfTeeth)
+            Assert.Equal(5, DefaultGTX.objSpurAssy.colAssyComponents.Count)
+            Assert.Equal("Spur03", DefaultGTX.objAPSpurGear2.objComponent.strName)
+            Assert.Equal(42 / 20, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)
             ' its parts are in its folder, where their XY files go
             Assert.Equal(Path.GetDirectoryName(strFile), DefaultGTX.objSpurGear2.strPath)
 

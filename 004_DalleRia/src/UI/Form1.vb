@@ -694,12 +694,10 @@ Public Class Form1
 
         Dim intTab As Short = TakeOverAssembly(assy)
         frmDalnoNex.colGearsRedo()
-        ' Figure_5's planet 2, ring and carrier are in colGears under their names, as its pick puts them.
-        If intTab = iSpur AndAlso assy.colAssyComponents.Count > 4 Then
-            For Each objPart As Object In New Object() {objSpurGear3, objSpurGear4, objPlanetCarrier}
-                colGears.Add(objPart, objPart.strName)
-            Next
-        End If
+        ' Its other components (Figure_5's planet 2, ring and carrier, the added ones) are in colGears under their names.
+        For Each objPart As Object In assy.colAssyComponents
+            If Not colGears.Cast(Of Object).Any(Function(o) o Is objPart) Then colGears.Add(objPart, objPart.strName)
+        Next
         assy.strAssyPath = Path.GetDirectoryName(strFile)
         assy.strFullAssyName = strFile
         ' Its components are in its folder.
@@ -719,9 +717,15 @@ Public Class Form1
             objSpurGear1 = C.Item(1) : objAPSpurGear1 = P.Item(1)
             If C.Count > 1 Then objSpurGear2 = C.Item(2)
             If P.Count > 1 Then objAPSpurGear2 = P.Item(2)
-            ' Figure_5 adds planet 2, the ring and the carrier (SetUpPlanetaryFigure)
-            If C.Count > 4 Then objSpurGear3 = C.Item(3) : objSpurGear4 = C.Item(4) : objPlanetCarrier = C.Item(5)
-            If P.Count > 4 Then objAPSpurGear3 = P.Item(3) : objAPSpurGear4 = P.Item(4) : objAPPlanetCarrier = P.Item(5)
+            ' Figure_5 adds planet 2, the ring and the carrier (SetUpPlanetaryFigure) under their names
+            If assy.PlanetMode = Options.PlanetMode.Figure_5 Then
+                objAPSpurGear3 = P.Item(3) : objAPSpurGear4 = P.Item(4) : objAPPlanetCarrier = P.Item(5)
+                For Each o As Object In C
+                    If o.strName = objSpurGear3.strName Then objSpurGear3 = o
+                    If o.strName = objSpurGear4.strName Then objSpurGear4 = o
+                    If o.strName = objPlanetCarrier.strName Then objPlanetCarrier = o
+                Next
+            End If
             objActiveSpur = objSpurGear1
             Return iSpur
         ElseIf TypeOf first Is Bevel Then
