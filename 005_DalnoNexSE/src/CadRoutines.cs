@@ -156,7 +156,7 @@ namespace DalnoNexSE
             {
                 // A nonzero result from End means the profile failed validation. The method warns
                 // the user and stops before any feature is created.
-                if (Conversions.ToLong(NewLateBinding.LateGet(objSketch, null, "End", new object[] { SEconst.igLineEnd }, new[] { "ValidationCriteria" }, null, null)) != 0L)
+                if (Conversions.ToLong(NewLateBinding.LateGet(objSketch, null, "End", new object[] { SEconst.igClosed }, new[] { "ValidationCriteria" }, null, null)) != 0L)
                 {
                     MessageBox.Show("Profile for the extruded protrusion feature is not closed.", "DalnoNexSE", MessageBoxButtons.OK);
                     ExtrudeSketchCI = null;
@@ -215,6 +215,7 @@ namespace DalnoNexSE
                         objProfiles[0] = RuntimeHelpers.GetObjectValue(objSketch);
                         profileArray = objProfiles;
                         objFeature = doc.Models.AddFiniteExtrudedProtrusion(1, ref profileArray, (FeaturePropertyConstants)3, distance, RuntimeHelpers.GetObjectValue(Missing.Value), RuntimeHelpers.GetObjectValue(Missing.Value), RuntimeHelpers.GetObjectValue(Missing.Value), RuntimeHelpers.GetObjectValue(Missing.Value));
+                        Default1.objBaseModel = doc.Models.Item(1);
                     }
                     else
                     {
