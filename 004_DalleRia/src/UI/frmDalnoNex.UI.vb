@@ -1,6 +1,6 @@
 Partial Public Class frmDalnoNex
 
-    ' hand-drawn parts of the graphics window (frmDalnoNex.2.vb paints them, .8.vb hit-tests them)
+    ' hand-drawn parts of the graphics window (frmDalnoNex.ScreenPaint.vb paints them, frmDalnoNex.SecondScreen.vb hit-tests them)
     Public myToolBars As New ToolBarsKC
     Public btnMaxGraphicsScreen As New MaxButton With {.Top = 2, .Width = 36, .Height = 21}
     Public btnMinGraphicsScreen As New MinButton With {.Top = 2, .Width = 36, .Height = 21}
