@@ -1,5 +1,5 @@
 ' Stand-in for the Solid Edge API (namespaces SolidEdgePart and SolidEdgeFrameworkSupport, and the SEconst constants):
-' only the types and members the C# part 005 (005_DalnoNexSE/src/CadRoutines.cs) calls. Not the real product.
+' only the types and members the C# part DalnoNexSE (DalnoNexSE/CadRoutines.cs) calls. Not the real product.
 ' It keeps what the code makes: profiles with their 2D lines and patterns, revolve axes, and the features of the
 ' model (revolved and extruded protrusions and cutouts, patterns), and which 2D lines are construction geometry
 ' (Profile.ToggleConstruction; construction lines take no part in the closed-profile check). PartDocument.ToString

@@ -8,7 +8,7 @@ Imports DalleRia
 Imports DraviRixSE
 
 ''' <summary>
-''' Issue 4, the CAD side, on the default spur pair (pinion SpurGear1: 18 teeth, P = 10 /in, face
+''' The CAD side, on the default spur pair (pinion SpurGear1: 18 teeth, P = 10 /in, face
 ''' 1 in; gear SpurGear2: 28 teeth): the pinion's part recipe, the part CreatePartInCad builds from it
 ''' in the Inventor stand-in, and the pair's screen drawing. Message boxes the code shows are closed
 ''' and their texts kept, so a test fails instead of waiting.

@@ -7,7 +7,7 @@ Imports DalleRia
 Imports DraviRixSE
 
 ''' <summary>
-''' Issue 7, the Inventor jobs on the default designs: the tooth cut into the active sketch, the carrier
+''' The Inventor jobs on the default designs: the tooth cut into the active sketch, the carrier
 ''' plate from its template, editing a part, the XY and XYZ files and the annotation note. Each job runs
 ''' through the routine its menu or button calls; what the Inventor stand-in saves or the file written is
 ''' read back. Message boxes are answered (OK, or the answer a test queues) and their texts kept.

@@ -6,7 +6,7 @@ Imports DalleRia
 Imports DraviRixSE
 
 ''' <summary>
-''' Issue 6: spur sizing (frmSizing, SpurSizing), its data sheets, addendum balancing (frmAddMod) and
+''' Spur sizing (frmSizing, SpurSizing), its data sheets, addendum balancing (frmAddMod) and
 ''' the pair figures of AssyPosition, on the default designs. Expected values are worked out here
 ''' from the AGMA and gear-geometry formulas.
 ''' </summary>

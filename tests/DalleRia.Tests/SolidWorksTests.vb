@@ -6,7 +6,7 @@ Imports DalleRia
 Imports DraviRix
 
 ''' <summary>
-''' Issue 8: 001's frmCreateModels and CadRoutines build the default designs in the SolidWorks stand-in.
+''' DraviRix's frmCreateModels and CadRoutines build the default designs in the SolidWorks stand-in.
 ''' The dialog's Load refuses without a licence, so its job routines are called directly, as its buttons call them.
 ''' Message boxes the jobs show are closed and their texts kept (m_colMessages), so a test fails instead of waiting.
 ''' </summary>

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 
 namespace DalnoNexSE
 {
-    // Stands in for the Solid Edge part of 004's Default1 (a Friend module of the program): the base model.
+    // Stands in for the Solid Edge part of DalleRia's Default1 (a Friend module of the program): the base model.
     internal static partial class Default1
     {
         public static SolidEdgePart.Model objBaseModel;
@@ -22,7 +22,7 @@ namespace DalnoNexSE
                 return;
             }
 
-            // As in 001's and 004's ConstructionCI, only ever makes construction geometry, never back. Solid Edge
+            // As in DraviRix's and DalleRia's ConstructionCI, only ever makes construction geometry, never back. Solid Edge
             // toggles it on the element's profile (element -> its Lines2d collection -> the Profile); the elements
             // passed here are just made, so they are still normal geometry.
             if (IsConstruction)

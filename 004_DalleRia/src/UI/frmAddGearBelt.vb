@@ -1,8 +1,0 @@
-''' <summary>Window type held by 001's Default1.objAddGearBelt; nothing opens it.</summary>
-Public Class frmAddGearBelt
-    Inherits System.Windows.Forms.Form
-End Class
-
-''' <summary>Host gear interface created by 001's Default1 (myYGI); no member of it is called.</summary>
-Public Class YourGearInterface
-End Class
