@@ -292,7 +292,7 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString + "Module Normal", "str", objGear.Module_Normal.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle", "str", objGear.Pressure_Angle.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle Normal", "str", objGear.Pressure_Angle_Normal.ToString, 0, Action)
-            SetCustomInfo(objCadPart, PreString + "Pitch Diameter Gear", "str", objGear.Diametral_Pitch.ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString + "Pitch Diameter Gear", "str", objGear.Diameter_Pitch_Gear.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pitch Diameter Worm", "str", objGear.Diameter_Pitch_Worm.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Lead Gear", "str", objGear.Lead_Gear.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Lead Worm", "str", objGear.Lead_Worm.ToString, 0, Action)
@@ -348,10 +348,10 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString + "Diametral Pitch Stub", "str", objGear.Pitch_Diametral_Stub, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pitch Circular", "str", objGear.Pitch_Circular.ToString, 0, Action)
             ' The spline pitch is written as "diametral/stub". Each part is formatted with
-            ' strDecimals and then passed through Val, which drops trailing zeros. For example,
-            ' 12.5 with "0.00" becomes "12.50", then 12.5, so 12.5 and 25 give "12.5/25". Val
-            ' reads only a period as the decimal point.
-            SetCustomInfo(objCadPart, PreString + "Spline Pitch", "str", Val(Format(objGear.dblDiametralPitch, objGear.strDecimals)).ToString + "/" + Val(Format(objGear.dblStubPitch, objGear.strDecimals)).ToString, 0, Action)
+            ' strDecimals and then passed through CDbl, which drops trailing zeros. For example,
+            ' 12.5 with "0.00" becomes "12.50", then 12.5, so 12.5 and 25 give "12.5/25". CDbl
+            ' reads the decimal separator of the current culture.
+            SetCustomInfo(objCadPart, PreString + "Spline Pitch", "str", CDbl(Format(objGear.dblDiametralPitch, objGear.strDecimals)).ToString + "/" + CDbl(Format(objGear.dblStubPitch, objGear.strDecimals)).ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Module", "str", objGear.Modular.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Number of Teeth", "str", objGear.intNumberOfTeeth.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString + "Pressure Angle", "str", objGear.Pressure_Angle.ToString, 0, Action)
