@@ -277,9 +277,11 @@ Partial Module CadRoutines
                             Dim strText4 As String = Microsoft.VisualBasic.Mid(strAssemblyNote(intCtrC), intTextSpacePerColumn + intValueSpacePerColumn + intValueSpacePerColumn, intValueSpacePerColumn)
                             booSpaceFound = False
                             Do Until booSpaceFound = True
-                                ' This cell is trimmed from the left only. Leading spaces are
-                                ' removed and trailing padding stays in the fourth column.
-                                If Microsoft.VisualBasic.Left(strText4, 1) = " " Then
+                                ' This cell is trimmed from both ends. Leading spaces and
+                                ' trailing padding are removed from the fourth column.
+                                If Microsoft.VisualBasic.Right(strText4, 1) = " " Then
+                                    strText4 = Microsoft.VisualBasic.Left(strText4, strText4.Length - 1)
+                                ElseIf Microsoft.VisualBasic.Left(strText4, 1) = " " Then
                                     strText4 = Microsoft.VisualBasic.Right(strText4, strText4.Length - 1)
                                 Else
                                     booSpaceFound = True
@@ -455,7 +457,7 @@ Partial Module CadRoutines
                     objDrawing.InsertNewNote3(strNoteText, True, False, 1, 0, 0, 0, 0, 0)
                 Else
                     'Insert block as table
-                    objTableAnnotation = objDrawing.InsertTableAnnotation2(False, 0.1, 0.1, 1, "", strAssemblyNote.Length, 4)
+                    objTableAnnotation = objDrawing.InsertTableAnnotation2(False, 0.1, 0.1, 1, "", strAssemblyNote.Length, 5)
                     objTableAnnotation.BorderLineWeight = 1
                     objTableAnnotation.TextHorizontalJustification = 1 'Center horizontal justification.
                     Dim intCtrC As Short
@@ -613,6 +615,7 @@ Partial Module CadRoutines
         'Load the built-up note text lines
         Dim objAssyPosition As AssyPosition = objActivePosition
         Dim strNoteText As String = ""
+        If objAssyPosition Is Nothing Then Exit Sub
         Dim strAssemblyNote() As String = objAssyPosition.GetAssemblyNoteText()
         ' A note of one line or less is treated as having no gear mate. The routine stops before
         ' it touches SOLIDWORKS.
@@ -706,6 +709,7 @@ Partial Module CadRoutines
         'Load the built-up note text lines
         Dim objAssyPosition As AssyPosition = objActivePosition
         Dim strNoteText As String = ""
+        If objAssyPosition Is Nothing Then Exit Sub
         Dim strAssemblyNote() As String = objAssyPosition.GetSplineAssemblyNoteText()
         ' A note of one line or less means there is nothing to place. The routine stops before it
         ' touches SOLIDWORKS.
