@@ -434,14 +434,15 @@ SkipMe:
         ' The main part's properties are written while its own configuration is active, before
         ' joined parts add theirs.
         ProcessCustomProperty(S, swPart, "", strPartname, "NEW")
+        Dim myAPCaller As AssyPosition = myAP
 
         'Add or edit parts that are joined to this part
         If Not F.colJoinedObjects Is Nothing Then
             frmCreateModels.txtMessage.Text = "Creating the joined component" & F.PartName
             frmCreateModels.Refresh()
             ' The loop variable reuses the parameter myAP, so after the loop myAP holds the last
-            ' joined object. The bore PartCAD call and the mate-side test under ModifyPart both
-            ' read that last object, not the caller's value.
+            ' joined object, which the mate-side test under ModifyPart reads; the bore PartCAD
+            ' call takes myAPCaller, saved before the loop.
             For Each myAP In F.colJoinedObjects
                 Dim Comp As Object = myAP.objComponent
                 Dim FComp As PartFeaturesALL = Comp.PartCAD(myAP, False)
@@ -461,11 +462,11 @@ SkipMe:
                 Dim PlaneC As Object = Nothing
                 '-------------------------------------------------------------------------------------
                 'create the straight tooth sketch
-                If Not F.SketchExtrudeTooth Is Nothing Then
+                If Not FComp.SketchExtrudeTooth Is Nothing Then
                     ' The offset is compared exactly to 0.0 here, unlike the rounded test used for
                     ' the loft sketches.
                     If FComp.SketchExtrudeTooth.Offset = 0.0 Then
-                        swSketchFeat = DrawSketch(swPart, FComp.SketchExtrudeTooth.SketchCI.Entities, FComp.SketchExtrudeTooth.SketchCI.Plane, Nothing, objRevolveAxis, F.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblCADScale, 0.0, False)
+                        swSketchFeat = DrawSketch(swPart, FComp.SketchExtrudeTooth.SketchCI.Entities, FComp.SketchExtrudeTooth.SketchCI.Plane, Nothing, objRevolveAxis, FComp.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblCADScale, 0.0, False)
                     Else
                         Dim strOffsetPlane As String = strPlane(swPart, FComp.SketchExtrudeTooth.SketchCI.Plane.GetHashCode)
                         Dim PlaneA = GetPlaneObjectByName(swPart, strOffsetPlane)
@@ -488,7 +489,7 @@ SkipMe:
                             objFeatPat = PatternCircularCI(objCAD, swPart, colDeleteSketches(1).Name, colDeleteSketches, objAxis.Name, objAxis, FComp.Pattern.TeethToPattern, FComp.Pattern.RepeatIncrement, FComp.Pattern.Name, True, FComp.Pattern.dblPatternRadius * dblCADScale)
                         Catch
                         End Try
-                    ElseIf F.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
+                    ElseIf FComp.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
                         objFeatPat = PatternLinearCI(objCAD, swPart, colDeleteSketches(1).Name, colDeleteSketches, objAxis.Name, objAxis, FComp.Pattern.TeethToPattern, FComp.Pattern.RepeatIncrement * 0.0254, FComp.Pattern.Name)
                     End If
                 End If
@@ -532,7 +533,7 @@ Additional:
             GoTo ModifyPart
         ElseIf TypeOf F.objBore Is SplineInternal Then
             Dim splBore As SplineInternal = F.objBore
-            Dim bore = splBore.PartCAD(myAP, False)
+            Dim bore = splBore.PartCAD(myAPCaller, False)
 
             ' The bore uses its own scale for the spline teeth.
             Dim dblCadScale1 As Double = CadScale(splBore, CadUnits.ciM)
@@ -559,7 +560,7 @@ Additional:
             End If
 
             'custom routine for auxiliary sketch
-            If Not F.AuxiliarySketch.SketchCI.Entities Is Nothing Then
+            If Not bore.AuxiliarySketch.SketchCI.Entities Is Nothing Then
 
                 swSketchFeat = DrawSketch(swPart, bore.AuxiliarySketch.SketchCI.Entities, bore.AuxiliarySketch.SketchCI.Plane, Nothing, Nothing, bore.AuxiliarySketch.SketchCI.SketchName, Nothing, dblCADScale, 0.0, False)
                 DeactivateSketch(swPart)
