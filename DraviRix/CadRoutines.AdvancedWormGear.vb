@@ -10,7 +10,7 @@ Partial Module CadRoutines
     ''' <summary>
     ''' This makes the wheel and cutter parts, cuts the wheel with the cutter in a temporary
     ''' assembly, closes that assembly, and then patterns the cavity around the part. It returns
-    ''' False only when the cutter or the assembly cannot be created.
+    ''' False only when the cutter or the assembly cannot be created or saved.
     ''' </summary>
     Public Function CreateAdvanceWormGearRev1(objC As WormGearSet, myAP As AssyPosition, strName As String, strPath As String) As Boolean
         CreateAdvanceWormGearRev1 = False
@@ -51,13 +51,19 @@ Partial Module CadRoutines
             MsgBox("DraviRix was not able to start the assembly.", MsgBoxStyle.Information)
             Exit Function
         End If
-        ' A failed save is ignored. The assembly is later activated and closed by the title
+        ' A failed save stops the run. The assembly is later activated and closed by the title
         ' strInterimAssy & ".SLDASM", so the saved name must match strInterimAssy.
+        Dim blnAssySaved As Boolean = False
         Try
-            SaveCadAssembly(objCadAssy, strPartInterimAssy)
+            blnAssySaved = SaveCadAssembly(objCadAssy, strPartInterimAssy)
         Catch ex As Exception
 
         End Try
+        If blnAssySaved = False Then
+            MsgBox("DraviRix was not able to save the assembly.", MsgBoxStyle.Information)
+            CloseCadDoc(objCAD, objCadAssy.GetTitle)
+            Exit Function
+        End If
 
         ' SOLIDWORKS adds components from documents already loaded in memory, so the wheel part is
         ' opened before it is inserted.
@@ -250,6 +256,7 @@ Partial Module CadRoutines
 
         Dim objBevelCavity = RenameCavityRev1(objpartCad)
 
+        CreateAdvanceWormGear = True
     End Function
 
     Public Function SaveCadAssembly(objCadAssy As Object, strName As String) As Boolean
@@ -351,7 +358,7 @@ Partial Module CadRoutines
         ' is the scale. Elements 13 to 15 stay zero.
         transforms(0) = 0 : transforms(1) = 1 : transforms(2) = 0
         transforms(3) = -Math.Cos(sngShaftAngleRAD) : transforms(4) = 0 : transforms(5) = -Math.Sin(sngShaftAngleRAD)
-        transforms(6) = 0 : transforms(7) = 0 : transforms(8) = Math.Cos(sngShaftAngleRAD)
+        transforms(6) = -Math.Sin(sngShaftAngleRAD) : transforms(7) = 0 : transforms(8) = Math.Cos(sngShaftAngleRAD)
         transforms(9) = X
         transforms(10) = Y
         transforms(11) = Z

@@ -139,6 +139,10 @@ Namespace SldWorks
             Return 0
         End Function
 
+        Public Function GetTitle() As String
+            Return Title
+        End Function
+
         Public Function SaveSilent() As Integer
             If FilePath = "" Then Return 1
             Return SaveAs2(FilePath, 0, False, True)
