@@ -553,7 +553,7 @@ Additional:
                 End If
             End If
             If colDeleteSketches.Count > 0 Then
-                If colDeleteSketches(1) IsNot Nothing Then
+                If colDeleteSketches(1) IsNot Nothing AndAlso objAxis IsNot Nothing Then
                     ' The bore teeth are always patterned circularly.
                     Dim objFeatPat = PatternCircularCI(objCAD, swPart, colDeleteSketches(1).Name, colDeleteSketches, objAxis.Name, objAxis, bore.Pattern.TeethToPattern, bore.Pattern.RepeatIncrement, bore.Pattern.Name, True, 0.1)
                 End If

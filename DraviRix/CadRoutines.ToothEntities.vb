@@ -74,7 +74,7 @@ Partial Module CadRoutines
             objCadPart.SelectByID(strPlane(objCadPart, 2), "PLANE", 0, 0, 0)
             objCadPart.AndSelectByID(strPlane(objCadPart, 1), "PLANE", 0, 0, 0)
         End If
-        objCadPart.InsertAxis2(True)
+        If Not objCadPart.InsertAxis2(True) Then Return Nothing
         objFeature = objCadPart.FeatureByPositionReverse(0)
         Return objFeature
     End Function
@@ -144,6 +144,7 @@ Partial Module CadRoutines
         ' The plane is attempted only when all three points were created and selected.
         If boolstatus(0) And boolstatus(1) And boolstatus(2) Then objFeature = objCadPart.CreatePlaneThru3Points3(True)
         If objFeature IsNot Nothing Then
+            SetName(objFeature, strName)
             Dim blnSelected As Boolean
             Dim myModelDoc As ModelDoc2
             Dim objSketchXZ2 As Object
@@ -259,12 +260,13 @@ Partial Module CadRoutines
                 ' carry the custom properties of the parent component to the child part
                 ProcessCustomProperty(objComponent, swPartDoc, "", "", "NEW")
             Catch ex As Exception
+                RestoreStates(swApp, swModel)
                 CreateToothEntitiesOnly = 99
                 Return CreateToothEntitiesOnly
             End Try
             ' This runs outside the Try, so an exception from CreateHelix reaches the caller
             ' instead of returning 99.
-            If mySpur.dblHelicalAngle > 0.001 Then
+            If mySpur.dblHelicalAngle > 0.01 Then
                 Dim objFeatureLeft As Object = Nothing
                 Dim colHelixEntities As Collection
                 Dim myHelix As HelixCI
@@ -300,6 +302,7 @@ Partial Module CadRoutines
                 ' carry the custom properties of the parent component to the child part
                 ProcessCustomProperty(objComponent, swPartDoc, "", "", "NEW")
             Catch ex As Exception
+                RestoreStates(swApp, swModel)
                 CreateToothEntitiesOnly = 99
                 Return CreateToothEntitiesOnly
             End Try
@@ -327,6 +330,7 @@ Partial Module CadRoutines
                 ' carry the custom properties of the parent component to the child part
                 ProcessCustomProperty(objComponent, swPartDoc, "", "", "NEW")
             Catch ex As Exception
+                RestoreStates(swApp, swModel)
                 CreateToothEntitiesOnly = 99
                 Return CreateToothEntitiesOnly
             End Try
@@ -357,6 +361,7 @@ Partial Module CadRoutines
                 Return CreateToothEntitiesOnly
             End Try
         Else
+            RestoreStates(swApp, swModel)
             CreateToothEntitiesOnly = 3
             Return CreateToothEntitiesOnly
         End If
