@@ -32,6 +32,8 @@ Partial Module CadRoutines
                 d = objCadPart.SketchSpline(CType(e - v, Short), x * mUnits, z * mUnits, 0)
             Next v
 
+            ConstructionCI(LastSketchSegment(objCadPart), Construction)
+
             If Fixed = True Then
                 If d Is Nothing Then
                     objCadPart.ClearSelection()
@@ -41,10 +43,11 @@ Partial Module CadRoutines
                     Sel = objCadPart.SelectionManager
                     objCAD.ActiveDoc.ActiveView.FrameState = 1
                     objModelDoc.ActivateSelectedFeature()
-                    ' Clearing the selection first makes the segment named Spline1 the only target
+                    ' Clearing the selection first makes the spline just drawn the only target
                     ' of the fixed relation.
                     objModelDoc.ClearSelection2(True)
-                    Success = objModelDoc.Extension.SelectByID2("Spline1", "SKETCHSEGMENT", 0, 0, 0, False, 0, Nothing, 0)
+                    Dim objSplineSeg As Object = LastSketchSegment(objCadPart)
+                    If objSplineSeg IsNot Nothing Then Success = objSplineSeg.Select4(False, Nothing)
 
                     objModelDoc.SketchAddConstraints("sgFIXED")
                 End If
@@ -128,6 +131,7 @@ Partial Module CadRoutines
             ' If the last converted point is at the origin, or no point converted at all, the
             ' closing lines are skipped.
             If X = 0 And Y = 0 And z = 0 Then Return CreateSplineCI
+            ConstructionCI(LastSketchSegment(objCadPart), Construction)
             ' The 0.0174532... factor is pi/180, so the angle is converted from degrees to
             ' radians.
             Dim AngleForNewLine As Double = GetLineAngle(DatumAX, DatumAY, X, Y) * 0.017453292519943295
@@ -206,6 +210,14 @@ Partial Module CadRoutines
         ' geometry.
         If IsConstruction = True Then Line.ConstructionGeometry = IsConstruction
     End Sub
+
+    Private Function LastSketchSegment(ByVal objCadPart As Object) As Object
+        Dim objActive As Object = objCadPart.GetActiveSketch2
+        If objActive Is Nothing Then Return Nothing
+        Dim Segs As Object = objActive.GetSketchSegments
+        If Segs Is Nothing Then Return Nothing
+        Return Segs(UBound(Segs))
+    End Function
     Public Function GetCAD() As SldWorks.SldWorks
 
         ' The connection is cached in bj. It is rebuilt only when missing or when the options ask

@@ -614,6 +614,16 @@ Namespace SldWorks
         Friend ReadOnly Segments As New List(Of String)
         Friend Plane As String = ""
 
+        '' The drawn segments, first to last (points, relations and dimensions left out); Nothing when there are none.
+        Public Function GetSketchSegments() As Object
+            Dim colSegments As New List(Of Object)
+            For i As Integer = 0 To Segments.Count - 1
+                If Array.IndexOf({"point", "relation", "dimension"}, Segments(i).Split(" "c)(0)) < 0 Then colSegments.Add(New SketchSegment(Me, i))
+            Next
+            If colSegments.Count = 0 Then Return Nothing
+            Return colSegments.ToArray()
+        End Function
+
         Public Function Is3D() As Boolean
             Return ThreeD
         End Function
