@@ -204,7 +204,7 @@ L0:
 
         Dim longstatus As Long
 
-        ' A distance of exactly zero gives a coincident mate. Any other value gives a parallel
+        ' A distance of exactly zero gives a coincident mate. Any other value gives a distance
         ' mate and passes dblDistance as the mate distance.
         If dblDistance = 0 Then
             ' PI / 6 is 30 degrees in radians.
@@ -212,8 +212,8 @@ L0:
                                                False, 0, 0, 0, 1, 1, 0, PI / 6, PI / 6,
                                                longstatus)
         Else
-            Return objAssy.AddMate2(CadRoutines.swMateType_e.swMatePARALLEL, 0, False,
-                                                dblDistance, 0, 0, 1, 1, 0, PI / 6, PI / 6, longstatus)
+            Return objAssy.AddMate2(CadRoutines.swMateType_e.swMateDISTANCE, 0, False,
+                                                dblDistance, dblDistance, dblDistance, 1, 1, 0, PI / 6, PI / 6, longstatus)
 
         End If
 
