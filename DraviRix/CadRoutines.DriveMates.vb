@@ -203,7 +203,7 @@ Partial Module CadRoutines
             Dim swModAssTest As Feature = swAssy.AddMate3(swMateType_e.swMateGEAR, -1, _
            True, 0.001, 0, 0, intTeeth / 1000, intThreads / 1000, 0.001, 30 * Math.PI / 180, 30 * Math.PI / 180, False, longstatus)
             Dim swMa2210 As Mate2 = swModAssTest.GetSpecificFeature2
-            swMa2210.Flipped = False
+            swMa2210.Flipped = True
         End If
 
     End Sub
