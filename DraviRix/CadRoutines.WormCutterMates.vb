@@ -25,8 +25,8 @@ Partial Module CadRoutines
         'Make Cavity
         Pause(2000)
         ' The active document is read after a 2 s pause. If it is not yet an assembly, the code
-        ' waits another 2 s and retries once; a second failure only shows a message and carries
-        ' on.
+        ' waits another 2 s and retries once; a second failure shows a message and ends the
+        ' routine.
         myModelDoc = swApp.ActiveDoc
         If TypeOf myModelDoc Is SldWorks.AssemblyDoc Then
             myModelDoc.EditAssembly()
@@ -37,6 +37,7 @@ Partial Module CadRoutines
                 myModelDoc.EditAssembly()
             Catch ex As Exception
                 MessageBox.Show("There is a problem editing the assembly. Please restart DraviRix and SOLIDWORKS.  Also check the task manager for an extra running process of SOLIDWORKS.", "DraviRix", MessageBoxButtons.OK)
+                Exit Sub
             End Try
         End If
         assemblyDoc = swApp.ActiveDoc
