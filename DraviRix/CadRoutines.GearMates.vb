@@ -58,7 +58,8 @@ Partial Module CadRoutines
                 PlaneDistanceMeters, 1.0#, 1.0#, 0, 0, 0, lngErrors)
             objMate2Obj = objMateObj
         Else
-            objMateObj = swAssy.AddMate2(5, 0, False, 0, 0, 0, 1.0#, 1.0#, 0, 0, 0, lngErrors)
+            objMateObj = swAssy.AddMate2(5, 0, False, Math.Abs(PlaneDistanceMeters), Math.Abs(PlaneDistanceMeters), _
+                Math.Abs(PlaneDistanceMeters), 1.0#, 1.0#, 0, 0, 0, lngErrors)
             objMate2Obj = objMateObj
         End If
 
