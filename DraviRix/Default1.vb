@@ -503,7 +503,7 @@ L0:
             SimpleMathAdd(StringInOut, ExtractedValue, Places, Length_Units, Pass, MathType.Plus)
             Exit Sub
         End If
-        If InStr(StringInOut, "-", CompareMethod.Binary) > 1 And InStr(StringInOut, "-", CompareMethod.Binary) < StringInOut.Length Then
+        If InStrRev(StringInOut, "-", , CompareMethod.Binary) > 1 And InStrRev(StringInOut, "-", , CompareMethod.Binary) < StringInOut.Length AndAlso (InStr(StringInOut, "-", CompareMethod.Binary) > 1 Or InStr("*/", Mid(StringInOut, InStrRev(StringInOut, "-", , CompareMethod.Binary) - 1, 1)) = 0) Then
             SimpleMathAdd(StringInOut, ExtractedValue, Places, Length_Units, Pass, MathType.Minus)
             Exit Sub
         End If
@@ -711,14 +711,14 @@ L31:
     End Function
     ''' <summary>
     ''' myObj is late bound and must expose an inch member. When inch is 1, values go from
-    ''' millimetres to inches (x0.03937008, so a 10 mm bore becomes about 0.3937 in). Otherwise they
+    ''' millimetres to inches (/25.4, so a 10 mm bore becomes about 0.3937 in). Otherwise they
     ''' go from inches to millimetres (x25.4). Calling twice without flipping inch applies the same
     ''' factor twice.
     ''' </summary>
     Public Sub SwitchPartScale(ByVal myObj As Object)
-        Dim myScale As Single
+        Dim myScale As Double
         If myObj.inch = 1 Then
-            myScale = 0.03937008
+            myScale = 1 / m254
         Else
             myScale = m254
         End If
