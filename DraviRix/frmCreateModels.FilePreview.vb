@@ -56,9 +56,12 @@ Partial Public Class frmCreateModels
                     blnOldComponent = Formulas.DetermineIfFileExists(strPath & strPartName & DraviRix.Default1.strPartExtension)
                     ' A heading is written only when the list is still empty, so the wheel line is
                     ' added under whatever heading the worm step wrote.
-                    If strExistingModels = "" Then
+                    If strExistingModels = "" And blnOldComponent Then
                         strExistingModels = "The following existing component(s) will be used:" & vbNewLine & _
                         strPath & strPartName & DraviRix.Default1.strPartExtension
+                    ElseIf strExistingModels = "" Then
+                        strExistingModels = "The following component will be created but not saved to a CAD file:" & vbNewLine & _
+                            strPath & strPartName & DraviRix.Default1.strPartExtension
                     Else
                         strExistingModels = strExistingModels & vbNewLine & _
                             strPath & strPartName & DraviRix.Default1.strPartExtension
@@ -304,28 +307,28 @@ Partial Public Class frmCreateModels
                                         End If
                                     End If
                                 End If
-                                If objModelGear.Create_Worm_and_or_Wheel = WormGearSet.CreateWormWheel.Both Or _
-                                    objModelGear.Create_Worm_and_or_Wheel = WormGearSet.CreateWormWheel.Wheel_Only Then
+                            End If
+                            If objModelGear.Create_Worm_and_or_Wheel = WormGearSet.CreateWormWheel.Both Or _
+                                objModelGear.Create_Worm_and_or_Wheel = WormGearSet.CreateWormWheel.Wheel_Only Then
 
-                                    strPartName = objModelGear.strName & "_wheel"
-                                    blnOldComponent = Formulas.DetermineIfFileExists(strPath & strPartName & DraviRix.Default1.strPartExtension)
-                                    If blnOldComponent Then
-                                        If strExistingModels = "" Then
-                                            strExistingModels = "The following existing component(s) will be overwritten:" & vbNewLine & _
-                                                    strPath & strPartName & DraviRix.Default1.strPartExtension
-                                        Else
-                                            strExistingModels = strExistingModels & vbNewLine & _
+                                strPartName = objModelGear.strName & "_wheel"
+                                blnOldComponent = Formulas.DetermineIfFileExists(strPath & strPartName & DraviRix.Default1.strPartExtension)
+                                If blnOldComponent Then
+                                    If strExistingModels = "" Then
+                                        strExistingModels = "The following existing component(s) will be overwritten:" & vbNewLine & _
                                                 strPath & strPartName & DraviRix.Default1.strPartExtension
-                                        End If
                                     Else
-                                        If strNonExistingModels = "" Then
-                                            strNonExistingModels = "The following component(s) will be created:"
-                                            strNonExistingModels = strNonExistingModels & vbNewLine & _
-                                                 strPath & strPartName & DraviRix.Default1.strPartExtension
-                                        Else
-                                            strNonExistingModels = strNonExistingModels & vbNewLine & _
-                                                strPath & strPartName & DraviRix.Default1.strPartExtension
-                                        End If
+                                        strExistingModels = strExistingModels & vbNewLine & _
+                                            strPath & strPartName & DraviRix.Default1.strPartExtension
+                                    End If
+                                Else
+                                    If strNonExistingModels = "" Then
+                                        strNonExistingModels = "The following component(s) will be created:"
+                                        strNonExistingModels = strNonExistingModels & vbNewLine & _
+                                             strPath & strPartName & DraviRix.Default1.strPartExtension
+                                    Else
+                                        strNonExistingModels = strNonExistingModels & vbNewLine & _
+                                            strPath & strPartName & DraviRix.Default1.strPartExtension
                                     End If
                                 End If
                             End If
