@@ -152,10 +152,20 @@ Partial Public Class frmCreateModels
                 ' A file named ~$ plus the part name, next to the part, is taken as the sign that
                 ' the part is open in CAD. While any such file exists nothing is overwritten. All
                 ' open files are listed in one message before leaving.
-                blnCADfilesOpen = DetermineIfFileExists(strCADPath & "~$" + objComponent.strName & strPartExtension)
-                If blnCADfilesOpen Then
-                    strCADfilesOpen = strCADfilesOpen & strCADPath & objComponent.strName & strPartExtension & vbCrLf
+                Dim strSuffixes() As String = {""}
+                If TypeOf (objComponent) Is WormGearSet Then
+                    strSuffixes = New String() {"_wheel", "_worm"}
+                ElseIf TypeOf (objComponent) Is ACMEScrewThreadSet Then
+                    strSuffixes = New String() {"_nut", "_screw"}
+                ElseIf TypeOf (objComponent) Is CycloidalSet Then
+                    strSuffixes = New String() {"Lobes", "Pins"}
                 End If
+                For Each strSuffix As String In strSuffixes
+                    blnCADfilesOpen = DetermineIfFileExists(strCADPath & "~$" + objComponent.strName & strSuffix & strPartExtension)
+                    If blnCADfilesOpen Then
+                        strCADfilesOpen = strCADfilesOpen & strCADPath & objComponent.strName & strSuffix & strPartExtension & vbCrLf
+                    End If
+                Next
             Next
             If strCADfilesOpen <> "" Then
                 MessageBox.Show("The following CAD files are open:" & vbCrLf & strCADfilesOpen & vbCrLf & "Close the files and try again.",
@@ -215,13 +225,24 @@ Partial Public Class frmCreateModels
                 ' plain set name.
                 For Each apl As AssyPosition In objAssemblyDraviRix.colAssyPositions
                     objComponent = apl.objComponent
-                    If Microsoft.VisualBasic.Right(m_strCadFileLocation, 1) <> "\" Then
-                        strNewAssemblyPath = m_strCadFileLocation & "\"
+                    If m_strCadFileLocation = "" Then
+                        If objComponent IsNot Nothing Then
+                            If Microsoft.VisualBasic.Right(objComponent.strPath, 1) <> "\" Then
+                                strNewAssemblyPath = objComponent.strPath & "\"
+                            Else
+                                strNewAssemblyPath = objComponent.strPath
+                            End If
+                        End If
+                        strAssyPath = objAssemblyDraviRix.strAssyPath
                     Else
-                        strNewAssemblyPath = m_strCadFileLocation
+                        If Microsoft.VisualBasic.Right(m_strCadFileLocation, 1) <> "\" Then
+                            strNewAssemblyPath = m_strCadFileLocation & "\"
+                        Else
+                            strNewAssemblyPath = m_strCadFileLocation
+                        End If
+                        strNewAssemblyPath = m_strCadFileLocation & "\"
+                        strAssyPath = m_strCadFileLocation
                     End If
-                    strNewAssemblyPath = m_strCadFileLocation & "\"
-                    strAssyPath = m_strCadFileLocation
                     If objComponent Is Nothing Then
                     ElseIf TypeOf (objComponent) Is ACMEScrewThreadSet Then
                         ' For ACME sets only the _nut lock file is checked.
@@ -443,9 +464,9 @@ Partial Public Class frmCreateModels
                                                 strRebuiltFileName = strNewAssemblyPath & objComponent.strName & "_wheel" & strPartExtension
                                                 If gst.Wheel_Cut_Method = WormGearSet.CutMethod.Cavity Then
                                                     ' In this branch the cavity-cut wheel is named
-                                                    ' name_wheel in the component's own folder, even
-                                                    ' when a common CAD folder is set.
-                                                    CreateAdvanceWormGearRev1(objComponent, objAssemblyPosition, objComponent.strName & "_wheel", objComponent.strPath)
+                                                    ' name_wheel in the same folder as the other part
+                                                    ' files.
+                                                    CreateAdvanceWormGearRev1(objComponent, objAssemblyPosition, objComponent.strName & "_wheel", strNewAssemblyPath)
                                                 Else
                                                     If CreatePartInCAD(objComponent, objAssemblyPosition, strRebuiltFileName, 1) = False Then
                                                         MessageBox.Show(objComponent.strName & "_wheel" & strPartExtension &
@@ -733,7 +754,7 @@ Partial Public Class frmCreateModels
                                 If objReturnAssy Is Nothing Then
                                     MessageBox.Show(strRebuiltFileName & "  add is nothing")
                                 End If
-                                UnfixPartCad(objCadAssy, objComponent.strName & "_nut" & "-1@" & strSaveAsName)
+                                UnfixPartCad(objCadAssy, objComponent.strName & "_worm" & "-1@" & strSaveAsName)
                             End If
                         ElseIf TypeOf (objComponent) Is ACMEScrewThreadSet Then
                             strRebuiltFileName = strNewAssemblyPath & objComponent.strName & "_nut" & strPartExtension
@@ -746,7 +767,7 @@ Partial Public Class frmCreateModels
                             If objReturnAssy Is Nothing Then
                                 MessageBox.Show(strRebuiltFileName & "  add is nothing")
                             End If
-                            UnfixPartCad(objCadAssy, objComponent.strName & "_screw" & "-1@" & strSaveAsName)
+                            UnfixPartCad(objCadAssy, objComponent.strName & "_nut" & "-1@" & strSaveAsName)
 
                             strRebuiltFileName = strNewAssemblyPath & objComponent.strName & "_screw" & strPartExtension
                             txtMessage.Text = "Adding " & strRebuiltFileName & " to assembly. "
@@ -1104,8 +1125,8 @@ Partial Public Class frmCreateModels
                                             End If
                                         End If
                                     End If
-                                ' The driver mate is built from the sun's tooth count and name
-                                ' against the ring's parent, not from the ring's own.
+                                ' The driver mate is built from the ring's tooth count and name
+                                ' against the ring's parent.
                                 Case Spur.GearType.Ring_Gear_Driver
                                     'Add driver mates to origin, parent ring and idlers.
                                     AddCadMateToOrigin(objCadAssy, objSun, apl.objComponent.strName,
@@ -1119,9 +1140,9 @@ Partial Public Class frmCreateModels
                                                 strStartingName = (intCountStartPlanetCarrier + 1).ToString
                                                 strStartingName.Replace(" ", "")
                                                 strStartingName = "-" & strStartingName & "@"
-                                                AddCadSimpleGearMate(objCadAssy, objSun.intNumberOfTeeth,
+                                                AddCadSimpleGearMate(objCadAssy, objRing.intNumberOfTeeth,
                                                     spRingParent.intNumberOfTeeth, apl.dblZ * dblScale,
-                                                    objSun.strName, strStartingName & strSaveAsName, spRingParent.strName, strStartingName & strSaveAsName, False)
+                                                    objRing.strName, strStartingName & strSaveAsName, spRingParent.strName, strStartingName & strSaveAsName, True)
                                             End If
                                         End If
                                     End If
@@ -1469,8 +1490,11 @@ Partial Public Class frmCreateModels
 
                     'Save assembly.
                     Try
-                        SaveCadAssembly(objCadAssy, strNewAssemblyPath & strSaveAsName)
+                        If Not SaveCadAssembly(objCadAssy, strNewAssemblyPath & strSaveAsName) Then Throw New IO.IOException(strNewAssemblyPath & strSaveAsName & strAssemblyExtension)
                     Catch ex As Exception
+                        MessageBox.Show("The assembly was not saved in CAD." & vbCrLf & ex.Message, "DraviRix", MessageBoxButtons.OK)
+                        Startup.objDraviRix.blnCreatingModel = False
+                        Exit Sub
 
                     End Try
                 Else
