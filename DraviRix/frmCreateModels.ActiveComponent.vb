@@ -187,6 +187,7 @@ Partial Public Class frmCreateModels
                             ' Original values are saved so the component can be put back after the
                             ' tooth entities are drawn from the scaled ones.
                             Dim sngTempMajor As Double = objS.dblMajorDiameter
+                            Dim dblTempAddendum As Double = objS.dblAddendum
                             Dim bytStandard As Spur.Standards = objS.Gear_Standard
                             Dim strName As String = objS.strName
                             ' The name gets the rate with four decimals, e.g. "-0.0050", so the
@@ -205,13 +206,15 @@ Partial Public Class frmCreateModels
                             ' cut tooth comes out larger before the part shrinks.
                             objS.dblDiametralPitch = dblPD * (1 - objS.sngShrinkageRate)
                             objS.dblMajorDiameter = sngTempMajor * (1 + objS.sngShrinkageRate)
-                            objS.dblAddendum += sngTempMajor * objS.sngShrinkageRate
+                            objS.dblAddendum *= 1 + objS.sngShrinkageRate
                             intAns = CreateToothEntitiesOnly(objActivePosition, 0)
                             ' Restore happens only after CreateToothEntitiesOnly returns, since
                             ' that call reads the scaled values.
                             objS.Gear_Standard = bytStandard
                             objS.dblDiametralPitch = dblPD
                             objS.dblPressureAngle = dblPA
+                            objS.dblMajorDiameter = sngTempMajor
+                            objS.dblAddendum = dblTempAddendum
                             objS.strName = strName
                             objActivePosition.strComponentName = objS.strName
                         Else
