@@ -46,8 +46,8 @@ Partial Public Class AssyPosition
                                 ' A rack slides along its length by whole teeth: offset teeth
                                 ' × circular pitch, taken at right angles to the mate
                                 ' direction. Example: at 90°, 2 teeth and pitch 3.1416 move X
-                                ' by -6.283 times the inch factor.
-                                Return Me.dblCenterDistanceActual * Cos((Me.sngMateAngle) * (PI / 180)) + Me.objParentAssyPosition.dblX - Me.intRackTeethOffset * objMe.dblCirclePitch * Sin((Me.sngMateAngle) * (PI / 180)) * objMe.inch
+                                ' by -6.283; the circular pitch is already in part units.
+                                Return Me.dblCenterDistanceActual * Cos((Me.sngMateAngle) * (PI / 180)) + Me.objParentAssyPosition.dblX - Me.intRackTeethOffset * objMe.dblCirclePitch * Sin((Me.sngMateAngle) * (PI / 180))
                             ElseIf objParent.External_Internal_Rack = Spur.ExternalInternalRack.Rack Then  'spur on rack
                                 ' A spur on a rack is placed using the rack's mate angle
                                 ' turned by 180°, not its own angle.
@@ -149,7 +149,7 @@ Partial Public Class AssyPosition
                 ' 126.87°, and dx 3 and dy -4 give -53.13° plus 360 = 306.87°.
                 If (dblDX < 0 And dblDY > 0) Then
                     sngReduction = 180
-                ElseIf (dblDX < 0 And dblDY < 0) Then
+                ElseIf (dblDX < 0 And dblDY <= 0) Then
                     sngReduction = 180
                 ElseIf (dblDX > 0 And dblDY < 0) Then
                     sngReduction = 360
@@ -164,18 +164,22 @@ Partial Public Class AssyPosition
                 ElseIf TypeOf Me.objComponent Is GearBelt Then
                     Me.dblCenterDistanceGearBelt = Sqrt((Value ^ 2) + (dblDY ^ 2))
                 End If
-                ' A zero X offset sets the angle to 0.
+                ' A zero X offset sets the angle to 90 or 270 from the sign of the Y offset, or 0 when both are zero.
                 If Value <> 0 Then
                     Me.sngMateAngle = (Atan(dblDY / Value) / (PI / 180)) + sngReduction
+                ElseIf dblDY > 0 Then
+                    Me.sngMateAngle = 90
+                ElseIf dblDY < 0 Then
+                    Me.sngMateAngle = 270
                 Else
                     Me.sngMateAngle = 0
                 End If
             Else
                 ' For gear mates only a spur's centre distance changes, and the mate angle is
-                ' kept. Here Y is the absolute Y, not the offset. Other gear components ignore
+                ' kept. Here Y is the offset from the parent, like the value. Other gear components ignore
                 ' the value.
                 If Me.intMateType = MateType.Gear Then
-                    Dim dblDY As Double = Me.dblY
+                    Dim dblDY As Double = dblYdelta
                     If TypeOf Me.objComponent Is Spur Then
                         Me.dblCenterDistanceSpur = Sqrt((Value ^ 2) + (dblDY ^ 2))
                     End If
@@ -275,6 +279,8 @@ Partial Public Class AssyPosition
                 ElseIf TypeOf objParent Is GearBelt Then
                     If Me.intMateType = MateType.Belt_or_Chain Then
                         Return Me.dblCenterDistanceGearBelt * Sin((Me.sngMateAngle) * (PI / 180)) + Me.objParentAssyPosition.dblY
+                    ElseIf Me.intMateType = MateType.Shaft Then
+                        Return Me.objParentAssyPosition.dblY
                     Else
                         Return m_dblY
                     End If
@@ -299,6 +305,14 @@ Partial Public Class AssyPosition
                         Return m_dblY
                     End If
 
+                ElseIf TypeOf objParent Is Elliptical Then
+                    If Me.intMateType = MateType.Gear Then
+                        If TypeOf objMe Is Elliptical Then
+                            Return Me.objParentAssyPosition.dblY
+                        End If
+                    Else
+                        Return m_dblY
+                    End If
                 ElseIf TypeOf objParent Is WormGearSet Then
                     Dim objParentWG As WormGearSet = CType(objParent, WormGearSet)
                     If TypeOf objMe Is Spur Then
@@ -347,16 +361,18 @@ Partial Public Class AssyPosition
                 ElseIf TypeOf Me.objComponent Is GearBelt Then
                     Me.dblCenterDistanceGearBelt = Sqrt((Value ^ 2) + (dblDX ^ 2))
                 End If
-                ' A zero Y offset sets the angle to 0.
+                ' A zero Y offset sets the angle to 180 when the X offset is negative, otherwise 0.
                 If Value <> 0 Then
                     Me.sngMateAngle = (Atan(dblDY / dblDX) / (PI / 180)) + sngReduction
+                ElseIf dblDX < 0 Then
+                    Me.sngMateAngle = 180
                 Else
                     Me.sngMateAngle = 0
                 End If
             Else
                 If Me.intMateType = MateType.Gear Then
-                    ' Absolute X, not the offset from the parent.
-                    Dim dblDX As Double = Me.dblX
+                    ' Offset from the parent's X.
+                    Dim dblDX As Double = dblXdelta
                     If TypeOf Me.objComponent Is Spur Then
                         Me.dblCenterDistanceSpur = Sqrt((Value ^ 2) + (dblDX ^ 2))
                     End If
