@@ -458,7 +458,7 @@ Partial Public Class AssyPosition
                 ' Only values strictly between 10 and 180 deg are stored. Anything else, including
                 ' unparsable text, is ignored without a message.
                 If dblValue > 10 And dblValue < 180 Then
-                    If Not Math.Round(m_sngMateAngle, 3) = Math.Round(dblValue, 3) Then IsDirty = True
+                    If Not Math.Round(m_dblSumofPitchAngles, 3) = Math.Round(dblValue, 3) Then IsDirty = True
                     dblSumofPitchAngles = dblValue
                 End If
 
@@ -691,7 +691,7 @@ Partial Public Class AssyPosition
                 objBevel1.dblKFactor = 3 / objBevel1.intNumberOfTeeth - (2.7 / objBevel2.intNumberOfTeeth + 0.1)
                 objBevel2.dblKFactor = objBevel1.dblKFactor 'setting is compromised for gears with teeth from 30-34
 
-                Dim dblToothThickness As Double = dblCircularPitch / 2 - (objBevel1.dblAddendum / objBevel1.Inch - objBevel2.dblAddendum / objBevel2.Inch) * Math.Tan(objBevel1.dblPressureAngle * 0.017453292519943295 / Math.Cos(objBevel1.dblSpiralAngle * 0.017453292519943295)) - objBevel2.dblKFactor / objBevel1.dblDiametralPitch
+                Dim dblToothThickness As Double = dblCircularPitch / 2 - (objBevel1.dblAddendum / objBevel1.Inch - objBevel2.dblAddendum / objBevel2.Inch) * Math.Tan(objBevel1.dblPressureAngle * 0.017453292519943295) / Math.Cos(objBevel1.dblSpiralAngle * 0.017453292519943295) - objBevel2.dblKFactor / objBevel1.dblDiametralPitch
 
                 objBevel2.dblToothThickness = dblToothThickness * objBevel2.Inch - objBevel2.dblBacklash
                 ' The gear takes t and the pinion takes the rest of one circular pitch, each less
@@ -751,7 +751,7 @@ Partial Public Class AssyPosition
                 ' recompute them.
                 Dim dblCircularPitch As Double = Math.PI / objBevel1.dblDiametralPitch
 
-                Dim dblToothThickness As Double = dblCircularPitch / 2 - (objBevel1.dblAddendum / objBevel1.Inch - objBevel2.dblAddendum / objBevel2.Inch) * Math.Tan(objBevel1.dblPressureAngle * 0.017453292519943295 / Math.Cos(objBevel1.dblSpiralAngle * 0.017453292519943295)) - objBevel2.dblKFactor / objBevel1.dblDiametralPitch
+                Dim dblToothThickness As Double = dblCircularPitch / 2 - (objBevel1.dblAddendum / objBevel1.Inch - objBevel2.dblAddendum / objBevel2.Inch) * Math.Tan(objBevel1.dblPressureAngle * 0.017453292519943295) / Math.Cos(objBevel1.dblSpiralAngle * 0.017453292519943295) - objBevel2.dblKFactor / objBevel1.dblDiametralPitch
                 objBevel2.dblToothThickness = dblToothThickness * objBevel2.Inch - objBevel2.dblBacklash
                 objBevel1.dblToothThickness = objBevel1.dblCirclePitch - dblToothThickness * objBevel1.Inch - objBevel1.dblBacklash
             End If
