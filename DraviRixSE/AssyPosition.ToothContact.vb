@@ -73,7 +73,7 @@ Partial Public Class AssyPosition
                 Dim objSpur2 As Spur = DirectCast(myAP2.objComponent, Spur)
                 Dim objSpur1 As Spur = DirectCast(myAP1.objComponent, Spur)
                 If myAP2.intMateType = MateType.Gear Then
-                    If myAP1.dblCenterDistanceActual / objSpur2.Inch = (objSpur2.dblPitchDiameter / objSpur2.Inch + objSpur1.dblPitchDiameter / objSpur1.Inch) / 2 Then
+                    If myAP2.dblCenterDistanceActual / objSpur2.Inch = (objSpur2.dblPitchDiameter / objSpur2.Inch + objSpur1.dblPitchDiameter / objSpur1.Inch) / 2 Then
                         Return objSpur2.dblPressureAngle
                     Else
                         On Error Resume Next
@@ -250,12 +250,12 @@ Partial Public Class AssyPosition
                 sngWPA = CSng(dblWorkingPressureAngle(Me, objParent) * 0.017453292519943295)    'Angle in rad
                 dblCosWPA = Math.Cos(sngWPA)
                 If objMe.External_Internal_Rack = Spur.ExternalInternalRack.Internal Or objMyParent.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then
-                    dblCosWPA = sngWPA
+                    dblCosWPA = Math.Cos(sngWPA)
                 End If
 
                 ' Helix angles of 0.001 degree or less are treated as spur.
                 If objMe.dblHelicalAngle > 0.001 Then    'helical formula
-                    dblA = Math.Atan(sngWPA) * Math.Cos(objMe.dblHelicalAngle * 0.017453292519943295)
+                    dblA = Math.Atan(Math.Tan(sngWPA) * Math.Cos(objMe.dblHelicalAngle * 0.017453292519943295))
                     dblCosWPA = Math.Cos(dblA) / (Math.Cos(objMe.dblHelicalAngle * 0.017453292519943295) ^ 2)
                 End If
 
@@ -323,7 +323,7 @@ Partial Public Class AssyPosition
                     ' 2 x C x sin(working angle) is the line of action between the base circle
                     ' tangency points, in diameter terms.
                     aSide = 2 * Me.dblCenterDistanceActual * (Math.Sin(dblWorkingPressureAngle(Me, objParent) * 0.017453292519943295)) 'Formula 15-02
-                    bSide = Math.Sqrt((objMyParent.dblMajorDiameter / objMyParent.Inch * objMyParent.Inch) ^ 2 - (objMyParent.dblBaseDiameter / objMyParent.Inch * objMyParent.Inch) ^ 2) 'Formula 15-03
+                    bSide = Math.Sqrt((objMyParent.dblMajorDiameter / objMyParent.Inch * objMe.Inch) ^ 2 - (objMyParent.dblBaseDiameter / objMyParent.Inch * objMe.Inch) ^ 2) 'Formula 15-03
                     cSide = objMe.dblBaseDiameter ^ 2 'Formula 15-04
                     ' Example: C 3.0 at 20 degrees gives aSide 2.0521; parent outside 4.5 and base
                     ' 3.7588 give bSide 2.4741; with my base diameter 1.8794 the SAP diameter is
@@ -676,7 +676,7 @@ Partial Public Class AssyPosition
             objMyParent = DirectCast(objParent.objComponent, Spur)
             If intMateType = MateType.Gear Then
                 dblFW = objMe.dblFaceWidth
-                If dblFW > objMyParent.dblFaceWidth Then dblFW = objMyParent.dblFaceWidth
+                If dblFW > objMyParent.dblFaceWidth / objMyParent.Inch * objMe.Inch Then dblFW = objMyParent.dblFaceWidth / objMyParent.Inch * objMe.Inch
                 Return dblFW * Math.Tan(objMe.dblHelicalAngle * 0.017453292519943295) / objMe.dblCirclePitch
             End If
 
