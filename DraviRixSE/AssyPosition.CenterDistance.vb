@@ -52,7 +52,7 @@ Partial Public Class AssyPosition
         ' C1 to C6 and Z are distances along the line of action, measured from the pinion's
         ' base-circle tangent point. C6 is the full tangent length, C5 is the pinion tip and C1 is
         ' the gear tip. C2 and C4 lie one base pitch from C5 and C1.
-        C3 = dblPinionBaseRadius * Tan(dblPressureAngleRad)
+        C3 = dblPinionBaseRadius * Tan(dblOperatingAngle)
         C5 = (dblPinionOuterRadius ^ 2 - dblPinionBaseRadius ^ 2) ^ 0.5
         C2 = C5 - dblBasePitch
         C6 = dblCenterDistance * Sin(dblOperatingAngle)
@@ -151,6 +151,7 @@ Partial Public Class AssyPosition
             Dim blnValid As Boolean
             Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
             If blnValid Then
+                Dim dblCenterDistanceBefore As Double = dblCenterDistanceActual
                 ' When the active position is locked, the typed value is stored directly. No
                 ' addendum change and no dialog follow.
                 If Default1.objActivePosition.blnCenterDistanceLocked Then
@@ -217,12 +218,13 @@ Partial Public Class AssyPosition
                                         End If
                                 End Select
                                 frm.Close()
+                                frm.Dispose()
                             End If
                         End If
                         objSpur.blnUpdatingCenterDistance = False
                     End If
                 End If
-                If dblCenterDistanceActual <> dblValue Then IsDirty = True
+                If dblCenterDistanceActual <> dblCenterDistanceBefore Then IsDirty = True
             End If
         End Set
     End Property
@@ -253,7 +255,7 @@ Partial Public Class AssyPosition
             Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
             If blnValid Then
                 Dim objSpur As Spur = CType(objComponent, Spur)
-                If m_dblCenterDistanceExtension <> dblValue Then IsDirty = True
+                If m_dblCenterDistanceExtension <> dblValue / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2 Then IsDirty = True
                 ' This is the inverse of the backlash getter: extension = backlash / tan(φ) / 2.
                 dblCenterDistanceExtension = dblValue / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
             End If
@@ -292,6 +294,7 @@ Partial Public Class AssyPosition
                 ' The arc-minute value is divided by 120 to get degrees, then converted with tan
                 ' and scaled by the pitch diameter into backlash.
                 Dim dblBacklash As Double = Tan(dblValue / 120 * 0.017453292519943295) * objSpur.dblPitchDiameter
+                If dblCenterDistanceExtension <> dblBacklash / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2 Then IsDirty = True
                 dblCenterDistanceExtension = dblBacklash / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
             End If
         End Set
