@@ -77,8 +77,8 @@ Partial Public Class AssyPosition
                             dblMateThickness = (objMate.dblToothThickness + objMate.dblBacklash) / objMate.inch
                             dblThickness = (myGear.dblToothThickness + myGear.dblBacklash) / myGear.Inch
                         End If
-                        dblInvOperatingAngle = dblInvPressureAngle + (myGear.dblDiametralPitch * (dblMateThickness + dblThickness) - Math.PI) / objMate.intNumberOfTeeth
-                        dblStdCenter = objMate.intNumberOfTeeth / (2 * objMate.dblDiametralPitch)
+                        dblInvOperatingAngle = dblInvPressureAngle + (myGear.dblDiametralPitch * (dblMateThickness + dblThickness) - Math.PI) / myGear.intNumberOfTeeth
+                        dblStdCenter = myGear.intNumberOfTeeth / (2 * myGear.dblDiametralPitch)
                         dblOperatingAngle = Formulas.Involute(dblInvOperatingAngle)
                         dblCenter = Math.Cos(objMate.dblPressureAngle * 0.017453292519943295) / Math.Cos(dblOperatingAngle) * dblStdCenter * myGear.Inch
                     ElseIf objMate.External_Internal_Rack = Spur.ExternalInternalRack.Internal Or myGear.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then
