@@ -221,6 +221,7 @@ Partial Public Class AssyPosition
 
                                                                         End If
 
+                                                                    Else
                                                                         SaveIt = True
                                                                     End If
 
@@ -449,7 +450,7 @@ Partial Public Class AssyPosition
         If TypeOf objComponent Is SplineExternal Then
             'Look for MySplineMate internal
             For Each ap1 As AssyPosition In objAssemblyDraviRix.colAssyPositions
-                If TypeOf ap1.objComponent Is SplineInternal Then
+                If TypeOf ap1.objComponent Is SplineInternal AndAlso Not ap1.objParentAssyPosition Is Nothing Then
                     If ap1.objParentAssyPosition.objComponent.strName = objComponent.strName Then
                         Return ap1  'Exit loop
                     End If
@@ -458,7 +459,7 @@ Partial Public Class AssyPosition
         ElseIf TypeOf objComponent Is SplineInternal Then
             'Look for MySplineMate external
             For Each ap1 As AssyPosition In objAssemblyDraviRix.colAssyPositions
-                If TypeOf ap1.objComponent Is SplineExternal Then
+                If TypeOf ap1.objComponent Is SplineExternal AndAlso Not ap1.objParentAssyPosition Is Nothing Then
                     If ap1.objParentAssyPosition.objComponent.strName = objComponent.strName Then
                         Return ap1  'Exit loop
                     End If
@@ -614,7 +615,7 @@ Partial Public Class AssyPosition
             If TypeOf objComponent Is Bevel Then
                 Dim bevelslave As Bevel = objComponent
                 Dim ap As AssyPosition = objParentAssyPosition
-                If TypeOf ap.objComponent Is Bevel Then
+                If Not ap Is Nothing AndAlso TypeOf ap.objComponent Is Bevel Then
                     Dim bevelmaster As Bevel = ap.objComponent
                     If Me.Mate_Type = MateType.Gear Then
                         ' With a 20-tooth master and a 30-tooth slave, k = 3 / 20 − (2.7 / 30 +
