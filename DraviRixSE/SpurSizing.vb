@@ -165,6 +165,7 @@ Public Class SpurSizing
         Get
             ' Operating pitch diameter from centre distance split by tooth share, e.g. C = 5, N =
             ' 20 of 50 gives 4.
+            If frmSizing.objSpurGear.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then Return frmSizing.objAPSpurGear.dblCenterDistanceActual * (myS.intNumberOfTeeth / (frmSizing.objSpurGear.intNumberOfTeeth - frmSizing.objSpurPinion.intNumberOfTeeth)) * 2.0#
             Return frmSizing.objAPSpurGear.dblCenterDistanceActual * (myS.intNumberOfTeeth / (frmSizing.objSpurGear.intNumberOfTeeth + frmSizing.objSpurPinion.intNumberOfTeeth)) * 2.0#
         End Get
     End Property
@@ -610,14 +611,13 @@ Public Class SpurSizing
 
     Public ReadOnly Property dblKu As Double
         Get
-            ' Never returns less than 1.
+            ' Returns 1 when mF is 1 or less.
             If dblmF <= 1 Then Return 1
             If dblmF > 1 Then
                 Dim d1, d2, d3 As Double
                 d1 = dblur
                 d2 = dblu
                 d3 = Cos(d1) * Cos(d2)
-                If d3 < 1 Then Return 1
                 Return d3
             Else
                 Return 1
@@ -637,6 +637,7 @@ Public Class SpurSizing
         Get
             If dblCr <> 0 Then
                 ' Operating transverse pressure angle, e.g. acos(4.5 / 5) = 25.84 degrees.
+                If frmSizing.objSpurGear.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then Return Formulas.ArcCos((dblRb2 - dblRb1) / dblCr)
                 Return Formulas.ArcCos((dblRb2 + dblRb1) / dblCr)
             Else
                 ' A zero centre distance yields 99 instead of dividing by zero.
@@ -854,7 +855,7 @@ Public Class SpurSizing
             d99 = frmSizing.objSpurGear.dblMinorDiameter / 2.0#
         End If
         d10 = frmSizing.objSpurPinion.dblMajorDiameterForLineOfAction / 2.0#
-        C3 = d4 * Tan(d2)
+        C3 = d4 * Tan(d6)
         C5 = ((d10 ^ 2) - (d4 ^ 2)) ^ 0.5
         C2 = C5 - d7
         C6 = lsngCD * Sin(d6)
@@ -983,9 +984,9 @@ Public Class SpurSizing
     End Property
     Public ReadOnly Property dblRm1 As Double
         Get
-            If myS.External_Internal_Rack = Spur.ExternalInternalRack.External Then
+            If frmSizing.objSpurGear.External_Internal_Rack = Spur.ExternalInternalRack.External Then
                 Return 0.5 * (dblRo1 + (dblCr - dblRo2))
-            ElseIf myS.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then
+            ElseIf frmSizing.objSpurGear.External_Internal_Rack = Spur.ExternalInternalRack.Internal Then
                 Return 0.5 * (dblRo1 - (dblCr - dblRo2))
             Else
                 Return 1.0#
