@@ -78,7 +78,7 @@ Public Class frmAddMod
                     txtSum.Text = Format(sngSum, "0.0000")
                     ' The slider is set only when the result lies in 0..100; otherwise it keeps
                     ' its default of 50.
-                    intvaluex = CShort(50 - Math.Abs(x1) * 50)
+                    intvaluex = CShort(50 - x1 * 50 + sngSum * 50)
                     If intvaluex <= 100 And intvaluex >= 0 Then TrackBar1.Value = intvaluex
                     btnAutoAdjust.Enabled = True
                     btnAccept.Enabled = True
@@ -137,7 +137,7 @@ Public Class frmAddMod
         txtGear.Text = Format(x2, "0.0000")
         objX1.dblAddModCoef = x1
         objX2.dblAddModCoef = x2
-        intvaluex = CShort(50 - Math.Abs(x1) * 50 + sngSum * 50)
+        intvaluex = CShort(50 - x1 * 50 + sngSum * 50)
 
 
         ' Out-of-range positions are skipped so that the Value setter never receives an invalid
@@ -206,7 +206,7 @@ Public Class frmAddMod
 
         If e.KeyChar = Chr(13) Then
             ExtractSimpleValue(txtPinion.Text, y, 4, blnValid)
-            x1 = y
+            If blnValid Then x1 = y
             objX1.dblAddModCoef = x1
             blnDoNotRecalculate = False
             objDraviRix.grdData.Refresh()
@@ -228,7 +228,7 @@ Public Class frmAddMod
 
         If e.KeyChar = Chr(13) Then
             ExtractSimpleValue(txtGear.Text, y, 4, blnValid)
-            x2 = y
+            If blnValid Then x2 = y
             objX2.dblAddModCoef = x2
             blnDoNotRecalculate = False
             objDraviRix.grdData.Refresh()
