@@ -37,7 +37,9 @@ Public Class ComboBoxKC
                 ' The comparisons are strict, so a cursor exactly on an edge counts as outside. No
                 ' hover highlight is shown while Resizing is True.
                 If MSX > Left And MSX < Left + Width And MSY > Top And MSY < Top + Height And Resizing = False Then
-                    GFX.FillPolygon(New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over), points)
+                    Using hoverBrush As New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over)
+                        GFX.FillPolygon(hoverBrush, points)
+                    End Using
 
                     ' Only the box named "cboDalnoNexTabs" gets the assembly name drawn under it.
                     ' The label is placed 24 px below Top, outside the box.
@@ -110,9 +112,6 @@ Public Class ComboBoxKC
                 Using mypen As New Pen(Default1.objOptions.Style.Color_Textbox_Border, 1)
                     GFX.DrawPolygon(mypen, points)
                 End Using
-
-                ' 3d button looking border
-                Dim LinearGrad2 As New System.Drawing.Drawing2D.LinearGradientBrush(New Point(Left, Top), New Point(Left, Top + 18), Color.FromArgb(255, 177, 177, 177), Color.FromArgb(255, 66, 66, 66))
 
                 Using mybrush As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
                     ' The drop-down hot zone is the rightmost 15 px. OverADropDownButton is only
@@ -295,7 +294,9 @@ Public Class SideButtonKC
                             GFX.DrawRectangle(mypen, Left, Top, Width, Height)
                         End Using
                         If MSX > Left And MSX < Left + Width And MSY > Top And MSY < Top + Height And Resizing = False Then
-                            GFX.FillPolygon(New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over), points)
+                            Using hoverBrush As New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over)
+                                GFX.FillPolygon(hoverBrush, points)
+                            End Using
                         Else
                             ' Both gradient stops are the same colour, so this paints a flat fill.
                             Using linearGrad As New System.Drawing.Drawing2D.LinearGradientBrush(New Point(Left + Width, Top), New Point(Left, Top), Default1.objOptions.Style.Color_Mouse_Over, Default1.objOptions.Style.Color_Mouse_Over)
@@ -340,7 +341,9 @@ Public Class SideButtonKC
                                                 GFX.DrawRectangle(myPen, Left - Rectf.Width - 10, Top, Width + Rectf.Width + 10, Height)
                                             End Using
                                             Dim points2() As PointF = {New Point(CInt(Left - Rectf.Width - 10), Top), New Point(Left + Width, Top), New Point(Left + Width, Top + Height), New Point(CInt(Left - Rectf.Width - 10), Top + Height)}
-                                            GFX.FillPolygon(New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over), points2)
+                                            Using hoverBrush As New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over)
+                                                GFX.FillPolygon(hoverBrush, points2)
+                                            End Using
 
                                             Using mybrush2 As New System.Drawing.SolidBrush(Default1.objOptions.Style.Color_Font_Textbox)
                                                 GFX.DrawString(MouseOverText, mFont1, mybrush2, Left - Rectf.Width - 5, Top + (Height - Rectf.Height) * 0.5, myFormat1)
@@ -348,7 +351,9 @@ Public Class SideButtonKC
                                         End Using
                                     End Using
                                 Else
-                                    GFX.FillPolygon(New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over), points)
+                                    Using hoverBrush As New SolidBrush(Default1.objOptions.Style.Color_Mouse_Over)
+                                        GFX.FillPolygon(hoverBrush, points)
+                                    End Using
                                     Using myPen As New Pen(Default1.objOptions.Style.Color_Textbox_Border, 1)
                                         GFX.DrawPolygon(myPen, points)
                                     End Using
