@@ -382,13 +382,14 @@ Partial Module CadRoutines
         ' The main part's properties are written before any joined object's, and each joined
         ' object then writes its own below.
         ProcessCustomProperty(S, objDoc, "", strType, "New")
+        Dim myAPCaller As AssyPosition = myAP
 
         If objCPartFeatures.colJoinedObjects IsNot Nothing Then
             Dim j1 As Short
 
             ' myAP is reused as the loop variable, so after this loop it holds the last joined
-            ' object's position instead of the caller's argument, and the spline bore below passes
-            ' that value to PartCAD.
+            ' object's position instead of the caller's argument; the spline bore below passes
+            ' myAPCaller, saved before the loop, to PartCAD.
             For Each myAP In objCPartFeatures.colJoinedObjects
                 Dim objTestGear = myAP.objComponent
                 ' Each joined component is built through a late-bound PartCAD call, so
@@ -409,9 +410,9 @@ Partial Module CadRoutines
 
                 Dim objPlane As Object = Nothing
                 'Create the Extrude Named Sketch
-                If Not objCPartFeatures.SketchExtrudeTooth Is Nothing Then
+                If Not objJOCPartFeatures.SketchExtrudeTooth Is Nothing Then
                     If objJOCPartFeatures.SketchExtrudeTooth.Offset = 0 Then
-                        oCurrentSketch = DrawSketch(objDoc, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Entities, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Plane, Nothing, objCDegrees, objCPartFeatures.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
+                        oCurrentSketch = DrawSketch(objDoc, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Entities, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Plane, Nothing, objCDegrees, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     Else
 
                         Dim strNewPlane As String = strPlane(objDoc, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Plane)
@@ -438,7 +439,7 @@ Partial Module CadRoutines
                                                           objJOCPartFeatures.Pattern.RepeatIncrement, objJOCPartFeatures.Pattern.Name, True, objJOCPartFeatures.Pattern.dblPatternRadius * dblScale)
                         Catch ex As Exception
                         End Try
-                    ElseIf objCPartFeatures.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
+                    ElseIf objJOCPartFeatures.Pattern.PatternType = EntitiesCI.PatternType.Linear Then
                         ' This call is not wrapped in Try, so an exception here leaves
                         ' CreatePartInCad, while circular pattern errors for joined objects are
                         ' swallowed without a message.
@@ -471,7 +472,7 @@ Partial Module CadRoutines
             If TypeOf objCPartFeatures.objBore Is SplineInternal Then
 
                 Dim oSplineInternal As SplineInternal = objCPartFeatures.objBore
-                Dim objPartBore As PartFeaturesALL = oSplineInternal.PartCAD(myAP, False)
+                Dim objPartBore As PartFeaturesALL = oSplineInternal.PartCAD(myAPCaller, False)
                 ' The spline bore uses its own scale, from CadScale with ciM instead of ciIN, for
                 ' both its sketch and its extrude.
                 Dim dblSp = CadScale(oSplineInternal, CadUnits.ciM)
@@ -502,7 +503,7 @@ Partial Module CadRoutines
                     End If
                 End If
                 'Add Auxiliary Sketch
-                If objCPartFeatures.AuxiliarySketch.SketchCI.Entities IsNot Nothing Then
+                If objPartBore.AuxiliarySketch.SketchCI.Entities IsNot Nothing Then
                     oCurrentSketch = DrawSketch(objDoc, objPartBore.AuxiliarySketch.SketchCI.Entities, objPartBore.AuxiliarySketch.SketchCI.Plane, Nothing, Nothing, objPartBore.AuxiliarySketch.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     oCurrentSketch.Visible = False
                     DeactivateSketch(objDoc)
