@@ -13,6 +13,7 @@ Partial Module CadRoutines
     End Sub
 
     Public Function RetStrCustomInfo(blnFromFile As Boolean, InfoName As String, objCadPart As Object) As String
+        RetStrCustomInfo = 0
         If blnFromFile Then
 
         Else
@@ -20,10 +21,10 @@ Partial Module CadRoutines
             RetStrCustomInfo = objCustomPropertySet.Item(InfoName).Value
             On Error GoTo 0
         End If
-        RetStrCustomInfo = 0
     End Function
 
     Public Function RetIntCustomInfo(blnFromFile As Boolean, InfoName As String, objCadPart As Object) As Integer
+        RetIntCustomInfo = 0
         If blnFromFile Then
 
         Else
@@ -31,7 +32,6 @@ Partial Module CadRoutines
             RetIntCustomInfo = objCustomPropertySet.Item(InfoName).Value
             On Error GoTo 0
         End If
-        RetIntCustomInfo = 0
     End Function
 
     Public Function GetLinearValueCustomInfo(blnFromFile As Boolean, InfoName As String, objCadPart As Object) As Double
@@ -82,8 +82,8 @@ Partial Module CadRoutines
         Else
             WormCAD = strPath & "\" & strName & strPartExtension
         End If
-        Dim strCutter2CAD As String = "C:  \temp\Cutter" & strPartExtension 'change here for cutter 2
-        Dim strAssyCAD As String = "C\temp\" & strInterimAssyPath
+        Dim strCutter2CAD As String = "C:\temp\Cutter" & strPartExtension 'change here for cutter 2
+        Dim strAssyCAD As String = "C:\temp\" & strInterimAssyPath
         '--------Create wheel part-------------
         CreatePartInCad(objC, myAP, WormCAD, 1)
         '--------create Cutter1 part-------------
@@ -169,7 +169,7 @@ Partial Module CadRoutines
         CavityCutTheWheelRev1(objCadAssy, D.dblCenterDistance * dblCadScaling, D.dblPitchDiameter * dblCadScaling, shtCutterSet, dblCutterLength, strName, strCutter2CAD,
                            D.intNumberOfTeeth, D.intThreads, D.dblAdvancedTweek, D.Direction_Gear)
         '------------------------------------
-        CloseCadDoc(objCAD, "InterimAssy.SLDASM")
+        CloseCadDoc(objCAD, strInterimAssyPath & ".iam")
         ' The cutter document is closed by file name, so the name must match the one built for
         ' strCutter2CAD.
         CloseCadDoc(objCAD, "Cutter" & strPartExtension)
@@ -290,10 +290,12 @@ Partial Module CadRoutines
 
 
         oMatrix = oTG.CreateMatrix()
-        oMatrix.SetToRotation(sngRotationRAD, oTG.CreateVector(0, 0, 1), oTG.CreatePoint(0, 0, 0))
+        oMatrix.SetToRotation(sngRotationRAD, oTG.CreateVector(1, 0, 0), oTG.CreatePoint(0, 0, 0))
         ' Turns the X axis onto the shaft direction (cos a, 0, -sin a); a 90° shaft angle maps X
         ' onto -Z.
-        oMatrix.SetToRotateTo(oTG.CreateVector(1, 0, 0), oTG.CreateVector(Math.Cos(sngShaftAngleRAD), 0, -Math.Sin(sngShaftAngleRAD)))
+        Dim oShaftMatrix As Inventor.Matrix = oTG.CreateMatrix()
+        oShaftMatrix.SetToRotateTo(oTG.CreateVector(1, 0, 0), oTG.CreateVector(Math.Cos(sngShaftAngleRAD), 0, -Math.Sin(sngShaftAngleRAD)))
+        oMatrix.TransformBy(oShaftMatrix)
         ''//Add the component to the assembly
         oMatrix.SetTranslation(oTG.CreateVector(Z, Y, X), False)
         Dim oOccurrence As Inventor.ComponentOccurrence = compDef.Occurrences.Add(strName, oMatrix)

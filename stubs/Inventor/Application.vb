@@ -579,6 +579,11 @@ Namespace Inventor
             Array.Copy(R, M, 16)
         End Sub
 
+        ''' As Inventor's TransformBy: Other is applied after this transform.
+        Public Sub TransformBy(ByVal Other As Matrix)
+            PreMultiply(Other)
+        End Sub
+
         ''' Reads the form Text writes.
         Friend Shared Function FromText(ByVal str As String) As Matrix
             Dim objMatrix As New Matrix()
