@@ -420,7 +420,7 @@ Partial Module CadRoutines
                         Dim objPlane1 As Object = GetPlaneObjectByName(objDoc, strNewPlane)
                         ' The plane's direction follows the sign of Offset, and its name is
                         ' OffsetPlane followed by the joined part's PartName.
-                        objPlane = CreatePlaneAtOffset(objDoc, objPlane1, PartFeaturesALL.PlanesCI.Origin, objJOCPartFeatures.SketchExtrudeTooth.Offset * dblScale, objJOCPartFeatures.SketchExtrudeTooth.Offset > 0, "OffsetPlane" & objJOCPartFeatures.PartName)
+                        objPlane = CreatePlaneAtOffset(objDoc, objPlane1, PartFeaturesALL.PlanesCI.Origin, objJOCPartFeatures.SketchExtrudeTooth.Offset * dblScale, False, "OffsetPlane" & objJOCPartFeatures.PartName)
                         oCurrentSketch = DrawSketch(objDoc, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.Entities, PartFeaturesALL.PlanesCI.Origin, objPlane, objCDegrees, objJOCPartFeatures.SketchExtrudeTooth.SketchCI.SketchName, Nothing, dblScale, 0, False)
                     End If
                     colFeatures.Clear()

@@ -116,13 +116,13 @@ Partial Module CadRoutines
         'use objPlane if it exists.  Otherwise, use the plane given by PlaneCI
         If objPlane Is Nothing Then
             If blnFlipDir = True Then
-                vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(tCompDef.WorkPlanes(intPlane), -dblDist, False)
+                vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(tCompDef.WorkPlanes(intPlane), dblDist, False)
             Else
                 vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(tCompDef.WorkPlanes(intPlane), dblDist, False)
             End If
         Else
             If blnFlipDir = True Then
-                vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(objPlane, -dblDist, False)
+                vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(objPlane, dblDist, False)
             Else
                 vPlane = tCompDef.WorkPlanes.AddByPlaneAndOffset(objPlane, dblDist, False)
             End If
@@ -289,8 +289,8 @@ Partial Module CadRoutines
 
         Dim tActiveDocument As Object = objCadApp.ActiveDocument
         Dim blnSaveState As Boolean
-        ' States are saved before drawing. The sprocket and bevel branches restore them on success
-        ' and on failure alike.
+        ' States are saved before drawing. The spur, spline, sprocket and bevel branches restore
+        ' them on success and on failure alike.
         SaveStates(objCadApp, tActiveDocument, blnSaveState)
 
         If TypeOf objComponent Is Spur Or TypeOf objComponent Is SplineExternal Or TypeOf objComponent Is SplineInternal Then
@@ -302,7 +302,9 @@ Partial Module CadRoutines
                 ' Custom properties are processed only after the sketch is drawn. If DrawSketch
                 ' throws, they are left untouched.
                 ProcessCustomProperty(objComponent, tActiveDocument, "", "", "NEW")
+                RestoreStates(objCadApp, tActiveDocument)
             Catch ex As Exception
+                RestoreStates(objCadApp, tActiveDocument)
                 ' Each branch returns its own error code (99 for spur and splines, 98 for
                 ' sprocket, 97 for bevel), so the caller can tell which kind of part failed.
                 CreateToothEntitiesOnly = 99 ' for error during sketch creation process.
@@ -342,6 +344,7 @@ Partial Module CadRoutines
         Else
             ' The type checks run in order, and a type that matches none returns 3 without drawing
             ' anything.
+            RestoreStates(objCadApp, tActiveDocument)
             CreateToothEntitiesOnly = 3
             Exit Function
         End If
@@ -372,6 +375,7 @@ Partial Module CadRoutines
                     GetOpenSketch = Nothing
                 Else
                     GetOpenSketch = CType(objActivated, PlanarSketch)
+                    objCadPartRET = objCadDoc
                 End If
 
             Else
@@ -511,7 +515,7 @@ Partial Module CadRoutines
             Case "TOP"
                 GetPlaneObjectByName = tCompDef.WorkPlanes.Item(2)
             Case "RIGHT"
-                GetPlaneObjectByName = tCompDef.WorkPlanes.Item(1)
+                GetPlaneObjectByName = tCompDef.WorkPlanes.Item(3)
             Case "FRONT"
                 GetPlaneObjectByName = tCompDef.WorkPlanes.Item(1)
             Case Else
