@@ -246,6 +246,7 @@ Partial Module CadRoutines
                 yf = DimY
             Next I
             objSpline22 = objSketch.SketchSplines.Add(objPoints, SplineFitMethodEnum.kACADSplineFit)
+            ConstructionCI(objSpline22, Construction)
 
             If Default1.objOptions.Constrain_Involute_Sketch = True Then objSketch.GeometricConstraints.AddGround(objSpline22)
 
@@ -320,6 +321,7 @@ Partial Module CadRoutines
 
         End If
 
+        ConstructionCI(objSpline2a, Construction)
         CreateSplineCI = objSpline2a
 
     End Function
@@ -346,6 +348,8 @@ Partial Module CadRoutines
         ElseIf objEndPoint Is Nothing Then
             'Just created, get End points set
             objArc2 = objSketch.SketchArcs.AddByCenterStartEndPoint(objApp.TransientGeometry.CreatePoint2d(Xc * mUnits, Yc * mUnits), objStartPoint, objApp.TransientGeometry.CreatePoint2d(Xe * mUnits, Ye * mUnits), Dir)
+        ElseIf objStartPoint Is Nothing Then
+            objArc2 = objSketch.SketchArcs.AddByCenterStartEndPoint(objApp.TransientGeometry.CreatePoint2d(Xc * mUnits, Yc * mUnits), objApp.TransientGeometry.CreatePoint2d(Xs * mUnits, Ys * mUnits), objEndPoint, Dir)
         Else
             objArc2 = objSketch.SketchArcs.AddByCenterStartEndPoint(objApp.TransientGeometry.CreatePoint2d(Xc * mUnits, Yc * mUnits), objStartPoint, objEndPoint, Dir)
         End If
