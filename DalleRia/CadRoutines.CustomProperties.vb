@@ -83,7 +83,7 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString & "Face Width", "str", objSpurGear.Face_Width.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "mgFace Width", "str", obSpurGear2.Face_Width.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Diameter True Involute Form", "str", objSpurGear.Diameter_True_Involute_Form.ToString, 0, Action)
-            SetCustomInfo(objCadPart, PreString & "BlankOD", "str", objSpurGear2.Blank_OD_of_Internal_Gear.ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString & "BlankOD", "str", objSpurGear.Blank_OD_of_Internal_Gear.ToString, 0, Action)
             ' Only Custom_Coefficients stores the three coefficients, and only Free_Form stores
             ' the mate's tooth-form values. Other standards write neither group. Properties
             ' already in the part from an earlier write with a different standard are not removed
@@ -433,10 +433,10 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString & "Diametral Pitch", "str", objSplineExternal.Pitch_Diametral.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Diametral Pitch Stub", "str", objSplineExternal.Pitch_Diametral_Stub, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Pitch Circular", "str", objSplineExternal.Pitch_Circular.ToString, 0, Action)
-            ' Stored as "diametral/stub". Formatting and then applying Val strips trailing zeros.
+            ' Stored as "diametral/stub". Formatting and then applying CDbl strips trailing zeros.
             ' For example, 16 and 32 with strDecimals "0.000" become "16.000" and "32.000", then
             ' 16 and 32, giving "16/32".
-            SetCustomInfo(objCadPart, PreString & "Spline Pitch", "str", Val(Format(objSplineExternal.dblDiametralPitch, objSplineExternal.strDecimals)).ToString & "/" & Val(Format(objSplineExternal.dblStubPitch, objSplineExternal.strDecimals)).ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString & "Spline Pitch", "str", CDbl(Format(objSplineExternal.dblDiametralPitch, objSplineExternal.strDecimals)).ToString & "/" & CDbl(Format(objSplineExternal.dblStubPitch, objSplineExternal.strDecimals)).ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Module", "str", objSplineExternal.Modular.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Number of Teeth", "str", objSplineExternal.intNumberOfTeeth.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Pressure Angle", "str", objSplineExternal.Pressure_Angle.ToString, 0, Action)
@@ -514,7 +514,7 @@ Partial Module CadRoutines
             SetCustomInfo(objCadPart, PreString & "Pitch Circular", "str", objSplineInternal.Pitch_Circular.ToString, 0, Action)
             ' Same "diametral/stub" text as the external spline. For example, 12 and 24 with
             ' strDecimals "0.00" become "12/24".
-            SetCustomInfo(objCadPart, PreString & "Spline Pitch", "str", Val(Format(objSplineInternal.dblDiametralPitch, objSplineInternal.strDecimals)).ToString & "/" & Val(Format(objSplineInternal.dblStubPitch, objSplineInternal.strDecimals)).ToString, 0, Action)
+            SetCustomInfo(objCadPart, PreString & "Spline Pitch", "str", CDbl(Format(objSplineInternal.dblDiametralPitch, objSplineInternal.strDecimals)).ToString & "/" & CDbl(Format(objSplineInternal.dblStubPitch, objSplineInternal.strDecimals)).ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Module", "str", objSplineInternal.Modular.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Number of Teeth", "str", objSplineInternal.intNumberOfTeeth.ToString, 0, Action)
             SetCustomInfo(objCadPart, PreString & "Pressure Angle", "str", objSplineInternal.Pressure_Angle.ToString, 0, Action)
