@@ -120,9 +120,9 @@ Partial Module CadRoutines
                     ElseIf TypeOf (myObject) Is ArcByCSECI Then
                         myArc = CType(myObject, ArcByCSECI)
                         If myArc.Direction = 1 Then
-                            DrawDxfArcByCSE(-myArc.Xc, myArc.Yc, -myArc.Xs, myArc.Ys, -myArc.Xe, myArc.Ye, myArc.Layer, 0, myStreamWriter)
-                        Else
                             DrawDxfArcByCSE(-myArc.Xc, myArc.Yc, -myArc.Xe, myArc.Ye, -myArc.Xs, myArc.Ys, myArc.Layer, 0, myStreamWriter)
+                        Else
+                            DrawDxfArcByCSE(-myArc.Xc, myArc.Yc, -myArc.Xs, myArc.Ys, -myArc.Xe, myArc.Ye, myArc.Layer, 0, myStreamWriter)
                         End If
                     ElseIf TypeOf (myObject) Is CircleCI Then
                         myCircle = CType(myObject, CircleCI)
@@ -151,9 +151,9 @@ Partial Module CadRoutines
                     ElseIf TypeOf (myObject) Is ArcByCSECI Then
                         myArc = CType(myObject, ArcByCSECI)
                         If myArc.Direction = 1 Then
-                            DrawDxfArcByCSE(myArc.Xc, -myArc.Yc, myArc.Xs, -myArc.Ys, myArc.Xe, -myArc.Ye, myArc.Layer, 0, myStreamWriter)
-                        Else
                             DrawDxfArcByCSE(myArc.Xc, -myArc.Yc, myArc.Xe, -myArc.Ye, myArc.Xs, -myArc.Ys, myArc.Layer, 0, myStreamWriter)
+                        Else
+                            DrawDxfArcByCSE(myArc.Xc, -myArc.Yc, myArc.Xs, -myArc.Ys, myArc.Xe, -myArc.Ye, myArc.Layer, 0, myStreamWriter)
                         End If
                     ElseIf TypeOf (myObject) Is CircleCI Then
                         myCircle = CType(myObject, CircleCI)
@@ -285,6 +285,8 @@ Partial Module CadRoutines
             mySW.WriteLine("100")
         Else
             mySW.WriteLine("8")
+            mySW.WriteLine(Layer)
+            mySW.WriteLine("100")
         End If
         mySW.WriteLine("AcDbCircle")
         mySW.WriteLine("10")
