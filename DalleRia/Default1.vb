@@ -543,9 +543,10 @@ ErrorCase1:
             Exit Sub
         End If
 
-        ' An operator counts only when its first occurrence is neither the first nor the last
-        ' character, so a leading minus stays a sign: "-5" is read as a number.
-        If InStr(StringInOut, "-") > 1 And InStr(StringInOut, "-") < StringInOut.Length Then
+        ' An operator counts only when its first occurrence (for minus, its last) is neither the
+        ' first nor the last character, so a leading minus stays a sign: "-5" is read as a number.
+        ' After a leading minus, a minus right behind * or / is a sign too: "-5*-3" is 15.
+        If InStrRev(StringInOut, "-") > 1 And InStrRev(StringInOut, "-") < StringInOut.Length AndAlso (InStr(StringInOut, "-") > 1 Or InStr("*/", Mid(StringInOut, InStrRev(StringInOut, "-") - 1, 1)) = 0) Then
             SimpleMathAdd(StringInOut, ExtractedValue, Places, Length_Units, Pass, MathType.Minus)
             Exit Sub
         End If
@@ -948,7 +949,7 @@ ErrorCase1:
     ''' </summary>
     Public Sub SwitchPartScale(ByVal myObj As Object)
 
-        Dim sglMetricJumper As Single
+        Dim sglMetricJumper As Double
 
         If myObj.inch = 1 Then
 
