@@ -35,7 +35,7 @@ Partial Module DefaultGTX
 
         ' Only the third line is checked. A file without ProductType there skips conversion but is
         ' still fitted, and the function returns True.
-        If InStr(mySplit(2), "ProductType") Then
+        If mySplit.Length > 2 AndAlso InStr(mySplit(2), "ProductType") Then
             If InStr(mySplit(2), "Spur/Helical") Then
                 Dim myCollection As Collection
 
