@@ -168,9 +168,9 @@ Partial Module DefaultGTX
         Try
             ' FileMode.Create replaces any existing options file in full rather than merging with
             ' it.
-            Dim f2 As New FileStream(strOptionName, FileMode.Create)
-            sf.Serialize(f2, objOptions)
-            f2.Close()
+            Using f2 As New FileStream(strOptionName, FileMode.Create)
+                sf.Serialize(f2, objOptions)
+            End Using
 
         Catch ex As Exception
 
