@@ -38,7 +38,9 @@ Public Class NumericUpDownBoxKC
 
         Else ' regular rectangle
             If KCTools.MSX > Me.Left And KCTools.MSX < Me.Left + Me.Width And KCTools.MSY > Me.Top And KCTools.MSY < Me.Top + Me.Height And Not KCTools.Resizing Then
-                GFX.FillPolygon(New SolidBrush(objOptions.Style.Color_Mouse_Over), arrPoints)
+                Using objSB As New SolidBrush(objOptions.Style.Color_Mouse_Over)
+                    GFX.FillPolygon(objSB, arrPoints)
+                End Using
             Else
                 Using objLB As New Drawing2D.LinearGradientBrush(New System.Drawing.Point(0, Top), New System.Drawing.Point(0, Top + Height), Default1.objOptions.Style.Color_Textbox_Upper, Default1.objOptions.Style.Color_Textbox_Lower)
                     GFX.FillPolygon(objLB, arrPoints)
@@ -56,7 +58,7 @@ Public Class NumericUpDownBoxKC
                 Dim tRect As New Drawing.RectangleF(CSng(Left + 2), tTop, CSng(Width - 2), tHeight)
                 Using b As SolidBrush = New SolidBrush(objOptions.Style.Color_Font_Textbox)
                     ' The drawn text comes from strValue, so it follows blnUseSingleValue.
-                    GFX.DrawString(strValue, objFont, Brushes.Black, tRect, objSF)
+                    GFX.DrawString(strValue, objFont, b, tRect, objSF)
                 End Using
 
             End Using
