@@ -241,6 +241,7 @@ Partial Class SplineInternal
             ' other standard the stored nominal diameter is left unchanged.
             If Not blnLocked And Standard = InternationalStandard.SAE Then
                 Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
+                If Not blnValid Then Exit Property
                 ' Only 4, 6, 10 and 16 teeth have a size list. For any other tooth count the
                 ' stored value is not touched.
                 Select Case intNumberOfTeeth
@@ -328,8 +329,8 @@ Partial Class SplineInternal
             Return strResult
         End Get
         Set(value As String)
-            ' JIS B 1603 has no branch of its own here, so it goes through the general
-            ' Tolerance_Class check rather than Tolerance_Class_JIS.
+            ' JIS B 1603 is checked against Tolerance_Class_JIS, and every other standard
+            ' except DIN 5480 against the general Tolerance_Class.
             If Not blnLocked Then
                 If Standard = InternationalStandard.DIN_5480 Then
                     If Deviation = enmTolerance_Position.No_Class Then
@@ -345,7 +346,7 @@ Partial Class SplineInternal
                     Else
                         MessageBox.Show("This is read only unless the Tolerance Position is set to 'No Class'.", "DalleRia")
                     End If
-                ElseIf Tolerance_Class = enumTolerance_Class.No_Class Then
+                ElseIf If(Standard = InternationalStandard.JIS_B_1603, Tolerance_Class_JIS = enumTolerance_ClassJIS.No_Class, Tolerance_Class = enumTolerance_Class.No_Class) Then
                     Dim dblValue As Double
                     Dim blnValid As Boolean
                     Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
@@ -372,8 +373,8 @@ Partial Class SplineInternal
             Return strResult
         End Get
         Set(value As String)
-            ' JIS B 1603 has no branch of its own here, so it goes through the general
-            ' Tolerance_Class check.
+            ' JIS B 1603 is checked against Tolerance_Class_JIS, and every other standard
+            ' except DIN 5480 against the general Tolerance_Class.
             If Not blnLocked Then
                 If Standard = InternationalStandard.DIN_5480 Then
                     If Deviation = enmTolerance_Position.No_Class Then
@@ -390,7 +391,7 @@ Partial Class SplineInternal
                     Else
                         MessageBox.Show("This is read only unless the Tolerance Position is set to 'No Class'.", "DalleRia")
                     End If
-                ElseIf Tolerance_Class = enumTolerance_Class.No_Class Then
+                ElseIf If(Standard = InternationalStandard.JIS_B_1603, Tolerance_Class_JIS = enumTolerance_ClassJIS.No_Class, Tolerance_Class = enumTolerance_Class.No_Class) Then
                     Dim dblValue As Double
                     Dim blnValid As Boolean
                     Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
