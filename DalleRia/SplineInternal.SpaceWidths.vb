@@ -255,6 +255,8 @@ Partial Public Class SplineInternal
                         Select Case Standard
                             Case 0
                                 dblFilletCoef = dblDiametralPitch * (Value / Inch)
+                            Case InternationalStandard.ANSI_Module_B92_2M_1980_R1989
+                                dblFilletCoef = (Value * (25.4 / Inch)) / dblModule
                             Case Else
                                 dblFilletCoef = Value / dblModule
                         End Select
@@ -533,7 +535,7 @@ Partial Public Class SplineInternal
                         ' Profile shift narrows the space by 2 x m tan(alpha). Example: x = 0.1, m
                         ' = 2 and 30 degrees give -0.2309.
                         Dim dblBasicSpaceWidth As Double = (-2 * dblAddModCoef * dblModule * Math.Tan(dblPressureAngle * (Math.PI / 180)))
-                        m_dblMaxActualSpaceWidth = dblSpaceWidthBasic + (dblTotalSplineTolerance * Inch) / 25.4 + (dblBasicSpaceWidth)
+                        m_dblMaxActualSpaceWidth = dblSpaceWidthBasic + (dblTotalSplineTolerance * Inch) / 25.4 + (dblBasicSpaceWidth * Inch) / 25.4
                     End If
                 Case InternationalStandard.DIN_5480
                     If Deviation <> enmTolerance_Position.No_Class Then
@@ -547,9 +549,8 @@ Partial Public Class SplineInternal
                     If Deviation <> enmTolerance_Position.No_Class Then
                         Dim dblTE As Double = Formulas.GetDimensionalTolerance_TE_mm(dblDINReferenceDiameter, dblModule, Tolerance_Grade)
                         Dim dblAee As Double = dblDINAee
-                        ' Depends on dblMinActualSpaceWidth, which for DIN does not read this
-                        ' property, so the two getters do not recurse.
-                        m_dblMaxActualSpaceWidth = dblMinActualSpaceWidth + dblAee
+                        ' Uses the tabulated DIN_5482 basic width plus Aee.
+                        m_dblMaxActualSpaceWidth = dblDinBasicSpaceWidth + dblAee
                     End If
                 Case InternationalStandard.JIS_B_1603
                     If Tolerance_Class_JIS <> enumTolerance_ClassJIS.No_Class Then
@@ -623,15 +624,14 @@ Partial Public Class SplineInternal
                 Case InternationalStandard.SAE
                     If Tolerance_Class <> enumTolerance_Class.No_Class Then
                         If intNumberOfTeeth = 16 Then
-                            ' Reads the cached field instead of the dblMaxActualSpaceWidth
-                            ' property, so the result is current only after dblMaxActualSpaceWidth
-                            ' has been read for the present inputs. SAE removes 0.003 for 16 teeth
+                            ' Reads the dblMaxActualSpaceWidth property, so the result follows
+                            ' the present inputs. SAE removes 0.003 for 16 teeth
                             ' or a nominal diameter of 2 or more, and 0.002 otherwise.
-                            m_dblMinActualSpaceWidth = (m_dblMaxActualSpaceWidth - 0.003)
+                            m_dblMinActualSpaceWidth = (dblMaxActualSpaceWidth - 0.003)
                         ElseIf dblDiameterNominalSAE >= 2 Then
-                            m_dblMinActualSpaceWidth = (m_dblMaxActualSpaceWidth - 0.003)
+                            m_dblMinActualSpaceWidth = (dblMaxActualSpaceWidth - 0.003)
                         Else
-                            m_dblMinActualSpaceWidth = (m_dblMaxActualSpaceWidth - 0.002)
+                            m_dblMinActualSpaceWidth = (dblMaxActualSpaceWidth - 0.002)
                         End If
                     End If
             End Select
