@@ -598,8 +598,8 @@ Partial Public Class SplineInternal
                     Case Is <= 30.01
                         Select Case intFit
                             Case FitType.Flat_Root_Side_Fit
-                                ' This value is in inches. Rounding and the Inch scaling below
-                                ' apply only when the angle is exactly 30, 37.5 or 45. For
+                                ' This value is in inches. Rounding below applies only when
+                                ' the angle is exactly 30, 37.5 or 45. For
                                 ' example, 20 teeth at pitch 10 with no clearance gives 21 / 10 =
                                 ' 2.1.
                                 dblFormDia = ((intNumberOfTeeth + 1) / dblDiametralPitch + ((dblFormClearance / Inch) * 2))
@@ -634,6 +634,8 @@ Partial Public Class SplineInternal
                     Else
                         dblFormDia *= Inch
                     End If
+                Else
+                    dblFormDia *= Inch
                 End If
             ElseIf Standard = InternationalStandard.ANSI_Module_B92_2M_1980_R1989 Then
                 Dim dbl As Double = dblPressureAngle
