@@ -319,14 +319,14 @@ Partial Public Class SplineInternal
     End Property
 
     ''' <summary>
-    ''' The bands break at exactly 30 and 37.5 degrees. In the first band, an intFit outside 0 to 2
+    ''' The bands break at 30.01 and 37.51 degrees. In the first band, an intFit outside 0 to 2
     ''' leaves the tolerance at 0.
     ''' </summary>
     Protected Function GetInternalMinorDiaTolerance(Pitch As Double, PitchDia As Double) As Double
 
         Dim dblTol As Double
         Select Case dblPressureAngle
-            Case <= 30
+            Case <= 30.01
                 Select Case intFit
                     Case 0
                         dblTol = GetFilletRSFitTol(Pitch)
@@ -336,7 +336,7 @@ Partial Public Class SplineInternal
                         dblTol = GetInternalMajorDiaFitMinorDiaTol(Pitch)
                 End Select
 
-            Case <= 37.5
+            Case <= 37.51
                 dblTol = GetFilletRSFitTol(Pitch)
             Case Else
                 dblTol = GetFilletRSFitTol45Degree(Pitch)
@@ -686,12 +686,12 @@ Partial Public Class SplineInternal
             Select Case Standard
                 Case InternationalStandard.ANSI_B92_1_1996
                     If Tolerance_Class <> enumTolerance_Class.No_Class Then
-                        ' The pressure angle cases test exact equality. Angles other than 30, 37.5
+                        ' The pressure angle cases allow 0.01 degree of error. Angles other than 30, 37.5
                         ' and 45, and intFit values outside 0 to 2, keep the previously stored
                         ' value.
                         Dim MA = GetMachineAndVariationAllowance(5, dblDiametralPitch, intNumberOfTeeth, dblPressureAngle)
                         Select Case dblPressureAngle
-                            Case = 30
+                            Case 29.99 To 30.01
                                 Select Case intFit
                                     Case 0
                                         m_dblMajorDiameterMax = (intNumberOfTeeth + 1.9) / dblDiametralPitch * Inch + MA
@@ -706,9 +706,9 @@ Partial Public Class SplineInternal
                                         m_dblMajorDiameterMax = (intNumberOfTeeth + 1) / dblDiametralPitch * Inch + OP
                                 End Select
 
-                            Case = 37.5
+                            Case 37.49 To 37.51
                                 m_dblMajorDiameterMax = (intNumberOfTeeth + 1.7) / dblDiametralPitch * Inch + MA
-                            Case = 45
+                            Case 44.99 To 45.01
                                 m_dblMajorDiameterMax = (intNumberOfTeeth + 1.5) / dblDiametralPitch * Inch + MA
                         End Select
                     End If
