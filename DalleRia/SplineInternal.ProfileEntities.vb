@@ -280,7 +280,7 @@ Partial Public Class SplineInternal : Inherits SplineInherit
     Public Sub GetGageDimensionsINT(ByRef A As Double, ByRef B As Double, ByRef M As Double, ByRef W As Double)
 
         Select Case dblMajorDiameterMax
-            Case Is < 1.5
+            Case Is < 1.5 * Inch
                 A = 0
                 B = 0.1875 * Inch
                 If Spline_Gages_INT = CADCreatingGoNoGo.Go_Composite_Plug_Gage Then
@@ -909,7 +909,7 @@ Partial Public Class SplineInternal : Inherits SplineInherit
             PartCADGoNoGo.Keyway.SketchCI.Plane = PartFeaturesALL.PlanesCI.Front
             PartCADGoNoGo.Keyway.IsCut = True
             ' Both relief kinds share the one Keyway feature. Only the names differ by gage kind.
-            If Spline_Gages_INT = CADCreatingGoNoGo.Go_Composite_Plug_Gage Then
+            If Spline_Gages_INT = CADCreatingGoNoGo.NotGo_Sector_Plug_Gage Then
                 PartCADGoNoGo.Keyway.SketchCI.SketchName = "SectorReliefSketch"
                 PartCADGoNoGo.Keyway.Name = "SectorRelief"
             Else
