@@ -71,11 +71,11 @@ Partial Public Class SplineInternal
   Public Sub SwitchUnits(Value As ciUnits)
     'for switching the units of an object after translating any Input strings using length units
     If Not Value = Me.Units Then Exit Sub
-    Dim intInch As Single
-    ' When Inch is 1, lengths are multiplied by 0.03937008, so 25.4 becomes about 1.0. Otherwise
+    Dim intInch As Double
+    ' When Inch is 1, lengths are divided by 25.4, so 25.4 becomes 1.0. Otherwise
     ' they are multiplied by 25.4.
     If Inch = 1 Then 'SwitchtoMetric
-      intInch = 0.03937008
+      intInch = 1 / 25.4
     Else 'SwitchtoImperial
       intInch = 25.4
     End If
@@ -382,7 +382,7 @@ Partial Public Class SplineInternal
       If Standard = InternationalStandard.SAE Then
         Return "n/a"
       Else
-        Return Format(m_dblDiametralPitch, strDecimals & "00")
+        Return Format(Me.dblDiametralPitch, strDecimals & "00")
       End If
     End Get
     Set(ByVal Value As String)
@@ -416,6 +416,7 @@ Partial Public Class SplineInternal
       End If
     End Get
     Set(ByVal Value As String)
+      If blnLocked Then Exit Property
       Dim dblTemp As Double, blnOK As Boolean
       Try
         Default1.ExtractSimpleValue(Value, dblTemp, 4, blnOK)
