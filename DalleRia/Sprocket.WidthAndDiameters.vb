@@ -426,6 +426,8 @@ Partial Public Class Sprocket
 
                 If bTemp > 0 Then
                     bTemp = Math.Sqrt(bTemp)
+                Else
+                    bTemp = 0#
                 End If
 
                 If bSprocketDoublePitch = False Then
