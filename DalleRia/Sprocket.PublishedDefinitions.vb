@@ -380,7 +380,8 @@ Partial Public Class Sprocket
                    , ChainNumber.Non_standard_520 _
                    , ChainNumber.Non_standard_525 _
                    , ChainNumber.Non_standard_530 _
-                   , ChainNumber.Non_standard_630
+                   , ChainNumber.Non_standard_630 _
+                   , ChainNumber.Special_geometry_ASA
                     'User must enter a value for his/her own non standardized chain
                     'There is no need to assign a default value
 #End Region
