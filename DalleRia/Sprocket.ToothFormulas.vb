@@ -669,11 +669,11 @@ Partial Public Class Sprocket
     Public ReadOnly Property F As Double
         Get
             If Me.Chain_Number = ChainNumber.ANSI_41__ISO_085_Chain Then
-                Return (0.312 * Inch) * (0.8 * Cos((18 - 56 / Me.intNumberofTeeth) * (PI / 180)) + 1.4 * Cos((17 - 64 / Me.intNumberofTeeth) * (PI / 180)) - 1.3025) - 0.0015
+                Return (0.312 * Inch) * (0.8 * Cos((18 - 56 / Me.intNumberofTeeth) * (PI / 180)) + 1.4 * Cos((17 - 64 / Me.intNumberofTeeth) * (PI / 180)) - 1.3025) - 0.0015 * Inch
             Else
                 ' F combines the cosines of b and (17 − 64 / N) degrees and then subtracts the
                 ' same 1.3025 factor used in E.
-                Return (Me.dblRollerDiameter * (0.8 * Cos((18 - 56 / Me.intNumberofTeeth) * (PI / 180)) + 1.4 * Cos((17 - 64 / Me.intNumberofTeeth) * (PI / 180)) - 1.3025) - 0.0015)
+                Return (Me.dblRollerDiameter * (0.8 * Cos((18 - 56 / Me.intNumberofTeeth) * (PI / 180)) + 1.4 * Cos((17 - 64 / Me.intNumberofTeeth) * (PI / 180)) - 1.3025) - 0.0015 * Inch)
             End If
 
         End Get
