@@ -79,7 +79,7 @@ Partial Public Class Sprocket
         Dim dblBore As Double
         Dim sngInch As Single = s.Inch
         Dim dblY As Double = -myAP.dblY
-        For intCtr = 0 To s.Number_of_Strands - 1
+        For intCtr = 0 To s.intNumberOfStrands - 1
             ' Axial start of this strand relative to the first: with pitch(intSeries) = 10, strand
             ' 2 starts 20 further along Z.
             MissingCuts = s.pitch(s.intSeries) * intCtr
@@ -134,8 +134,9 @@ Partial Public Class Sprocket
         ' The centre line overshoots each side by 25%: dividing by 0.8 turns a half width of 20
         ' into 25.
         DrawRoutines.DrawLine3dRev2(G, myPenH, 0, 0, -sngHubWidth / 0.8, 0, 0, sngHubWidth / 0.8, 0, 0, myAP.dblX, -myAP.dblY, myAP.dblZ, sngEW, sngNS, 0, Scale / sngInch, 1)
-        ' Only myPenH is created and disposed here. myPen belongs to the caller.
+        ' Only myPenH and myPenC are created and disposed here. myPen belongs to the caller.
         myPenH.Dispose()
+        myPenC.Dispose()
     End Sub
     Private Sub DrawToothCutDIN(g As Graphics, S As Sprocket, myPen As Pen, sngEW As Single, sngNS As Single, x As Single, y As Single, z As Single, Rotation As Single, Scale As Single)
         Dim sngA As Single
@@ -284,6 +285,7 @@ Partial Public Class Sprocket
         ' to follow the loop.
         s.dblSprocketThickness = (sngHubWidth + MissingCuts)
         s.dblCutDepth = s.dblSprocketThickness
+        myPenC.Dispose()
 
         DrawRoutines.DrawLine3dRev2(G, myPenH, 0, 0, -sngHubWidth / 0.8, 0, 0, sngHubWidth / 0.8, 0, 0, myAP.dblX, -myAP.dblY, myAP.dblZ, sngEW, sngNS, 0, Scale / sngInch, 1)
         myPenH.Dispose()
@@ -353,6 +355,7 @@ Partial Public Class Sprocket
         ' Same rule as the ANSI view: the last strand's offset plus half the width.
         s.dblSprocketThickness = (sngHubWidth + MissingCuts)
         s.dblCutDepth = s.dblSprocketThickness
+        myPenC.Dispose()
 
         DrawRoutines.DrawLine3dRev2(G, myPenH, 0, 0, -sngHubWidth / 0.8, 0, 0, sngHubWidth / 0.8, 0, 0, myAP.dblX, -myAP.dblY, myAP.dblZ, sngEW, sngNS, 0, Scale, 1)
         myPenH.Dispose()
@@ -427,6 +430,7 @@ Partial Public Class Sprocket
 
         DrawRoutines.DrawLine3dRev2(G, myPenH, 0, 0, -sngHubWidth / 0.8, 0, 0, sngHubWidth / 0.8, 0, 0, myAP.dblX, -myAP.dblY, myAP.dblZ, sngEW, sngNS, 0, Scale, 1)
         myPenH.Dispose()
+        myPenC.Dispose()
     End Sub
     ''' <summary>
     ''' Single-body view with no strand loop. The hub is drawn at MHD between its faces, and the
@@ -457,6 +461,7 @@ Partial Public Class Sprocket
         ' Thickness here is just the half width, whatever the strand count.
         s.dblSprocketThickness = (sngHubWidth)
         s.dblCutDepth = s.dblSprocketThickness
+        myPenC.Dispose()
 
         DrawRoutines.DrawLine3dRev2(G, myPenH, 0, 0, -sngHubWidth / 0.8, 0, 0, sngHubWidth / 0.8, 0, 0, myAP.dblX, -myAP.dblY, myAP.dblZ, sngEW, sngNS, 0, Scale, 1)
         myPenH.Dispose()
