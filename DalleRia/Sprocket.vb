@@ -430,14 +430,14 @@ Partial Public Class Sprocket
         ' Scaling happens only when Value matches the stored units, so a call with any other value
         ' does nothing.
         If Value = Units Then
-            Dim sngFactor As Single
+            Dim sngFactor As Double
             If Inch = 1 Then
                 ' Inch = 1 means the part is now in inches, so millimetre values are divided by
                 ' 25.4. For example, a 25.4 mm bore becomes 1.0. Otherwise inches are multiplied
                 ' by 25.4.
-                sngFactor = 0.03937008F
+                sngFactor = 1.0 / 25.4
             Else
-                sngFactor = 25.4F
+                sngFactor = 25.4
             End If
             dblBore(Me) = dblBore(Me) * sngFactor
             dblBoreChamfer = dblBoreChamfer * sngFactor
