@@ -46,7 +46,9 @@ Public Class TextBoxKC
                 If KCTools.MSX > Me.Left And KCTools.MSX < Me.Left + Me.Width And KCTools.MSY > Me.Top And KCTools.MSY < Me.Top + Me.Height And Not KCTools.Resizing Then
 
 
-                    GFX.FillPolygon(New SolidBrush(objOptions.Style.Color_Mouse_Over), arrPoints)
+                    Using objHover As New SolidBrush(objOptions.Style.Color_Mouse_Over)
+                        GFX.FillPolygon(objHover, arrPoints)
+                    End Using
                 Else
 
                     ' While colAssyPositions is empty, an editable box gets no fill at all and
@@ -63,10 +65,14 @@ Public Class TextBoxKC
         Else
 
             If KCTools.MSX > Me.Left And KCTools.MSX < Me.Left + Me.Width And KCTools.MSY > Me.Top And KCTools.MSY < Me.Top + Me.Height And Not KCTools.Resizing Then ' color change when mouse is over the polygon
-                GFX.FillPolygon(New SolidBrush(objOptions.Style.Color_Mouse_Over), arrPoints)
+                Using objHover As New SolidBrush(objOptions.Style.Color_Mouse_Over)
+                    GFX.FillPolygon(objHover, arrPoints)
+                End Using
             Else
 
-                GFX.FillPolygon(New SolidBrush(BackColor), arrPoints)
+                Using objBack As New SolidBrush(BackColor)
+                    GFX.FillPolygon(objBack, arrPoints)
+                End Using
 
             End If
         End If
