@@ -37,7 +37,7 @@ Partial Class frmCadEditModelsGTX
                 Next
                 cboSplineINTTolClassOrGradeRevised.Text = mySplineINT.Tolerance_Class.ToString
                 cboSplineINTTolFitOrDeviationRevised.Items.Add("H")
-                cboSplineINTTolFitOrDeviationRevised.SelectedText = "H"
+                cboSplineINTTolFitOrDeviationRevised.Text = "H"
                 cboSplineINTTolFitOrDeviationRevised.Enabled = False
                 lblINTFitClass_Deviation.Text = "Fit Class"
                 lblINTTolClass_TolGrade.Text = "Tolerance Class"
@@ -68,7 +68,7 @@ Partial Class frmCadEditModelsGTX
                 ' one of them.
                 cboSplineINTTolClassOrGradeRevised.SelectedItem = mySplineINT.Tolerance_Class_JIS
                 cboSplineINTTolFitOrDeviationRevised.Items.Add("H")
-                cboSplineINTTolFitOrDeviationRevised.SelectedText = "H"
+                cboSplineINTTolFitOrDeviationRevised.Text = "H"
                 cboSplineINTTolFitOrDeviationRevised.Enabled = False
                 lblINTFitClass_Deviation.Text = "Fit Class"
                 lblINTTolClass_TolGrade.Text = "Tolerance Class"
