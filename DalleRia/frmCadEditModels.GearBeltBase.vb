@@ -61,9 +61,9 @@ Partial Public Class frmCadEditModels
         Dim intCad_ArcCount As Int16 = objSketch.SketchArcs.Count
         Dim intCad_Arcs As Int16 = objSketch.SketchArcs.Count
         Dim intCad_CircleCount As Int16 = objSketch.SketchCircles.Count
-        ' Arcs are included here as well as in intCad_Arcs, so any arc, circle or spline in the
-        ' sketch sends it straight to the redraw.
-        Dim intCad_Entities As Int16 = objSketch.SketchCircles.Count + objSketch.SketchArcs.Count + objSketch.SketchSplines.Count
+        ' Arcs are counted only in intCad_Arcs, so any circle or spline in the sketch sends it
+        ' straight to the redraw.
+        Dim intCad_Entities As Int16 = objSketch.SketchCircles.Count + objSketch.SketchSplines.Count
 
         Dim blnWarning As Boolean = False
 
