@@ -50,8 +50,8 @@ Partial Public Class frmCadEditModels
 
     Dim intLineCount As Short = oSketch.SketchLines.Count
     Dim intArcCount As Short = oSketch.SketchArcs.Count
-    ' Arcs are added into the circle count, so an arc alone makes this count non-zero.
-    Dim intCircleCount As Short = oSketch.SketchCircles.Count + oSketch.SketchArcs.Count
+    ' Only full circles are counted here; arcs are counted separately.
+    Dim intCircleCount As Short = oSketch.SketchCircles.Count
     Dim intSplineCount As Short = oSketch.SketchSplines.Count + oSketch.SketchArcs.Count
 
     Dim oDimensionConstraint As DimensionConstraint = Nothing
@@ -61,7 +61,7 @@ Partial Public Class frmCadEditModels
 
     If objPartCADI.intNumberOfStrands = 1 Then
       '-----------  Single strand -----------------------------
-      If intCircleCount = 0 Then  'no circles or arcs
+      If intCircleCount = 0 Then  'no circles
         If (intLineCount = 6) And (intArcCount = 0) Then
 
           '--1--line-------------------
@@ -170,7 +170,7 @@ Partial Public Class frmCadEditModels
     Else
       '-----------  Multiple strand (Can not be determined) -----------------------------
       'This method assumes that the sprocket teeth meet with a single line (chain line point)
-      If intCircleCount = 0 Then  'no circles or arcs
+      If intCircleCount = 0 Then  'no circles
         '--1--line-------------------
         If (intLineCount - 2 = (objPartCADI.intNumberOfStrands * 6)) And (intArcCount = 0) Then
 
