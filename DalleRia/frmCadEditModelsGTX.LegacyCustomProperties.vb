@@ -25,9 +25,9 @@ Partial Public Class frmCadEditModelsGTX
             objCadEditPart.CustomInfo("GearBaseSketchName") = "Gear-BaseSketch"
             objCadEditPart.CustomInfo("PitchData") = mySpurRevising.Pitch_Diametral
             objCadEditPart.CustomInfo("ToothProportions") = mySpurRevising.Gear_Standard
-            ' Both sides of the slash come from intTeethToPattern. For 24 teeth to pattern the
-            ' text reads "Tooth Pattern, 24/24".
-            objCadEditPart.CustomInfo("ToothPattern") = "Tooth Pattern, " & mySpurRevising.intTeethToPattern.ToString & "/" & mySpurRevising.intTeethToPattern.ToString
+            ' The left side of the slash comes from intTeethToPattern and the right side from
+            ' intNumberOfTeeth. For 6 of 24 teeth to pattern the text reads "Tooth Pattern, 6/24".
+            objCadEditPart.CustomInfo("ToothPattern") = "Tooth Pattern, " & mySpurRevising.intTeethToPattern.ToString & "/" & mySpurRevising.intNumberOfTeeth.ToString
             objCadEditPart.CustomInfo("GearFaceWidth") = (mySpurRevising.Face_Width)
             objCadEditPart.CustomInfo("InternalOD") = mySpurRevising.Blank_OD_of_Internal_Gear
             ' Only an exact "Gear" result writes the gear key. Any other value, including an empty
