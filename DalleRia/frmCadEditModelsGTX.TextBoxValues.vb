@@ -50,7 +50,7 @@ Partial Public Class frmCadEditModelsGTX
       Me.txtCoefficientAddendum.Text = .Coefficient_Addendum
       Me.txtCoefficientClearance.Text = .Coefficient_Clearance
       Me.txtCoefficientFillet.Text = .Coefficient_Fillet
-      Me.txtANSIToleranceCode.Text = .AGMA_Class.ToString
+      Me.txtANSIToleranceCode.Text = .Code_Tooth_Thickness.ToString
       Me.txtDINAllowanceSeries.Text = .intDINAllowanceSeries.ToString
       Me.txtDINToleranceSeries.Text = .strDINToleranceSeries
       Me.txtISOPitches.Text = .Number_of_Successive_Pitches
@@ -239,7 +239,6 @@ Partial Public Class frmCadEditModelsGTX
       End If
       Me.txtSpurCrowningDropRevised.Text = .Crowning_Drop
       Me.cboSpurCrowningTypeRevised.Text = .Crowning_Type.ToString
-      Me.txtSpurBlankOD.Text = .Blank_OD_of_Internal_Gear
       Me.txtToppingAdjustmentRevised.Text = .Topping_Adjustment
       Me.txtTopLandRevised.Text = .Tooth_Thickness_at_Major_Diameter
       Me.txtToothTipRadiusRevised.Text = .Tooth_Tip_Radius
