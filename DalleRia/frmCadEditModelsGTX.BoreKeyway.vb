@@ -18,7 +18,7 @@ Partial Public Class frmCadEditModelsGTX
         End If
 
         '---We can wind up here if parasolid based on retained Worm companion pre v2020 of a RHOB
-        If objPartCI.PartCAD(Nothing, False).TaperBoreRevolve.SketchCI.Entities IsNot Nothing Then
+        If objPartCI.PartCAD(Nothing, False).TaperBoreRevolve.SketchCI.Entities Is Nothing Then
             strMsg = ""
             Return strMsg
         End If
@@ -225,7 +225,7 @@ Partial Public Class frmCadEditModelsGTX
         Else
             ' Legacy parts use fixed feature names built on "SplineINT" and an empty tooth profile
             ' name, not strName.
-            strMsg = UpdateSplineINTBase(mySplineINT, "SketchRevolve" & strName)
+            strMsg = UpdateSplineINTBase(mySplineINT, "SketchRevolveSplineINT")
 
             '---not revolve sketch, look for tooth sketch for all other updates needed
             If strMsg = "" Then
