@@ -165,7 +165,13 @@ Partial Public Class frmCadEditModelsGTX
         Dim pdoc As PartComponentDefinition = CType(objCadEditPart, PartDocument).ComponentDefinition
         ' The function returns the text "False" or "True" rather than an error message, unlike the
         ' other update functions.
-        If pdoc.WorkPlanes.Item(strPlaneName) Is Nothing Then
+        Dim oPlane As WorkPlane = Nothing
+        Try
+            oPlane = pdoc.WorkPlanes.Item(strPlaneName)
+        Catch ex As Exception
+            Return CStr(False)
+        End Try
+        If oPlane Is Nothing Then
             Return CStr(False)
         Else
             Dim pwf As WorkPoints = pdoc.WorkPoints
@@ -194,25 +200,31 @@ Partial Public Class frmCadEditModelsGTX
             mySplineEXT.strName = strName
             strError = UpdateSplineExternalBase(mySplineEXT, "SketchRevolve" & strName)
             ' The tooth sketch is updated only when the base sketch update returned no message.
-            ' The extrusion, pattern and auxiliary updates run either way, and each one replaces
-            ' strError.
+            ' The extrusion, pattern and auxiliary updates run either way, and each message is
+            ' appended to strError.
             If strError = "" Then
                 strError = UpdateSplineToothSketch(mySplineEXT, "SketchTooth" & strName, True)
             End If
-            strError = UpdateSplineToothExtrusion(mySplineEXT, "ToothExtrudeCut" & strName)
-            strError = UpdatePatternALL(mySplineEXT, strName)
-            strError = UpdateAllAuxiliarySketch(mySplineEXT, strName)
+            strError = AppendError(strError, UpdateSplineToothExtrusion(mySplineEXT, "ToothExtrudeCut" & strName))
+            strError = AppendError(strError, UpdatePatternALL(mySplineEXT, strName))
+            strError = AppendError(strError, UpdateAllAuxiliarySketch(mySplineEXT, strName))
         Else
-            strError = UpdateSplineExternalBase(mySplineEXT, "SketchRevolve" & strName)
+            strError = UpdateSplineExternalBase(mySplineEXT, "SketchRevolveSplineEXT")
             If strError = "" Then
                 Dim strToothSketchName As String = ""
                 strError = UpdateSplineToothSketch(mySplineEXT, strToothSketchName, True)
             End If
-            strError = UpdateSplineToothExtrusion(mySplineEXT, "ToothExtrudeCutSplineEXT")
-            strError = UpdatePatternALL(mySplineEXT, "SplineEXT")
-            strError = UpdateAllAuxiliarySketch(mySplineEXT, "SplineEXT")
+            strError = AppendError(strError, UpdateSplineToothExtrusion(mySplineEXT, "ToothExtrudeCutSplineEXT"))
+            strError = AppendError(strError, UpdatePatternALL(mySplineEXT, "SplineEXT"))
+            strError = AppendError(strError, UpdateAllAuxiliarySketch(mySplineEXT, "SplineEXT"))
         End If
         Return strError
+    End Function
+
+    Private Function AppendError(ByVal strError As String, ByVal strNext As String) As String
+        If strNext = "" Then Return strError
+        If strError = "" Then Return strNext
+        Return strError & "  " & strNext
     End Function
 
     Function UpdateSplineExternalBase(ByVal objPartCI As Object, ByVal strSketchName As String) As String
@@ -227,8 +239,8 @@ Partial Public Class frmCadEditModelsGTX
     End Function
 
     ''' <summary>
-    ''' Sets the tooth cut extrusion to the face width. It returns a message only when the named
-    ''' extrusion cannot be found.
+    ''' Sets the tooth cut extrusion to the face width. It returns a message when the named
+    ''' extrusion cannot be found or its extent cannot be set.
     ''' </summary>
     Function UpdateSplineToothExtrusion(ByVal objPartCI As Object, ByVal strSketchName As String) As String
         Dim strError As String
@@ -247,15 +259,15 @@ Partial Public Class frmCadEditModelsGTX
             strError = "Could not locate " & strSketchName
             Return strError
         Else
-            ' A failure to set the extent is caught here, and the function still returns an empty
-            ' string.
+            ' A failure to set the extent is caught here and returned as a message.
             Try
                 ' width is half the face width, so width * conv * 2 is the full face width in
                 ' centimeters, spread evenly about the sketch plane by the symmetric extent. A 0.8
                 ' in face width gives 2.032, or 1.016 on each side.
                 oExtrusionFeature.SetDistanceExtent(width * conv * 2, PartFeatureExtentDirectionEnum.kSymmetricExtentDirection)
             Catch ex As Exception
-
+                strError = "Could not set the extent of " & strSketchName
+                Return strError
             End Try
             oExtrusionFeature = Nothing
 

@@ -208,8 +208,8 @@ Partial Public Class frmCadEditModelsGTX
 
         If blnLegacy = False Then
             mySplineINT.strName = strName
-            ' The tooth sketch is updated only when the base update returned "". Each later call
-            ' overwrites strMsg, so only the last step's message is returned.
+            ' The tooth sketch is updated only when the base update returned "". Each later
+            ' message is appended to strMsg.
             strMsg = UpdateSplineINTBase(mySplineINT, "SketchRevolve" & strName)
 
             '---no revolve sketch, look for tooth sketch for all other updates needed
@@ -217,11 +217,11 @@ Partial Public Class frmCadEditModelsGTX
                 strMsg = UpdateSplineToothSketch(mySplineINT, "SketchTooth" & strName, False)
             End If
 
-            strMsg = UpdateSplineToothExtrusion(mySplineINT, "ToothExtrudeCut" & strName)
+            strMsg = AppendError(strMsg, UpdateSplineToothExtrusion(mySplineINT, "ToothExtrudeCut" & strName))
 
-            strMsg = UpdatePatternALL(mySplineINT, strName)
+            strMsg = AppendError(strMsg, UpdatePatternALL(mySplineINT, strName))
 
-            strMsg = UpdateAllAuxiliarySketch(mySplineINT, strName)
+            strMsg = AppendError(strMsg, UpdateAllAuxiliarySketch(mySplineINT, strName))
         Else
             ' Legacy parts use fixed feature names built on "SplineINT" and an empty tooth profile
             ' name, not strName.
@@ -233,11 +233,11 @@ Partial Public Class frmCadEditModelsGTX
                 strMsg = UpdateSplineToothSketch(mySplineINT, strProfile, True)
             End If
 
-            strMsg = UpdateSplineToothExtrusion(mySplineINT, "ToothExtrudeCutSplineINT")
+            strMsg = AppendError(strMsg, UpdateSplineToothExtrusion(mySplineINT, "ToothExtrudeCutSplineINT"))
 
-            strMsg = UpdatePatternALL(mySplineINT, "SplineINT")
+            strMsg = AppendError(strMsg, UpdatePatternALL(mySplineINT, "SplineINT"))
 
-            strMsg = UpdateAllAuxiliarySketch(mySplineINT, "SplineINT")
+            strMsg = AppendError(strMsg, UpdateAllAuxiliarySketch(mySplineINT, "SplineINT"))
         End If
 
         Return strMsg
