@@ -248,6 +248,7 @@ Partial Public Class frmCadEditModelsGTX
         ElseIf mySplineINT.Standard = SplineInherit.InternationalStandard.JIS_B_1603 Then
         ElseIf mySplineINT.Standard = SplineInherit.InternationalStandard.X_None Then
         End If
+        UpdateTextBoxesRevised()
     End Sub
 
     Private Sub txtSplineINTLengthRevised_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSplineINTLengthRevised.KeyPress
