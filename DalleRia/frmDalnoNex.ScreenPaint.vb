@@ -447,6 +447,7 @@ Partial Public Class frmDalnoNex
                             ElseIf p79S.External_Internal_Rack = Spur.ExternalInternalRack.Face Then
                                 'Draws Face Teeth
                                 Dim colFaceGearSketchEntities As Collection
+                                ArcTrn = 0
 
                                 Dim InitialAngle As Single
 
@@ -1024,11 +1025,11 @@ Partial Public Class frmDalnoNex
                                             spPlanet2 = apPlanet2.objComponent
                                         End If
                                         Dim sngCarrierAngle As Single
-                                        sngCarrierAngle = Formulas.CalculateLineAngle(0, 0, apPlanet1.dblX, apPlanet1.dblY) * (PI / 180)
+                                        If apPlanet1 IsNot Nothing Then sngCarrierAngle = Formulas.CalculateLineAngle(0, 0, apPlanet1.dblX, apPlanet1.dblY) * (PI / 180)
                                         ' Copies are drawn only while the current element is
                                         ' the first planet, matched by name, so they are drawn
                                         ' once per paint.
-                                        If Def_Element.strName = apPlanet1.strName Then
+                                        If apPlanet1 IsNot Nothing AndAlso Def_Element.strName = apPlanet1.strName Then
                                             ' Index 0 is skipped because the first planet is
                                             ' drawn as a normal part. The positions are in
                                             ' degrees.
@@ -1072,6 +1073,7 @@ Partial Public Class frmDalnoNex
                             ElseIf p79S.External_Internal_Rack = Spur.ExternalInternalRack.Face Then
                                 DrawSpurCyclinder3d(g, p79S, Def_Element, pnBlueT, pnBlueT, "Z"c, sngEW(intTabNum), sngNS(intTabNum), sngArrayScale(intTabNum))
                             End If
+                            pnBlueT.Dispose()
 
 
                             If p79S.External_Internal_Rack = Spur.ExternalInternalRack.External Then
