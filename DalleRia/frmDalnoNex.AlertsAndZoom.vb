@@ -78,6 +78,7 @@ Partial Public Class frmDalnoNex
                                         If s.Length > k Then
                                             'it's too wide: split it up
                                             k = InStr(70, s, " ")
+                                            If k = 0 Then k = 75
                                             g.DrawString(i & ") " & Microsoft.VisualBasic.Left(s, k), f, sb, New PointF((-sngZeroX(tabDalnoNexSelectedIndex) + 20) / g.DpiX, (-sngZeroY(tabDalnoNexSelectedIndex) + intX) / g.DpiY))
                                             intX += 12
                                             s = Microsoft.VisualBasic.Right(s, s.Length - k)
@@ -207,7 +208,7 @@ Partial Public Class frmDalnoNex
                     If blnFirst = False And objActiveComponent IsNot Nothing Then
                         intX += 12
                         sb.Color = Color.MediumSeaGreen
-                        g.DrawString("No alerts are available for " & objActiveComponent.strname & ".", f, sb, New PointF(10, intX))
+                        g.DrawString("No alerts are available for " & objActiveComponent.strname & ".", f, sb, New PointF((-sngZeroX(tabDalnoNexSelectedIndex) + 10) / g.DpiX, (-sngZeroY(tabDalnoNexSelectedIndex) + intX) / g.DpiY))
                     End If
                 End Using
             End Using
@@ -270,6 +271,8 @@ Partial Public Class frmDalnoNex
             MessageBox.Show(strFileName + " has been saved.", "DalleRia", MessageBoxButtons.OK)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "DalleRia")
+        Finally
+            If s IsNot Nothing Then s.Close()
         End Try
     End Sub
     ''' <summary>
