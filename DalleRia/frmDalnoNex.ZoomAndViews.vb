@@ -303,7 +303,7 @@ Partial Public Class frmDalnoNex
         Next
 
         'If everything returned 0 in the above then use the default scale and return.
-        If Xmax = 0 Or Xmin = 0 Or Ymax = 0 Or Ymin = 0 Then
+        If Xmax = 0 And Xmin = 0 And Ymax = 0 And Ymin = 0 Then
             cIx = 1
             cIy = 1
             m_Scale = 1
