@@ -43,7 +43,6 @@ Partial Public Class frmDalnoNex
         Dim GraphicsObject As Object 'the active component, used for the measuring units
 
         'regardless of code status, this code sets the cursor and reads the pictures screen
-        Dim pen1 As New Drawing.Pen(Color.Black, 1)
         If objAssemblyDraviRix.colAssyPositions.Count = 0 Then picScreen.Cursor = System.Windows.Forms.Cursors.Arrow
 
         Dim intRead As Short = tabDalnoNexSelectedIndex 'Read the active view index for pan, zoom, and rotation
@@ -210,7 +209,6 @@ RemindUsers:
                 ControlPaint.DrawReversibleLine(m_pntMouseDown, MousePosition, Color.Green)
 
                 gfx.Dispose()
-                pen1.Dispose()
                 Exit Sub
 
                 'just exit the sub if coding is not active
@@ -266,8 +264,8 @@ RemindUsers:
 
                 ' Zoom changes by the ratio of distances before and after the move. A zero
                 ' after-distance gives an infinite ratio, which the clamp caps at 1000.
-                dblDistanceBefore = Math.Sqrt((-objActivePosition.dblX + sngMouseDownX) ^ 2 + (-objActivePosition.dblX + sngMouseDownY) ^ 2)
-                dblDistanceAfter = Math.Sqrt((-objActivePosition.dblX + e.X) ^ 2 + (-objActivePosition.dblX + e.Y) ^ 2)
+                dblDistanceBefore = Math.Sqrt((-objActivePosition.dblX + sngMouseDownX) ^ 2 + (-objActivePosition.dblY + sngMouseDownY) ^ 2)
+                dblDistanceAfter = Math.Sqrt((-objActivePosition.dblX + e.X) ^ 2 + (-objActivePosition.dblY + e.Y) ^ 2)
                 cI(intRead) = cI(intRead) * ((dblDistanceBefore / dblDistanceAfter) * 1)
                 If cI(intRead) < 0.001 Then cI(intRead) = 0.001 'Max zoom out
                 If cI(intRead) > 1000 Then cI(intRead) = 1000  'Max zoom in
