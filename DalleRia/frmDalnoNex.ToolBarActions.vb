@@ -619,6 +619,7 @@ Partial Public Class frmDalnoNex
 
         End Select
 
+        f.Dispose()
         blnCreatingModel = False
     End Sub
 #End Region
