@@ -229,7 +229,7 @@ Partial Module CadRoutines
         End If
 
     End Sub
-    Public Sub DrawDxfLine(ByVal X1 As Double, ByVal Y1 As Double, ByVal X2 As Double, ByVal Y2 As Double, ByVal Layer As String, ByVal intEntityNumber As Short, ByVal mySW As IO.TextWriter)
+    Public Sub DrawDxfLine(ByVal X1 As Double, ByVal Y1 As Double, ByVal X2 As Double, ByVal Y2 As Double, ByVal Layer As String, ByVal intEntityNumber As Integer, ByVal mySW As IO.TextWriter)
         mySW.WriteLine(" 0")
         mySW.WriteLine("LINE")
         mySW.WriteLine("  5")
@@ -302,7 +302,7 @@ Partial Module CadRoutines
     End Sub
 
 
-    Public Sub DrawDxfArcByCSE(ByVal Xc As Double, ByVal Yc As Double, ByVal Xs As Double, ByVal Ys As Double, ByVal Xe As Double, ByVal Ye As Double, ByVal Layer As String, ByVal intEntityNumber As Short, ByVal mySW As IO.TextWriter)
+    Public Sub DrawDxfArcByCSE(ByVal Xc As Double, ByVal Yc As Double, ByVal Xs As Double, ByVal Ys As Double, ByVal Xe As Double, ByVal Ye As Double, ByVal Layer As String, ByVal intEntityNumber As Integer, ByVal mySW As IO.TextWriter)
 
 
         ' The radius comes from the start point alone. The end point only supplies an angle, so an
@@ -441,7 +441,7 @@ Partial Module CadRoutines
             DrawDxfLine(db(db.Length - 4) * FlipX, db(db.Length - 3) * FlipY, db(db.Length - 2) * FlipX, db(db.Length - 1) * FlipY, Layer, intEntityNumber, mySW)
         End If
     End Sub
-    Public Sub DrawDxfArcBy3Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal Layer As String, ByVal intEntityNumber As Short, ByVal mySW As IO.TextWriter)
+    Public Sub DrawDxfArcBy3Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal Layer As String, ByVal intEntityNumber As Integer, ByVal mySW As IO.TextWriter)
         ' This expression is twice the signed area of the triangle through the three points. Zero
         ' means they are collinear, e.g. (0,0),(1,1),(2,2), and no circle passes through them, so
         ' a line from the first to the third point is written. So are points that turn collinear as

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 
 Partial Public Class frmDalnoNex
     Inherits System.Windows.Forms.Form
@@ -254,9 +255,9 @@ Partial Public Class frmDalnoNex
                 End Try
             ElseIf myFT = FileType.DXF Then
 
-                ' This counter and intLayer are Short, so passing 32767 entities raises an
+                ' intLayer is Short, so passing 32767 rack entities raises an
                 ' OverflowException.
-                Dim intDXFPointCounter As Short = 0
+                Dim intDXFPointCounter As Integer = 0
                 Dim strPartNumber As String = objCom.strname
                 SaveFileDialog1.FileName = strPartNumber
 
@@ -277,290 +278,293 @@ Partial Public Class frmDalnoNex
                         Exit Sub
                     End Try
 
-                    ' DXF lines end in CR LF whatever the writer's default.
-                    strmWriter.NewLine = vbCrLf
+                    Try
+                        ' DXF lines end in CR LF whatever the writer's default.
+                        strmWriter.NewLine = vbCrLf
 
 
-                    'Write the Text Stream and close it.
+                        'Write the Text Stream and close it.
 
-                    'DXF Headers             
-                    strmWriter.WriteLine(" 0")
-                    ' DXF is written as group code and value pairs, one per line. Code 0 starts a
-                    ' section and code 2 names it. Only an ENTITIES section is written, with no
-                    ' header.
-                    strmWriter.WriteLine("SECTION")
-                    strmWriter.WriteLine(" 2")
-                    strmWriter.WriteLine("ENTITIES")
+                        'DXF Headers             
+                        strmWriter.WriteLine(" 0")
+                        ' DXF is written as group code and value pairs, one per line. Code 0 starts a
+                        ' section and code 2 names it. Only an ENTITIES section is written, with no
+                        ' header.
+                        strmWriter.WriteLine("SECTION")
+                        strmWriter.WriteLine(" 2")
+                        strmWriter.WriteLine("ENTITIES")
 
-                    'DXF Data
-                    Dim bln As Boolean = False 'isInternal for spurs
-                    Dim blnRack As Boolean = False 'isRack for spurs
+                        'DXF Data
+                        Dim bln As Boolean = False 'isInternal for spurs
+                        Dim blnRack As Boolean = False 'isRack for spurs
 
-                    If (TypeOf (objCom) Is Spur) Then
-                        If (DirectCast(objCom, Spur).External_Internal_Rack = Spur.ExternalInternalRack.Rack) Then
-                            blnRack = True
-                        End If
-                    End If
-
-                    If blnRack = True Then
-                        ' A rack is drawn from the part's CAD sketches: base lines first, then the
-                        ' tooth sketch repeated TeethToPattern times.
-                        Dim PartCAD As PartFeaturesALL = DirectCast(objCom, Spur).PartCAD(Nothing, True)
-
-                        Dim RackToothCI As Collection
-                        Dim ShapeRackTooth As Object
-                        Dim LineRackToothCI As LineCI
-                        Dim ArcByCSERackToothCI As ArcByCSECI
-
-                        Dim RackBaseCI As Collection
-                        Dim ShapeRackBase As Object
-                        Dim LineRackBaseCI As LineCI
-
-                        Dim ye As Double
-                        Dim Addr As Double
-
-                        Dim intLayer As Short = 1
-                        Dim LineCt As Short
-
-                        Dim xsFirst As Double
-                        Dim ysFirst As Double
-
-                        RackBaseCI = PartCAD.SketchExtrudeBase.SketchCI.Entities
-
-                        For Each ShapeRackBase In RackBaseCI
-                            If TypeOf ShapeRackBase Is LineCI Then
-                                LineRackBaseCI = ShapeRackBase
-                                CadRoutines.DrawDxfLine(Math.Round(LineRackBaseCI.Xs, 6), Math.Round(LineRackBaseCI.Ys, 6), Math.Round(LineRackBaseCI.Xe, 6), Math.Round(LineRackBaseCI.Ye, 6),
-                                                 LineRackBaseCI.Layer, intLayer, strmWriter)
-                                intLayer = intLayer + 1
-
-                                ' The first point is captured only while ye and ysFirst are both
-                                ' still zero, normally from the first base line.
-                                If ye = 0 And ysFirst = 0 Then
-                                    ysFirst = LineRackBaseCI.Ys
-                                    xsFirst = LineRackBaseCI.Xs
-                                End If
-
-                                ' ye keeps the end Y of the last base line. It is the start of the
-                                ' first joining line in the tooth loop.
-                                ye = LineRackBaseCI.Ye
+                        If (TypeOf (objCom) Is Spur) Then
+                            If (DirectCast(objCom, Spur).External_Internal_Rack = Spur.ExternalInternalRack.Rack) Then
+                                blnRack = True
                             End If
-                        Next
+                        End If
 
-                        'Loop through LinesRackToothCI
-                        RackToothCI = PartCAD.SketchExtrudeTooth.SketchCI.Entities
+                        If blnRack = True Then
+                            ' A rack is drawn from the part's CAD sketches: base lines first, then the
+                            ' tooth sketch repeated TeethToPattern times.
+                            Dim PartCAD As PartFeaturesALL = DirectCast(objCom, Spur).PartCAD(Nothing, True)
 
-                        If Not RackBaseCI Is Nothing Then
-                            ' RepeatIncrement is negated so each tooth lies lower in Y. With an
-                            ' increment of 3.1416, teeth sit at Yadd 0, -3.1416, -6.2832 and so
-                            ' on.
-                            Dim Ad As Double = -PartCAD.Pattern.RepeatIncrement
-                            Dim Yadd As Double = 0
+                            Dim RackToothCI As Collection
+                            Dim ShapeRackTooth As Object
+                            Dim LineRackToothCI As LineCI
+                            Dim ArcByCSERackToothCI As ArcByCSECI
 
-                            For ToothNumber As Short = 0 To PartCAD.Pattern.TeethToPattern - 1
-                                LineCt = 1
-                                For Each ShapeRackTooth In RackToothCI
-                                    If TypeOf ShapeRackTooth Is LineCI Then
-                                        LineRackToothCI = ShapeRackTooth
-                                        ' Before each tooth's third line, a vertical line from the
-                                        ' stored ye to this line's end is written to join the
-                                        ' previous segment to this tooth. ye is then reset for the
-                                        ' next tooth.
-                                        If LineCt = 3 Then
-                                            'Write the translate point line and length=0.  Translates the tooth.
-                                            CadRoutines.DrawDxfLine(Math.Round(LineRackToothCI.Xe, 6), Math.Round(ye, 6), Math.Round(LineRackToothCI.Xe, 6),
+                            Dim RackBaseCI As Collection
+                            Dim ShapeRackBase As Object
+                            Dim LineRackBaseCI As LineCI
+
+                            Dim ye As Double
+                            Dim Addr As Double
+
+                            Dim intLayer As Short = 1
+                            Dim LineCt As Short
+
+                            Dim xsFirst As Double
+                            Dim ysFirst As Double
+
+                            RackBaseCI = PartCAD.SketchExtrudeBase.SketchCI.Entities
+
+                            For Each ShapeRackBase In RackBaseCI
+                                If TypeOf ShapeRackBase Is LineCI Then
+                                    LineRackBaseCI = ShapeRackBase
+                                    CadRoutines.DrawDxfLine(Math.Round(LineRackBaseCI.Xs, 6), Math.Round(LineRackBaseCI.Ys, 6), Math.Round(LineRackBaseCI.Xe, 6), Math.Round(LineRackBaseCI.Ye, 6),
+                                                     LineRackBaseCI.Layer, intLayer, strmWriter)
+                                    intLayer = intLayer + 1
+
+                                    ' The first point is captured only while ye and ysFirst are both
+                                    ' still zero, normally from the first base line.
+                                    If ye = 0 And ysFirst = 0 Then
+                                        ysFirst = LineRackBaseCI.Ys
+                                        xsFirst = LineRackBaseCI.Xs
+                                    End If
+
+                                    ' ye keeps the end Y of the last base line. It is the start of the
+                                    ' first joining line in the tooth loop.
+                                    ye = LineRackBaseCI.Ye
+                                End If
+                            Next
+
+                            'Loop through LinesRackToothCI
+                            RackToothCI = PartCAD.SketchExtrudeTooth.SketchCI.Entities
+
+                            If Not RackBaseCI Is Nothing Then
+                                ' RepeatIncrement is negated so each tooth lies lower in Y. With an
+                                ' increment of 3.1416, teeth sit at Yadd 0, -3.1416, -6.2832 and so
+                                ' on.
+                                Dim Ad As Double = -PartCAD.Pattern.RepeatIncrement
+                                Dim Yadd As Double = 0
+
+                                For ToothNumber As Short = 0 To PartCAD.Pattern.TeethToPattern - 1
+                                    LineCt = 1
+                                    For Each ShapeRackTooth In RackToothCI
+                                        If TypeOf ShapeRackTooth Is LineCI Then
+                                            LineRackToothCI = ShapeRackTooth
+                                            ' Before each tooth's third line, a vertical line from the
+                                            ' stored ye to this line's end is written to join the
+                                            ' previous segment to this tooth. ye is then reset for the
+                                            ' next tooth.
+                                            If LineCt = 3 Then
+                                                'Write the translate point line and length=0.  Translates the tooth.
+                                                CadRoutines.DrawDxfLine(Math.Round(LineRackToothCI.Xe, 6), Math.Round(ye, 6), Math.Round(LineRackToothCI.Xe, 6),
+                                                           Math.Round(LineRackToothCI.Ye + Yadd, 6), LineRackToothCI.Layer, intLayer, strmWriter)
+                                                intLayer = intLayer + 1
+                                                ye = -LineRackToothCI.Ye + Yadd
+                                            End If
+                                            LineCt = LineCt + 1
+
+                                            CadRoutines.DrawDxfLine(Math.Round(LineRackToothCI.Xs, 6), Math.Round(LineRackToothCI.Ys + Yadd, 6), Math.Round(LineRackToothCI.Xe, 6),
                                                        Math.Round(LineRackToothCI.Ye + Yadd, 6), LineRackToothCI.Layer, intLayer, strmWriter)
                                             intLayer = intLayer + 1
-                                            ye = -LineRackToothCI.Ye + Yadd
+                                        ElseIf TypeOf ShapeRackTooth Is ArcByCSECI Then
+                                            ArcByCSERackToothCI = ShapeRackTooth
+                                            Xc = ArcByCSERackToothCI.Xc 'ArcByCSE center point xc
+                                            Yc = ArcByCSERackToothCI.Yc
+                                            'Addr = Addendum Radius or Non-moving Radius
+                                            Addr = Math.Sqrt(((Xc - ArcByCSERackToothCI.Xe) ^ 2) + ((Yc - ArcByCSERackToothCI.Ye) ^ 2))
+                                            CadRoutines.DrawDxfArcByCSE(ArcByCSERackToothCI.Xc,
+                                                              ArcByCSERackToothCI.Yc + Yadd, ArcByCSERackToothCI.Xs, ArcByCSERackToothCI.Ys + Yadd,
+                                                              ArcByCSERackToothCI.Xe, ArcByCSERackToothCI.Ye + Yadd,
+                                                               ArcByCSERackToothCI.Layer, intLayer, strmWriter)
+                                            intLayer = intLayer + 1
+
                                         End If
-                                        LineCt = LineCt + 1
+                                    Next
+                                    Yadd += Ad
 
-                                        CadRoutines.DrawDxfLine(Math.Round(LineRackToothCI.Xs, 6), Math.Round(LineRackToothCI.Ys + Yadd, 6), Math.Round(LineRackToothCI.Xe, 6),
-                                                   Math.Round(LineRackToothCI.Ye + Yadd, 6), LineRackToothCI.Layer, intLayer, strmWriter)
-                                        intLayer = intLayer + 1
-                                    ElseIf TypeOf ShapeRackTooth Is ArcByCSECI Then
-                                        ArcByCSERackToothCI = ShapeRackTooth
-                                        Xc = ArcByCSERackToothCI.Xc 'ArcByCSE center point xc
-                                        Yc = ArcByCSERackToothCI.Yc
-                                        'Addr = Addendum Radius or Non-moving Radius
-                                        Addr = Math.Sqrt(((Xc - ArcByCSERackToothCI.Xe) ^ 2) + ((Yc - ArcByCSERackToothCI.Ye) ^ 2))
-                                        CadRoutines.DrawDxfArcByCSE(ArcByCSERackToothCI.Xc,
-                                                          ArcByCSERackToothCI.Yc + Yadd, ArcByCSERackToothCI.Xs, ArcByCSERackToothCI.Ys + Yadd,
-                                                          ArcByCSERackToothCI.Xe, ArcByCSERackToothCI.Ye + Yadd,
-                                                           ArcByCSERackToothCI.Layer, intLayer, strmWriter)
-                                        intLayer = intLayer + 1
-
-                                    End If
                                 Next
-                                Yadd += Ad
+                            End If
+                        Else
+                            If (TypeOf (objCom) Is Spur) Then
+                                Spur = objCom
+                                'Zero degree move from center to odd tooth start and tooth 
+                                'spur.myDB are points based on a centered involute,
+                                'arcs must be calculated from the odd tooth start and start tooth.
+                                If (Spur.External_Internal_Rack = Spur.ExternalInternalRack.Internal) Then
+                                    bln = True 'objCom.myDB is  based on an internal gear overall tooth, the external rack tooth must be rotated back to 
+                                    'form a blank for tooth removal later
+                                    Xc = Spur.dblMinorDiameter / 2
+                                Else
+                                    'periphery
+                                    Xc = Spur.dblMajorDiameter / 2
+                                End If
 
-                            Next
-                        End If
-                    Else
-                        If (TypeOf (objCom) Is Spur) Then
-                            Spur = objCom
-                            'Zero degree move from center to odd tooth start and tooth 
-                            'spur.myDB are points based on a centered involute,
-                            'arcs must be calculated from the odd tooth start and start tooth.
-                            If (Spur.External_Internal_Rack = Spur.ExternalInternalRack.Internal) Then
-                                bln = True 'objCom.myDB is  based on an internal gear overall tooth, the external rack tooth must be rotated back to 
-                                'form a blank for tooth removal later
-                                Xc = Spur.dblMinorDiameter / 2
-                            Else
-                                'periphery
-                                Xc = Spur.dblMajorDiameter / 2
+                                'Create a Bore first - don't set bln to true
+                                If (Spur.dblBore(Spur) > 0) Then CadRoutines.DrawDxfCircle(0, 0, Spur.dblBore(Spur) / 2, "Bore", 0, strmWriter)
+
+                            ElseIf (TypeOf (objCom) Is SplineExternal) Then
+                                'DO Nothing here - Major Dia at R=0.
+                            ElseIf (TypeOf (objCom) Is SplineInternal) Then
+                                ' The blank circle of an internal spline is drawn first, at the blank
+                                ' diameter, before the teeth.
+                                bln = True
+                                Xc = DirectCast(objCom, SplineInternal).dblBlankDiameter / 2
+
+                                'cut the tooth or create a Minor Blank first - don't set bln to true
+                                CadRoutines.DrawDxfCircle(0, 0, Xc, "Blank", 0, strmWriter)
+
                             End If
 
-                            'Create a Bore first - don't set bln to true
-                            If (Spur.dblBore(Spur) > 0) Then CadRoutines.DrawDxfCircle(0, 0, Spur.dblBore(Spur) / 2, "Bore", 0, strmWriter)
+                            If bln = True Then
+                                'create a tooth space for an external gear
+                                'X is the offset radius
 
-                        ElseIf (TypeOf (objCom) Is SplineExternal) Then
-                            'DO Nothing here - Major Dia at R=0.
-                        ElseIf (TypeOf (objCom) Is SplineInternal) Then
-                            ' The blank circle of an internal spline is drawn first, at the blank
-                            ' diameter, before the teeth.
-                            bln = True
-                            Xc = DirectCast(objCom, SplineInternal).dblBlankDiameter / 2
+                                Dim AnglePTTooth As Double 'Angle Per Tooth
+                                AnglePTTooth = -(360 / objCom.intNumberOfTeeth)
 
-                            'cut the tooth or create a Minor Blank first - don't set bln to true
-                            CadRoutines.DrawDxfCircle(0, 0, Xc, "Blank", 0, strmWriter)
+                                ' The step is negative, so the loop counts down. With 20 teeth the
+                                ' step is -18 and iTooth takes 0, -18, ... -342, one pass per tooth.
+                                ' The -359.999 bound leaves out -360, which would repeat tooth 0, even
+                                ' if the summed steps come out slightly off.
+                                For iTooth As Double = 0 To (-359.999) Step AnglePTTooth
+                                    'Rotate second point for the involute curve.
+                                    For j = 0 To ((((ListXY.Length / 3) - 3) / 2) * 2) Step 2 'odd -> even tooth points, or points 0, 2, 4 ...
+                                        ' Points are taken in threes, j, j + 1 and j + 2, stepping by
+                                        ' 2, so consecutive segments share their end points.
+                                        R = j
+                                        F = ListXY.Length / 3 - 2
+                                        X1 = ListXY(j, 0) 'odd point
+                                        ' Y is negated in this branch so the tooth is mirrored across
+                                        ' the X axis before rotation. The other branch keeps Y as
+                                        ' stored.
+                                        Y1 = -ListXY(j, 1)
 
+                                        X = ListXY(j + 1, 0) 'even point
+                                        Y = -ListXY(j + 1, 1)
+
+                                        X2 = ListXY(j + 2, 0) 'next odd point of the next tooth
+                                        Y2 = -ListXY(j + 2, 1)
+
+                                        DrawRoutines.RotatePointDBL(X1, Y1, 0, 0, iTooth)
+                                        DrawRoutines.RotatePointDBL(X, Y, 0, 0, iTooth)
+                                        DrawRoutines.RotatePointDBL(X2, Y2, 0, 0, iTooth)
+
+                                        'used for the next tooth start point.
+                                        If iTooth <> 0 And j = 0 Then
+                                            intDXFPointCounter = intDXFPointCounter + 1
+                                            CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, X1, Y1, "Tooth", intDXFPointCounter, strmWriter)
+                                            'Addendum arc
+                                        End If
+
+                                        'Addendum or tooth profile, use points i (odd) and i+1 (even)
+                                        intDXFPointCounter = intDXFPointCounter + 1
+                                        ' In arc mode three points make one arc. In line mode they
+                                        ' make two lines, and the counter is bumped between them so
+                                        ' each line gets its own number.
+                                        If blnARCS Then
+                                            CadRoutines.DrawDxfArcBy3Points(X1, Y1, X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
+                                        Else
+                                            CadRoutines.DrawDxfLine(X1, Y1, X, Y, "Tooth", intDXFPointCounter, strmWriter)
+                                            intDXFPointCounter = intDXFPointCounter + 1
+                                            CadRoutines.DrawDxfLine(X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
+                                        End If
+
+                                        'Store the last point for addendum arc
+                                        ANGADDXTP = X2 'odd point of next tooth
+                                        ANGADDYTP = Y2
+
+                                        'Store the first point for addendum arc
+                                        If ((iTooth = 0 And j = 0)) Then
+                                            ANGADDXFP = X1
+                                            ANGADDYFP = Y1
+                                        End If
+                                    Next
+                                    ANGADDXTS = ANGADDXTP 'odd point of next tooth
+                                    ANGADDYTS = ANGADDYTP
+                                Next iTooth
+                                intDXFPointCounter = intDXFPointCounter + 1
+                                ' This closing arc runs from the last tooth's end back to the first
+                                ' point stored at tooth 0, which closes the outline.
+                                CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, ANGADDXFP, ANGADDYFP, "Tooth", intDXFPointCounter, strmWriter)
+                            Else
+                                Dim AnglePTTooth As Double 'Angle Per Tooth
+                                AnglePTTooth = -(360 / objCom.intNumberOfTeeth)
+
+                                For iTooth As Double = 0 To (-359.999) Step AnglePTTooth
+                                    For j = 0 To ((listmyDB.Length / 2) - 3) Step 2 'Rotate second and add first point for lines.
+                                        intDXFPointCounter = intDXFPointCounter + 1
+                                        R = j
+                                        F = listmyDB.Length / 2 - 4
+
+                                        X1 = ListXY(j, 0)
+                                        Y1 = ListXY(j, 1)
+                                        X = ListXY(j + 1, 0)
+                                        Y = ListXY(j + 1, 1)
+                                        X2 = ListXY(j + 2, 0)
+                                        Y2 = ListXY(j + 2, 1)
+
+                                        DrawRoutines.RotatePointDBL(X1, Y1, 0, 0, iTooth)
+                                        DrawRoutines.RotatePointDBL(X, Y, 0, 0, iTooth)
+                                        DrawRoutines.RotatePointDBL(X2, Y2, 0, 0, iTooth)
+
+                                        'used for the next tooth start point.
+                                        If iTooth <> 0 And j = 0 Then
+                                            CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, X1, Y1, "Tooth", intDXFPointCounter, strmWriter)
+                                        End If
+
+                                        'Addendum or tooth profile
+                                        If blnARCS Then
+                                            CadRoutines.DrawDxfArcBy3Points(X1, Y1, X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
+                                        Else
+                                            CadRoutines.DrawDxfLine(X1, Y1, X, Y, "Tooth", intDXFPointCounter, strmWriter)
+                                            intDXFPointCounter = intDXFPointCounter + 1
+                                            CadRoutines.DrawDxfLine(X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
+                                        End If
+
+                                        'Store the last point for addendum arc
+                                        ANGADDXTP = X2
+                                        ANGADDYTP = Y2
+
+                                        'Store the first point for addendum arc
+                                        If ((iTooth = 0 And j = 0)) Then
+                                            ANGADDXFP = X1
+                                            ANGADDYFP = Y1
+                                        End If
+                                    Next
+                                    ANGADDXTS = ANGADDXTP
+                                    ANGADDYTS = ANGADDYTP
+                                Next iTooth
+                                intDXFPointCounter = intDXFPointCounter + 1
+                                CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, ANGADDXFP, ANGADDYFP, "Tooth", intDXFPointCounter, strmWriter)
+                            End If
                         End If
+                        'DXF Footers
+                        strmWriter.WriteLine(" 0")
+                        ' ENDSEC closes the ENTITIES section and EOF ends the DXF file.
+                        strmWriter.WriteLine("ENDSEC")
+                        strmWriter.WriteLine(" 0")
+                        strmWriter.WriteLine("EOF")
+                        strmWriter.WriteLine("")
 
-                        If bln = True Then
-                            'create a tooth space for an external gear
-                            'X is the offset radius
-
-                            Dim AnglePTTooth As Double 'Angle Per Tooth
-                            AnglePTTooth = -(360 / objCom.intNumberOfTeeth)
-
-                            ' The step is negative, so the loop counts down. With 20 teeth the
-                            ' step is -18 and iTooth takes 0, -18, ... -342, one pass per tooth.
-                            ' The -359.999 bound leaves out -360, which would repeat tooth 0, even
-                            ' if the summed steps come out slightly off.
-                            For iTooth As Double = 0 To (-359.999) Step AnglePTTooth
-                                'Rotate second point for the involute curve.
-                                For j = 0 To ((((ListXY.Length / 3) - 3) / 2) * 2) Step 2 'odd -> even tooth points, or points 0, 2, 4 ...
-                                    ' Points are taken in threes, j, j + 1 and j + 2, stepping by
-                                    ' 2, so consecutive segments share their end points.
-                                    R = j
-                                    F = ListXY.Length / 3 - 2
-                                    X1 = ListXY(j, 0) 'odd point
-                                    ' Y is negated in this branch so the tooth is mirrored across
-                                    ' the X axis before rotation. The other branch keeps Y as
-                                    ' stored.
-                                    Y1 = -ListXY(j, 1)
-
-                                    X = ListXY(j + 1, 0) 'even point
-                                    Y = -ListXY(j + 1, 1)
-
-                                    X2 = ListXY(j + 2, 0) 'next odd point of the next tooth
-                                    Y2 = -ListXY(j + 2, 1)
-
-                                    DrawRoutines.RotatePointDBL(X1, Y1, 0, 0, iTooth)
-                                    DrawRoutines.RotatePointDBL(X, Y, 0, 0, iTooth)
-                                    DrawRoutines.RotatePointDBL(X2, Y2, 0, 0, iTooth)
-
-                                    'used for the next tooth start point.
-                                    If iTooth <> 0 And j = 0 Then
-                                        intDXFPointCounter = intDXFPointCounter + 1
-                                        CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, X1, Y1, "Tooth", intDXFPointCounter, strmWriter)
-                                        'Addendum arc
-                                    End If
-
-                                    'Addendum or tooth profile, use points i (odd) and i+1 (even)
-                                    intDXFPointCounter = intDXFPointCounter + 1
-                                    ' In arc mode three points make one arc. In line mode they
-                                    ' make two lines, and the counter is bumped between them so
-                                    ' each line gets its own number.
-                                    If blnARCS Then
-                                        CadRoutines.DrawDxfArcBy3Points(X1, Y1, X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
-                                    Else
-                                        CadRoutines.DrawDxfLine(X1, Y1, X, Y, "Tooth", intDXFPointCounter, strmWriter)
-                                        intDXFPointCounter = intDXFPointCounter + 1
-                                        CadRoutines.DrawDxfLine(X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
-                                    End If
-
-                                    'Store the last point for addendum arc
-                                    ANGADDXTP = X2 'odd point of next tooth
-                                    ANGADDYTP = Y2
-
-                                    'Store the first point for addendum arc
-                                    If ((iTooth = 0 And j = 0)) Then
-                                        ANGADDXFP = X1
-                                        ANGADDYFP = Y1
-                                    End If
-                                Next
-                                ANGADDXTS = ANGADDXTP 'odd point of next tooth
-                                ANGADDYTS = ANGADDYTP
-                            Next iTooth
-                            intDXFPointCounter = intDXFPointCounter + 1
-                            ' This closing arc runs from the last tooth's end back to the first
-                            ' point stored at tooth 0, which closes the outline.
-                            CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, ANGADDXFP, ANGADDYFP, "Tooth", intDXFPointCounter, strmWriter)
-                        Else
-                            Dim AnglePTTooth As Double 'Angle Per Tooth
-                            AnglePTTooth = -(360 / objCom.intNumberOfTeeth)
-
-                            For iTooth As Double = 0 To (-359.999) Step AnglePTTooth
-                                For j = 0 To ((listmyDB.Length / 2) - 2) Step 2 'Rotate second and add first point for lines.
-                                    intDXFPointCounter = intDXFPointCounter + 1
-                                    R = j
-                                    F = listmyDB.Length / 2 - 4
-
-                                    X1 = ListXY(j, 0)
-                                    Y1 = ListXY(j, 1)
-                                    X = ListXY(j + 1, 0)
-                                    Y = ListXY(j + 1, 1)
-                                    X2 = ListXY(j + 2, 0)
-                                    Y2 = ListXY(j + 2, 1)
-
-                                    DrawRoutines.RotatePointDBL(X1, Y1, 0, 0, iTooth)
-                                    DrawRoutines.RotatePointDBL(X, Y, 0, 0, iTooth)
-                                    DrawRoutines.RotatePointDBL(X2, Y2, 0, 0, iTooth)
-
-                                    'used for the next tooth start point.
-                                    If iTooth <> 0 And j = 0 Then
-                                        CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, X1, Y1, "Tooth", intDXFPointCounter, strmWriter)
-                                    End If
-
-                                    'Addendum or tooth profile
-                                    If blnARCS Then
-                                        CadRoutines.DrawDxfArcBy3Points(X1, Y1, X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
-                                    Else
-                                        CadRoutines.DrawDxfLine(X1, Y1, X, Y, "Tooth", intDXFPointCounter, strmWriter)
-                                        intDXFPointCounter = intDXFPointCounter + 1
-                                        CadRoutines.DrawDxfLine(X, Y, X2, Y2, "Tooth", intDXFPointCounter, strmWriter)
-                                    End If
-
-                                    'Store the last point for addendum arc
-                                    ANGADDXTP = X2
-                                    ANGADDYTP = Y2
-
-                                    'Store the first point for addendum arc
-                                    If ((iTooth = 0 And j = 0)) Then
-                                        ANGADDXFP = X1
-                                        ANGADDYFP = Y1
-                                    End If
-                                Next
-                                ANGADDXTS = ANGADDXTP
-                                ANGADDYTS = ANGADDYTP
-                            Next iTooth
-                            intDXFPointCounter = intDXFPointCounter + 1
-                            CadRoutines.DrawDxfArcByCSE(0, 0, ANGADDXTS, ANGADDYTS, ANGADDXFP, ANGADDYFP, "Tooth", intDXFPointCounter, strmWriter)
-                        End If
-                    End If
-                    'DXF Footers
-                    strmWriter.WriteLine(" 0")
-                    ' ENDSEC closes the ENTITIES section and EOF ends the DXF file.
-                    strmWriter.WriteLine("ENDSEC")
-                    strmWriter.WriteLine(" 0")
-                    strmWriter.WriteLine("EOF")
-                    strmWriter.WriteLine("")
-
-                    'Close the Text Stream.
-                    strmWriter.Flush()
-                    strmWriter.Close()
+                        'Close the Text Stream.
+                        strmWriter.Flush()
+                    Finally
+                        strmWriter.Close()
+                    End Try
                     msg = strName & " was created.  Would you like to open the file in the default DXF program?"
                     If MessageBox.Show(msg, "DalleRia", MessageBoxButtons.YesNo) = DialogResult.Yes Then
                         Try
@@ -597,9 +601,9 @@ Partial Public Class frmDalnoNex
                 'Perform the task
                 For j = 0 To (((listmyDB.Length / 2) - 1))
                     PrintLine(1,
-                              strBackSlash + ListXY(j, 0).ToString +
+                              strBackSlash + ListXY(j, 0).ToString(CultureInfo.InvariantCulture) +
                               strBackSlash + "," +
-                              strBackSlash + ListXY(j, 1).ToString +
+                              strBackSlash + ListXY(j, 1).ToString(CultureInfo.InvariantCulture) +
                               strBackSlash + "," +
                               strBackSlash + "0.0" +
                               strBackSlash)
