@@ -120,6 +120,7 @@ Partial Public Class frmDalnoNex
                 Gr.DrawString(myText, myTextFont, Brushes.Black, New PointF(20, (picScreen.Height - 20)))
             End Using
         End If
+        Gr.Dispose()
     End Sub
 
     Private Sub frmDalnoNex_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
