@@ -1056,6 +1056,7 @@ Public Class frmRegistration
                 GDI32.BitBlt(memoryGraphicsHDC, 0, 0, Me.Width, Me.Height,
                        Daddy, 0, 0, 13369376)
 
+                If m_Image IsNot Nothing Then m_Image.Dispose()
                 m_Image = CType(bmpCapture.Clone, Bitmap)
 
                 myGraphics.ReleaseHdc(Daddy)
@@ -1064,6 +1065,7 @@ Public Class frmRegistration
                 myGraphics.Dispose()
                 memoryGraphics.Dispose()
             End Using
+            bmpCapture.Dispose()
         End Using
     End Sub
 
