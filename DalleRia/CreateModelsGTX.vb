@@ -162,9 +162,9 @@ Module CreateModelsGTX
             Dim oSpur As Spur = objC
             ' With a positive shrinkage rate and a Yes answer, the gear is temporarily made a
             ' Free_Form gear with scaled geometry and the sketch is cut. Then the saved standard,
-            ' pitch, pressure angle and name are put back. Example with rate 0.01: pressure angle
+            ' pitch, pressure angle, major diameter, addendum and name are put back. Example with rate 0.01: pressure angle
             ' 20° becomes acos(cos 20° × 1.01) ≈ 18.36°, diametral pitch 10 becomes 9.9, major
-            ' diameter 2.2 becomes 2.222, and the addendum grows by 0.022.
+            ' diameter 2.2 becomes 2.222, and the addendum grows by the same 1 %.
             If oSpur.sngShrinkageRate > 0 Then
                 If MessageBox.Show("The shrinkage rate is greater than 0." & vbCrLf & _
                 "Should the tooth cut be created with consideration of the shrinkage rate?", _
@@ -174,6 +174,7 @@ Module CreateModelsGTX
                     Dim sngDP As Double = oSpur.dblDiametralPitch
                     Dim sngPA As Double = oSpur.dblPressureAngle
                     Dim sngMD As Double = oSpur.dblMajorDiameter
+                    Dim dblAddendum As Double = oSpur.dblAddendum
                     Dim enumStandard As Spur.Standards = oSpur.Gear_Standard
                     Dim myName As String = oSpur.strName
                     'change the gear to account for shrinkage
@@ -185,12 +186,14 @@ Module CreateModelsGTX
                     oSpur.dblPressureAngle = ArcCos(Math.Cos(oSpur.dblPressureAngle * (Math.PI / 180)) * (1 + oSpur.sngShrinkageRate)) / (Math.PI / 180)
                     oSpur.dblDiametralPitch = sngDP * (1 - oSpur.sngShrinkageRate)
                     oSpur.dblMajorDiameter = sngMD * (1 + oSpur.sngShrinkageRate)
-                    oSpur.dblAddendum = oSpur.dblAddendum + (sngMD * oSpur.sngShrinkageRate)
+                    oSpur.dblAddendum = oSpur.dblAddendum * (1 + oSpur.sngShrinkageRate)
                     i = CreateToothEntitiesOnly(objAP, 0, "", False, True)
                     'change it back
                     oSpur.Gear_Standard = enumStandard
                     oSpur.dblDiametralPitch = sngDP
                     oSpur.dblPressureAngle = sngPA
+                    oSpur.dblMajorDiameter = sngMD
+                    oSpur.dblAddendum = dblAddendum
                     oSpur.strName = myName
                     objAP.strComponentName = oSpur.strName
                 Else
@@ -692,7 +695,7 @@ Module CreateModelsGTX
                     If myObject Is Nothing Then
                         MessageBox.Show(strComponentName & "  add is nothing")
                     End If
-                    UnfixPartCad(objCadAssy, objC.strName & "_nut-1@" & strAssyName)
+                    UnfixPartCad(objCadAssy, objC.strName & "_worm-1@" & strAssyName)
                 End If
             ElseIf TypeOf objC Is ACMEScrewThreadSet Then
                 strComponentName = strMyPath & objC.strName & "_nut" & strPartExtension
@@ -702,7 +705,7 @@ Module CreateModelsGTX
                 If myObject Is Nothing Then
                     MessageBox.Show(strComponentName & "  add is nothing")
                 End If
-                UnfixPartCad(objCadAssy, objC.strName & "_screw-1@" & strAssyName)
+                UnfixPartCad(objCadAssy, objC.strName & "_nut-1@" & strAssyName)
                 strComponentName = strMyPath & objC.strName & "_screw" & strPartExtension
 
                 myObject = AddComponentToAssembly(objApp, objCadAssy, CStr(strComponentName), "Default", _
@@ -1002,9 +1005,9 @@ Module CreateModelsGTX
                         Dim strN6 As String = (intCtr + 1).ToString
                         strN6.Replace(" ", "")
                         strN6 = "-" & strN6 & "@"
-                        AddCadSimpleGearMate(objCadAssy, myGDS.intNumberOfTeeth, objP7.intNumberOfTeeth, _
+                        AddCadSimpleGearMate(objCadAssy, myGDR.intNumberOfTeeth, objP7.intNumberOfTeeth, _
                                          myAP.dblZ * dblFactor, _
-                                         myGDS.strName, strN6 & strAssyName, objP7.strName, strN6 & strAssyName)
+                                         myGDR.strName, strN6 & strAssyName, objP7.strName, strN6 & strAssyName, blnInternal:=True)
 
                     ' The carrier plate is mated to the origin at the carrier's Z.
                     Case Spur.GearType.Planet_Carrier_Driver, Spur.GearType.Planet_Carrier_Follower
@@ -1310,9 +1313,9 @@ Module CreateModelsGTX
                 End Select
             End If
         Next
-        ' A failed final save is ignored.
+        ' A failed final save is reported.
         Try
-            SaveCadAssembly(objCadAssy, strMyPath & strAssyName)
+            If Not SaveCadAssembly(objCadAssy, strMyPath & strAssyName) Then MessageBox.Show("The assembly was not saved in CAD.", "DalleRia", MessageBoxButtons.OK)
         Catch ex As Exception
         End Try
 
