@@ -141,6 +141,7 @@ Partial Module CadRoutines
         objOptions.Decimal_Places = Options.enmDecimalPlaces.Normal
         objOptions.Decimal_Places = OutputDecmialPlaces
 
+        If objActivePosition Is Nothing Then Exit Sub
         Dim strNote As String = Join(objActivePosition.GetAssemblyNoteText, vbCrLf)
 
         ' A result of zero or one character is treated as the active position having no spur
@@ -158,6 +159,7 @@ Partial Module CadRoutines
 
     Public Sub InsertAnnotationsSplineAssembly(ByVal AsText As Boolean)
 
+        If objActivePosition Is Nothing Then Exit Sub
         Dim strNote As String = Join(objActivePosition.GetSplineAssemblyNoteText, vbCrLf)
 
         ' The same length test applies to spline notes: zero or one character counts as nothing to
