@@ -283,8 +283,10 @@ Partial Public Class frmSizing
         Me.Close()
     End Sub
 
+    Private bmpCapture As Bitmap
     Private Sub btnClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClipboard.Click
-        Dim bmpCapture As New Bitmap(Me.Width, Me.Height)
+        If bmpCapture IsNot Nothing Then bmpCapture.Dispose()
+        bmpCapture = New Bitmap(Me.Width, Me.Height)
         Me.DrawToBitmap(bmpCapture, New Rectangle(0, 0, Me.Width, Me.Height))
         Clipboard.SetDataObject(bmpCapture)
         MessageBox.Show("The image was saved to the clipboard.", "DraviRixSE - Capture to clipboard")
