@@ -98,7 +98,10 @@ Public Class InventorJobTests
         Assert.Equal(1S, CadRoutines.CreateToothEntitiesOnly(DefaultGTX.objAPSpurGear1, 0, "", False, True))
         Assert.Equal(0, objSketch.SketchArcs.Count)
         objSketch.Edit()
+        m_objCad.SilentOperation = False
         Assert.Equal(0S, CadRoutines.CreateToothEntitiesOnly(DefaultGTX.objAPSpurGear1, 0, "", False, True))
+        ' Inventor's silent mode is put back as it was.
+        Assert.False(m_objCad.SilentOperation)
         Dim strText As String = Saved(objDoc, "Tooth.ipt")
         ' 18 teeth, P = 10 /in: pitch diameter 1.8 in, outside 2.0 in; the space is closed by an arc on
         ' the outside circle, radius 1 in = 2.54 cm, about the axis.
@@ -391,6 +394,20 @@ Public Class InventorJobTests
     End Sub
 
     <Fact>
+    Public Sub NamedPlanesAreTheRecipesPlanesAndAFlippedOffsetLiesOnTheOtherSide()
+        Dim objDoc As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
+        ' Front, Top and Right are work planes 1, 2 and 3, by name as by index.
+        For Each p As PartFeaturesALL.PlanesCI In {PartFeaturesALL.PlanesCI.Front, PartFeaturesALL.PlanesCI.Top, PartFeaturesALL.PlanesCI.Right}
+            Assert.Same(objDoc.ComponentDefinition.WorkPlanes(CInt(p)), CadRoutines.GetPlaneObjectByName(objDoc, CadRoutines.strPlane(objDoc, p)))
+        Next
+        CadRoutines.CreatePlaneAtOffset(objDoc, Nothing, PartFeaturesALL.PlanesCI.Front, 1, False, "Plain")
+        CadRoutines.CreatePlaneAtOffset(objDoc, Nothing, PartFeaturesALL.PlanesCI.Front, 1, True, "Flipped")
+        Dim strText As String = Saved(objDoc, "Planes.ipt")
+        Assert.Contains("workplane Plain offset from YZ Plane distance=1 hidden", strText)
+        Assert.Contains("workplane Flipped offset from YZ Plane distance=-1 hidden", strText)
+    End Sub
+
+    <Fact>
     Public Sub TheSpurAnnotationGoesIntoTheActiveDrawingAsANoteAndOnlyThere()
         Dim objPart As Inventor.PartDocument = m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject)
         CadRoutines.InsertAnnotations(True, DefaultGTX.objSpurGear1, False, False)
@@ -476,6 +493,21 @@ Public Class InventorJobTests
         Next
         Assert.Contains("was created", String.Join(" | ", m_colMessages))
         AssertClosedChain(colTooth)
+
+        ' The pulley outline has one row per point (8 per groove): the export reads no row past it,
+        ' and with 91 grooves the 4·91² = 33124 entities number past 32767.
+        Dim gb As GearBelt = DefaultGTX.objGearBelt01, zB As Integer = gb.intNumberOfTeeth
+        Try
+            For Each z As Integer In {zB, 91}
+                gb.Number_of_Teeth = z
+                m_strSaveAs = Path.Combine(m_strDir, "Belt" & z & ".dxf")
+                m_colAnswers.Enqueue("No")
+                DefaultGTX.objDraviRix.CreateInvoluteXYFile(FileType.DXF, gb, True, gb.strName & "Teeth")
+                Assert.Equal(4 * z * z, DxfEntities("Belt" & z & ".dxf").Where(Function(e) e.ContainsKey("8") AndAlso e("8") = "Tooth").Count)
+            Next
+        Finally
+            gb.Number_of_Teeth = zB
+        End Try
 
         ' An 8-tooth shaft (P 16, 30°) has flank points that turn collinear as Single: the writer
         ' takes its line there, so its outline too is one closed chain.

@@ -25,6 +25,8 @@ Public Class ModelTests
         Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2
         Dim u1 = g1.Units, u2 = g2.Units, p1 = g1.dblDiametralPitch, p2 = g2.dblDiametralPitch
         Dim x1 = g1.dblAddModCoef, x2 = g2.dblAddModCoef, z1 = g1.intNumberOfTeeth, z2 = g2.intNumberOfTeeth
+        Dim ap2 As AssyPosition = DefaultGTX.objAPSpurGear2, ext = ap2.dblCenterDistanceExtension, dirty = ap2.IsDirty
+        Dim k1 = g1.External_Internal_Rack, k2 = g2.External_Internal_Rack, ang As Single = ap2.sngMateAngle, off As Short = ap2.Rack_Teeth_Offset
         Dim active = Default1.objAssemblyDraviRix
         Default1.objAssemblyDraviRix = DefaultGTX.objSpurAssy
         Try
@@ -48,11 +50,33 @@ Public Class ModelTests
             Next
             Dim aw As Double = 46 * 2 / 2 * Cos(20 * Deg) / Cos(lo)
             Assert.Equal(aw, DefaultGTX.objAPSpurGear2.dblCenterDistanceActual, 6)   ' 46.574 mm
+
+            ' an extension typed as a negative length less another: -2 mm - 1 mm
+            ap2.Center_Distance_Extension = "-2-1"
+            Assert.Equal(-3.0, ap2.dblCenterDistanceExtension, 9)
+            ap2.dblCenterDistanceExtension = ext
+
+            ' The 18 made a rack (no shift): the 28 sits its own pitch radius off it, 28 · 2 / 2 = 28 mm.
+            g1.Addendum_Modification_Coefficient = "0"
+            g1.External_Internal_Rack = Spur.ExternalInternalRack.Rack
+            Assert.Equal(28.0, ap2.dblCenterDistanceActual, 6)
+            ' The 28 made the rack instead, slid one tooth: it moves one circular pitch, π · 2 mm,
+            ' across the mate direction.
+            g1.External_Internal_Rack = k1
+            g2.External_Internal_Rack = Spur.ExternalInternalRack.Rack
+            ap2.Rack_Teeth_Offset = 1
+            ap2.sngMateAngle = 90
+            Assert.Equal(-2 * PI, ap2.dblXdelta, 6)
+            ap2.sngMateAngle = 0
+            Assert.Equal(2 * PI, ap2.dblYdelta, 6)
         Finally
+            g1.External_Internal_Rack = k1 : g2.External_Internal_Rack = k2
+            ap2.Rack_Teeth_Offset = off : ap2.sngMateAngle = ang
             g1.dblAddModCoef = x1 : g2.dblAddModCoef = x2
             g1.intNumberOfTeeth = z1 : g2.intNumberOfTeeth = z2
             g1.Units = u1 : g2.Units = u2
             g1.dblDiametralPitch = p1 : g2.dblDiametralPitch = p2
+            ap2.dblCenterDistanceExtension = ext : ap2.IsDirty = dirty
             Default1.objAssemblyDraviRix = active
         End Try
     End Sub
@@ -108,7 +132,7 @@ Public Class ModelTests
     Public Sub BevelPitchAnglesSplitTheShaftAngleByTheToothRatio()
         Dim b1 As Bevel = DefaultGTX.objBevel01, b2 As Bevel = DefaultGTX.objBevel02
         Dim ap2 As AssyPosition = DefaultGTX.objAPBevel02
-        Dim z1 = b1.intNumberOfTeeth, z2 = b2.intNumberOfTeeth
+        Dim z1 = b1.intNumberOfTeeth, z2 = b2.intNumberOfTeeth, bt1 = b1.Bevel_Type, bt2 = b2.Bevel_Type
         Dim active = Default1.objAssemblyDraviRix
         Default1.objAssemblyDraviRix = DefaultGTX.objBevelAssy
         Try
@@ -124,7 +148,18 @@ Public Class ModelTests
                 ' face angle: pitch angle plus the mate's dedendum angle at the addenda just set
                 Assert.Equal(b2.dblPitchAngle + b1.dblDedendumAngle, b2.dblFaceAngle, 6)
             Next
+
+            ' Gleason spiral pair, ψ = 35°: the 40-tooth gear takes t = p/2 − (a1 − a2) tan φ / cos ψ − K/P,
+            ' a2 = (0.46 + 0.39 (30/40)²)/P, a1 = 1.7/P − a2, K = 3/30 − (2.7/40 + 0.1).
+            b1.Bevel_Type = Bevel.BevelType.Spiral : b2.Bevel_Type = Bevel.BevelType.Spiral
+            b2.Spiral_Angle = "35"
+            ap2.SetBevelPair()
+            Dim pd As Double = b2.dblDiametralPitch
+            Dim a2 As Double = (0.46 + 0.39 * (30 / 40.0) ^ 2) / pd, a1 As Double = 1.7 / pd - a2
+            Dim t As Double = PI / pd / 2 - (a1 - a2) * Tan(20 * Deg) / Cos(35 * Deg) - (3 / 30.0 - (2.7 / 40 + 0.1)) / pd
+            Assert.Equal(t * b1.Inch - b1.dblBacklash, b1.dblToothThickness, 9)
         Finally
+            b1.Bevel_Type = bt1 : b2.Bevel_Type = bt2
             ap2.Sum_of_Pitch_Angles = "90"
             b1.intNumberOfTeeth = z1 : b2.intNumberOfTeeth = z2
             ap2.SetBevelPair()
@@ -188,6 +223,11 @@ Public Class ModelTests
                 Assert.Equal(si.dblFilletCoef, se.dblFilletCoef, 9)
                 Assert.Equal(si.dblMajorDiameterMin, si.dblPitchDiameter + 2 * si.dblDedendum, 9)
             Next
+
+            ' A 25° hub in millimetres (no rounding case): 20 teeth, P = 16, form clearance 0.002 in.
+            Dim si25 As New SplineInternal("SplineINT25") With {.dblPressureAngle = 25}
+            si25.Units = ciUnits.Metric
+            Assert.Equal((21 / 16.0 + 2 * 0.002) * 25.4, si25.dblFormDiameter, 6)
         Finally
             se.Root_and_Fit = SplineInherit.RootAndFit.Flat_Root_Side_Fit
             si.Root_and_Fit = SplineInherit.RootAndFit.Flat_Root_Side_Fit
@@ -199,9 +239,23 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub InternalSplineActualSpaceWidthLimits()
+        ' DIN 5482, position G: the largest actual space width is the smallest effective one plus T.
+        Dim siD As New SplineInternal("SplineINT5482") With {.Standard = SplineInherit.InternationalStandard.DIN_5482,
+                                                             .Deviation = SplineInternal.enmTolerance_Position.G}
+        Assert.Equal(siD.dblDINT, siD.dblMaxActualSpaceWidth - siD.dblMinEffectiveSpaceWidth, 9)
+
+        ' SAE, 6 teeth on the default 1 in nominal, class 5: widest 0.25 in, narrowest 0.002 in less,
+        ' read before the widest.
+        Dim siS As New SplineInternal("SplineINTSAE") With {.Standard = SplineInherit.InternationalStandard.SAE}
+        siS.Number_of_teeth = 6
+        Assert.Equal(0.25 - 0.002, siS.dblMinActualSpaceWidth, 9)
+    End Sub
+
+    <Fact>
     Public Sub ChainSprocketPitchDiameterIsThePitchOverTheSineOfHalfTheToothAngle()
         Dim sp As Sprocket = DefaultGTX.objSprocket01
-        Dim chain = sp.Chain_Number, z = sp.Number_of_Teeth, oneDuty = sp.Double_Pitch_Single_Duty
+        Dim chain = sp.Chain_Number, z = sp.Number_of_Teeth, oneDuty = sp.Double_Pitch_Single_Duty, u = sp.Units
         Dim active = Default1.objAssemblyDraviRix
         Default1.objAssemblyDraviRix = DefaultGTX.objSprocketAssy
         Try
@@ -217,7 +271,17 @@ Public Class ModelTests
             Assert.Equal(1.0 / Sin(180 / 30 * Deg), sp.dblPitchDiameter, 9)
             sp.Double_Pitch_Single_Duty = False
             Assert.Equal(1.0 / Sin(180 / 15 * Deg), sp.dblPitchDiameter, 9)
+
+            ' The tooth dimension F ends in - 0.0015 in, so in millimetres it is 25.4 times its inch value.
+            For Each enmChain As Sprocket.ChainNumber In {Sprocket.ChainNumber.ANSI_40__ISO_08A_Chain, Sprocket.ChainNumber.ANSI_41__ISO_085_Chain}
+                sp.Chain_Number = enmChain
+                Dim dblInch As Double = sp.F
+                sp.Units = ciUnits.Metric
+                Assert.Equal(25.4 * dblInch, sp.F, 9)
+                sp.Units = u
+            Next
         Finally
+            If sp.Units <> u Then sp.Units = u
             sp.Chain_Number = chain
             sp.Number_of_Teeth = z
             sp.Double_Pitch_Single_Duty = oneDuty
@@ -257,6 +321,17 @@ Public Class ModelTests
             ap2.Gear_Belt_Length = "30"
             Dim c As Double = ap2.dblCenterDistanceGearBelt
             Assert.Equal(30.0, 2 * c + PI * (dd + d) / 2 + (dd - d) ^ 2 / (4 * c), 6)
+
+            ' Typed offsets put the pulley where they point: 10 in left of the driver (a zero Y
+            ' keeps it there), then straight above it when X is typed 0.
+            ap2.X_Delta = "-10"
+            Assert.Equal(-10.0, ap2.dblXdelta, 4)
+            ap2.Y_Delta = "0"
+            Assert.Equal(-10.0, ap2.dblXdelta, 4)
+            ap2.Y_Delta = "5"
+            ap2.X_Delta = "0"
+            Assert.Equal(0.0, ap2.dblXdelta, 4)
+            Assert.Equal(5.0, ap2.dblYdelta, 4)
         Finally
             assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
             assy.colAssyComponents.Remove(assy.colAssyComponents.Count)

@@ -113,6 +113,44 @@ Public Class SizingTests
     End Sub
 
     <Fact>
+    Public Sub AnInternalPairLoadsThePinionAtItsOperatingPitchCircle()
+        ActivateSpurPair(0, 0)
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2, ap As AssyPosition = DefaultGTX.objAPSpurGear2
+        Dim f As frmSizing = DalleRia.My.MyProject.Forms.frmSizing
+        g2.External_Internal_Rack = Spur.ExternalInternalRack.Internal
+        Try
+            f.objAPSpurGear = ap : f.objAPSpurPinion = ap.objParentAssyPosition
+            f.objSpurGear = g2 : f.objSpurPinion = g1
+            Dim sp As New SpurSizing With {.myS = g1, .blnPinion = True}
+            ' 18 inside 28: d_w1 = 2 a z1 / (z2 - z1), Wt = T / (d_w1 / 2); operating angle acos((rb2 - rb1) / a).
+            Dim a As Double = ap.dblCenterDistanceActual / g1.Inch
+            Near(Torque * (Z2 - Z1) / (a * Z1), sp.dblToothLoad, 0.000001)
+            Near(Math.Acos((Z2 - Z1) / P / 2 * Math.Cos(Alpha) / a), sp.dblAr, 0.000001)
+        Finally
+            g2.External_Internal_Rack = Spur.ExternalInternalRack.External
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AHelicalPairWithAxialOverlapTakesTheHelixAngleFactor()
+        ActivateSpurPair(0, 0)
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2, ap As AssyPosition = DefaultGTX.objAPSpurGear2
+        Dim f As frmSizing = DalleRia.My.MyProject.Forms.frmSizing
+        g1.dblHelicalAngle = 30 : g2.dblHelicalAngle = 30
+        Try
+            f.objAPSpurGear = ap : f.objAPSpurPinion = ap.objParentAssyPosition
+            f.objSpurGear = g2 : f.objSpurPinion = g1
+            Dim sp As New SpurSizing With {.myS = g1, .blnPinion = True}
+            ' F = 1 in, Pn = 10, 30 deg: mF = 10 sin 30 / pi = 1.59 > 1, so Kpsi = cos(psi_r) cos(psi), and at the
+            ' standard centre distance the operating helix angle psi_r is psi: cos² 30° = 0.75.
+            Assert.True(sp.dblmF > 1)
+            Near(0.75, sp.dblKu, 0.000001)
+        Finally
+            g1.dblHelicalAngle = 0 : g2.dblHelicalAngle = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EachDataSheetExportWritesTheSizingFigures()
         ActivateSpurPair(0, 0)
         Dim f As frmSizing = OpenSizing()
@@ -179,6 +217,8 @@ Public Class SizingTests
         Dim frm As New frmAddMod
         Try
             frm.Show()
+            ' A scroll gives x1 = (50 - value) / 50 + sum, so the slider opens at 50 - 0.3 * 50 + 0.4 * 50.
+            Assert.Equal(55, frm.TrackBar1.Value)
             frm.cboAutoAdjust.SelectedItem = frmAddMod.Balance.General_applications
             frm.btnAutoAdjust.PerformClick()
             frm.btnAccept.PerformClick()

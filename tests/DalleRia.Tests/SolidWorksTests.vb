@@ -241,6 +241,8 @@ Public Class SolidWorksTests
         Assert.Contains("feature WormHelix_hob helix ", File.ReadAllText(m_strDir & "/\Cutter.SLDPRT"))
         ' The wheel is left active; its cavity is cut by 20 copies of the cutter (High precision).
         Dim strWheel As String = ActiveText("wheel.SLDPRT")
+        ' The wheel's pitch diameter, not the diametral pitch, is its Pitch Diameter Gear property.
+        Assert.Contains("  property Pitch Diameter Gear=" & ws.Diameter_Pitch_Gear & vbCrLf, strWheel)
         Assert.Contains("feature Worm01_wheel revolve ", strWheel)
         Assert.Matches("feature HobSide1 cavity of Cutter-1@InterimAssy( \+ Cutter-\d+@InterimAssy){19}" & vbCrLf, strWheel)
         ' The cut and its copy half a turn round, then that pair for each of the 60 tooth spaces about the wheel's axis.
@@ -259,6 +261,10 @@ Public Class SolidWorksTests
         ' The gear of the spur pair, then the internal spline of the spline joint, each the active position of its tab.
         Try
             NewDrawing()
+            ' With no active position the note routines place nothing and do not fail.
+            DalleRia.Default1.objActivePosition = Nothing
+            DraviRix.CadRoutines.InsertAnnotationsGearAssemblyNote(False)
+            DraviRix.CadRoutines.InsertAnnotationsSplineAssembly(False)
             Dialog(DalleRia.DefaultGTX.objSpurGear2, DalleRia.DefaultGTX.objAPSpurGear2)
             DraviRix.CadRoutines.InsertAnnotationsGearAssemblyNote(False)
             DalleRia.Default1.objAssemblyDraviRix = DalleRia.DefaultGTX.objSplineAssy
@@ -349,6 +355,8 @@ Public Class SolidWorksTests
                 DraviRix.CadRoutines.AddComponentToAssembly(CAD(), objCadAssy, strGear, "Default", 0, 0, 0, 0, "Z"c)
             Next
             DraviRix.CadRoutines.AddCadPlanet1ToCarrierMate(objCadAssy, 0, DalleRia.DefaultGTX.objAPSpurGear2, "Planets", apCarrier, "-1@Planets")
+            ' A face 10 mm behind the assembly front plane is held at that distance.
+            DraviRix.CadRoutines.AddCadMateToOrigin(objCadAssy, Nothing, "SpurGear2", "-4@Planets", -0.01)
         Finally
             DalleRia.DefaultGTX.objSpurGear1.strPath = ""
             DalleRia.DefaultGTX.objAPSpurGear2.Gear_Type = enmType
@@ -364,5 +372,6 @@ Public Class SolidWorksTests
         For k As Integer = 1 To 4
             Assert.Contains($"between Axis1@SpurGear2-{k}@Planets + Axis{k + 1}@Planet_Carrier-1@Planets" & vbCrLf, strText)
         Next
+        Assert.Contains("swMateDISTANCE align=0 distance=0.01 ratio=1:1 angle=0 between Front Plane@SpurGear2-4@Planets + Front Plane" & vbCrLf, strText)
     End Sub
 End Class

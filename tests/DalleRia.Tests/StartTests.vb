@@ -552,6 +552,10 @@ Public Class StartTests
                 Assert.Equal({"Only spur gear files can be converted."}, mb.Texts)
             End Using
             Assert.False(DefaultGTX.blnOpeningFile)
+
+            ' a file of one line has no third line to name a product: nothing to convert, and no crash
+            File.WriteAllLines(strFile, {"DalnoNex Version" & vbTab & "2.1"})
+            Assert.True(DefaultGTX.OpenDalnoNexFile(strFile))
         Finally
             RestoreSpurPair(keep)
             File.Delete(strFile)
