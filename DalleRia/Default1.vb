@@ -949,19 +949,19 @@ ErrorCase1:
     ''' </summary>
     Public Sub SwitchPartScale(ByVal myObj As Object)
 
-        Dim sglMetricJumper As Double
+        Dim dblMetricJumper As Double
 
         If myObj.inch = 1 Then
 
             'Adjustments in English
 
-            sglMetricJumper = 1 / m254
+            dblMetricJumper = 1 / m254
 
         Else
 
             'Adjustments in Metric
 
-            sglMetricJumper = m254
+            dblMetricJumper = m254
 
         End If
 
@@ -993,13 +993,13 @@ ErrorCase1:
 
         ElseIf TypeOf myObj Is Options Then
 
-            myObj.dblDefaultBoreSize = myObj.dblDefaultBoreSize * sglMetricJumper
+            myObj.dblDefaultBoreSize = myObj.dblDefaultBoreSize * dblMetricJumper
 
         ElseIf TypeOf myObj Is PlanetCarrier Then
 
             With CType(myObj, PlanetCarrier)
-                .dblCarrierOD = .dblCarrierOD * sglMetricJumper
-                .dblCarrierThickness = .dblCarrierThickness * sglMetricJumper
+                .dblCarrierOD = .dblCarrierOD * dblMetricJumper
+                .dblCarrierThickness = .dblCarrierThickness * dblMetricJumper
             End With
 
         Else

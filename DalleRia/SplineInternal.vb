@@ -71,17 +71,17 @@ Partial Public Class SplineInternal
   Public Sub SwitchUnits(Value As ciUnits)
     'for switching the units of an object after translating any Input strings using length units
     If Not Value = Me.Units Then Exit Sub
-    Dim intInch As Double
+    Dim dblInch As Double
     ' When Inch is 1, lengths are divided by 25.4, so 25.4 becomes 1.0. Otherwise
     ' they are multiplied by 25.4.
     If Inch = 1 Then 'SwitchtoMetric
-      intInch = 1 / 25.4
+      dblInch = 1 / 25.4
     Else 'SwitchtoImperial
-      intInch = 25.4
+      dblInch = 25.4
     End If
 
     With Me
-      .dblFaceWidth *= intInch
+      .dblFaceWidth *= dblInch
 
       ' For these metric-based standards the space widths, diameters, addendum and dedendum are
       ' not rescaled. Face width and blank diameter always are.
@@ -89,19 +89,19 @@ Partial Public Class SplineInternal
         OrElse .Standard = InternationalStandard.JIS_B_1603 _
         OrElse .Standard = InternationalStandard.ANSI_Module_B92_2M_1980_R1989 _
         OrElse .Standard = InternationalStandard.SAE) Then
-        .dblMaxActualSpaceWidth *= intInch
-        .dblMaxEffectiveSpaceWidth *= intInch
-        .dblMinActualSpaceWidth *= intInch
-        .dblMinEffectiveSpaceWidth *= intInch
-        .dblMinorDiameterMax *= intInch
-        .dblMinorDiameterMin *= intInch
-        .dblMajorDiameterMax *= intInch
-        .dblMajorDiameterMin *= intInch
-        .dblAddendum *= intInch
-        .dblDedendum *= intInch
+        .dblMaxActualSpaceWidth *= dblInch
+        .dblMaxEffectiveSpaceWidth *= dblInch
+        .dblMinActualSpaceWidth *= dblInch
+        .dblMinEffectiveSpaceWidth *= dblInch
+        .dblMinorDiameterMax *= dblInch
+        .dblMinorDiameterMin *= dblInch
+        .dblMajorDiameterMax *= dblInch
+        .dblMajorDiameterMin *= dblInch
+        .dblAddendum *= dblInch
+        .dblDedendum *= dblInch
       End If
 
-      m_dblBlankDiameter *= intInch
+      m_dblBlankDiameter *= dblInch
     End With
   End Sub
 
