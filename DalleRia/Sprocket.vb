@@ -430,25 +430,25 @@ Partial Public Class Sprocket
         ' Scaling happens only when Value matches the stored units, so a call with any other value
         ' does nothing.
         If Value = Units Then
-            Dim sngFactor As Double
+            Dim dblFactor As Double
             If Inch = 1 Then
                 ' Inch = 1 means the part is now in inches, so millimetre values are divided by
                 ' 25.4. For example, a 25.4 mm bore becomes 1.0. Otherwise inches are multiplied
                 ' by 25.4.
-                sngFactor = 1.0 / 25.4
+                dblFactor = 1.0 / 25.4
             Else
-                sngFactor = 25.4
+                dblFactor = 25.4
             End If
-            dblBore(Me) = dblBore(Me) * sngFactor
-            dblBoreChamfer = dblBoreChamfer * sngFactor
-            dblHubDiameterSide(1) = dblHubDiameterSide(1) * sngFactor
-            dblHubFilletSide(1) = dblHubFilletSide(1) * sngFactor
+            dblBore(Me) = dblBore(Me) * dblFactor
+            dblBoreChamfer = dblBoreChamfer * dblFactor
+            dblHubDiameterSide(1) = dblHubDiameterSide(1) * dblFactor
+            dblHubFilletSide(1) = dblHubFilletSide(1) * dblFactor
             ' Indexes 1 and 2 of the default indexer are scaled with the side 1 and side 2 hub
             ' values.
-            MyBase.Item(1) = MyBase.Item(1) * sngFactor
-            dblHubDiameterSide(2) = dblHubDiameterSide(2) * sngFactor
-            dblHubFilletSide(2) = dblHubFilletSide(2) * sngFactor
-            MyBase.Item(2) = MyBase.Item(2) * sngFactor
+            MyBase.Item(1) = MyBase.Item(1) * dblFactor
+            dblHubDiameterSide(2) = dblHubDiameterSide(2) * dblFactor
+            dblHubFilletSide(2) = dblHubFilletSide(2) * dblFactor
+            MyBase.Item(2) = MyBase.Item(2) * dblFactor
         End If
     End Sub
 

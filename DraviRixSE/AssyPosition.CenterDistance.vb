@@ -255,9 +255,10 @@ Partial Public Class AssyPosition
             Default1.ExtractLinearValue(value, dblValue, 4, LengthUnits, blnValid)
             If blnValid Then
                 Dim objSpur As Spur = CType(objComponent, Spur)
-                If m_dblCenterDistanceExtension <> dblValue / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2 Then IsDirty = True
                 ' This is the inverse of the backlash getter: extension = backlash / tan(φ) / 2.
-                dblCenterDistanceExtension = dblValue / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
+                Dim dblExtension As Double = dblValue / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
+                If m_dblCenterDistanceExtension <> dblExtension Then IsDirty = True
+                dblCenterDistanceExtension = dblExtension
             End If
         End Set
     End Property
@@ -294,8 +295,9 @@ Partial Public Class AssyPosition
                 ' The arc-minute value is divided by 120 to get degrees, then converted with tan
                 ' and scaled by the pitch diameter into backlash.
                 Dim dblBacklash As Double = Tan(dblValue / 120 * 0.017453292519943295) * objSpur.dblPitchDiameter
-                If dblCenterDistanceExtension <> dblBacklash / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2 Then IsDirty = True
-                dblCenterDistanceExtension = dblBacklash / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
+                Dim dblExtension As Double = dblBacklash / Tan(objSpur.dblPressureAngle * 0.017453292519943295) / 2
+                If dblCenterDistanceExtension <> dblExtension Then IsDirty = True
+                dblCenterDistanceExtension = dblExtension
             End If
         End Set
     End Property

@@ -614,7 +614,7 @@ Namespace SldWorks
         Friend ReadOnly Segments As New List(Of String)
         Friend Plane As String = ""
 
-        '' The drawn segments, first to last (points, relations and dimensions left out); Nothing when there are none.
+        ''' The drawn segments, first to last (points, relations and dimensions left out); Nothing when there are none.
         Public Function GetSketchSegments() As Object
             Dim colSegments As New List(Of Object)
             For i As Integer = 0 To Segments.Count - 1
