@@ -112,18 +112,23 @@ Public Class SizingTests
         End Try
     End Sub
 
+    ''' <summary>The pinion's sizing of the default pair, as the sizing window sets it up, without showing it.</summary>
+    Private Shared Function PinionSizing() As SpurSizing
+        Dim f As frmSizing = DalleRia.My.MyProject.Forms.frmSizing, ap As AssyPosition = DefaultGTX.objAPSpurGear2
+        f.objAPSpurGear = ap : f.objAPSpurPinion = ap.objParentAssyPosition
+        f.objSpurGear = DefaultGTX.objSpurGear2 : f.objSpurPinion = DefaultGTX.objSpurGear1
+        Return New SpurSizing With {.myS = DefaultGTX.objSpurGear1, .blnPinion = True}
+    End Function
+
     <Fact>
     Public Sub AnInternalPairLoadsThePinionAtItsOperatingPitchCircle()
         ActivateSpurPair(0, 0)
-        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2, ap As AssyPosition = DefaultGTX.objAPSpurGear2
-        Dim f As frmSizing = DalleRia.My.MyProject.Forms.frmSizing
+        Dim g2 As Spur = DefaultGTX.objSpurGear2
         g2.External_Internal_Rack = Spur.ExternalInternalRack.Internal
         Try
-            f.objAPSpurGear = ap : f.objAPSpurPinion = ap.objParentAssyPosition
-            f.objSpurGear = g2 : f.objSpurPinion = g1
-            Dim sp As New SpurSizing With {.myS = g1, .blnPinion = True}
+            Dim sp As SpurSizing = PinionSizing()
             ' 18 inside 28: d_w1 = 2 a z1 / (z2 - z1), Wt = T / (d_w1 / 2); operating angle acos((rb2 - rb1) / a).
-            Dim a As Double = ap.dblCenterDistanceActual / g1.Inch
+            Dim a As Double = DefaultGTX.objAPSpurGear2.dblCenterDistanceActual / DefaultGTX.objSpurGear1.Inch
             Near(Torque * (Z2 - Z1) / (a * Z1), sp.dblToothLoad, 0.000001)
             Near(Math.Acos((Z2 - Z1) / P / 2 * Math.Cos(Alpha) / a), sp.dblAr, 0.000001)
         Finally
@@ -134,13 +139,10 @@ Public Class SizingTests
     <Fact>
     Public Sub AHelicalPairWithAxialOverlapTakesTheHelixAngleFactor()
         ActivateSpurPair(0, 0)
-        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2, ap As AssyPosition = DefaultGTX.objAPSpurGear2
-        Dim f As frmSizing = DalleRia.My.MyProject.Forms.frmSizing
+        Dim g1 As Spur = DefaultGTX.objSpurGear1, g2 As Spur = DefaultGTX.objSpurGear2
         g1.dblHelicalAngle = 30 : g2.dblHelicalAngle = 30
         Try
-            f.objAPSpurGear = ap : f.objAPSpurPinion = ap.objParentAssyPosition
-            f.objSpurGear = g2 : f.objSpurPinion = g1
-            Dim sp As New SpurSizing With {.myS = g1, .blnPinion = True}
+            Dim sp As SpurSizing = PinionSizing()
             ' F = 1 in, Pn = 10, 30 deg: mF = 10 sin 30 / pi = 1.59 > 1, so Kpsi = cos(psi_r) cos(psi), and at the
             ' standard centre distance the operating helix angle psi_r is psi: cos² 30° = 0.75.
             Assert.True(sp.dblmF > 1)
