@@ -520,7 +520,7 @@ Partial Public Class frmCadEditModels
 
 Done:
 
-        mySketchTooth.DeferUpdates = True
+        mySketchTooth.DeferUpdates = False
 
         If mySketchTooth IsNot Nothing Then
             mySketchTooth.Visible = blnV

@@ -196,6 +196,8 @@ Public Class InventorJobTests
             ' The editor reads the tooth flank back as one spline.
             Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute
             Dim strText As String = UpdatedPart(g, DefaultGTX.objAPSpurGear1, Sub() g.Face_Width = "1.5", Sub() g.Face_Width = strFace)
+            ' The rebuilt tooth sketch is recomputed again.
+            Assert.False(CType(m_objCad.ActiveDocument, Inventor.PartDocument).ComponentDefinition.Sketches.Item("SketchTooth" & g.strName).DeferUpdates)
             ' Faces 0.75 in either side of the origin, outside radius 1 in; in cm.
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side1"), 6)
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side2"), 6)
