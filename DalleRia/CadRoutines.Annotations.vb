@@ -308,6 +308,15 @@ Partial Module CadRoutines
         Dim data(50, 1) As Object
         Dim Finalrow As Integer
 
+        ' One row a line: the label up to its colon, then the property that holds its value.
+        For Each strLine As String In Split(strdata, vbCrLf)
+            iSelect = InStr(strLine, ":")
+            If iSelect > 0 And i <= 50 Then
+                data(i, 0) = Left(strLine, iSelect)
+                data(i, 1) = Trim(Mid(strLine, iSelect + 1))
+                i += 1
+            End If
+        Next
         Finalrow = i
         'Create an instance of Excel Add-in Code
 

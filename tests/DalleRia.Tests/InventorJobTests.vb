@@ -426,6 +426,9 @@ Public Class InventorJobTests
         Assert.Matches("Pitch Diameter: +""Pitch Diameter""", strNotes(0))
         Assert.Matches("Number of Starts: +""Number of Starts""", strNotes(1))
         Assert.Matches("Lobes: +""Lobes""", strNotes(2))
+        ' As a table: a row a line, the label beside the property.
+        CadRoutines.InsertAnnotations(False, DefaultGTX.objSpurGear1, False, False)
+        Assert.Contains(vbCrLf & "  Number of Teeth:" & vbTab & """Number of Teeth""" & vbCrLf, Saved(objDrg, "Table.idw"))
     End Sub
 
     ''' <summary>The entities of the DXF file strName as group code / value pairs.</summary>
