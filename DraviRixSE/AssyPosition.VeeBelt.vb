@@ -68,7 +68,7 @@ Partial Public Class AssyPosition
                     If TypeOf objParentBeltPulleyCastObj Is BeltPulley Then
                         If Me.intMateType = MateType.Belt_or_Chain Then
                             Dim dblChild As Double = objBeltPulley.dblPitchDiameter
-                            Dim dblParent As Double = objParentBeltPulleyCastObj.dblPitchDiameter
+                            Dim dblParent As Double = objParentBeltPulleyCastObj.dblPitchDiameter / objParentBeltPulleyCastObj.Inch * objBeltPulley.Inch
                             Dim dblC2D As Double = dblTemp
                             ' This inverts the length formula. With b = L - (pi/2)(D + d), C = (b
                             ' + sqrt(b^2 - 2(D - d)^2)) / 4. For example, L = 35.808 with pitch

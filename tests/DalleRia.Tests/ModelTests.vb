@@ -341,4 +341,35 @@ Public Class ModelTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub VeeBeltLengthGivesBackItsCentreDistanceWhateverThePulleysUnits()
+        Dim assy As AssemblyGTX = DefaultGTX.objPulleyAssy
+        Dim p1 As BeltPulley = DefaultGTX.objPulley01
+        Dim d1 As Double = p1.dblPitchDiameter
+        Dim active = Default1.objAssemblyDraviRix
+        Default1.objAssemblyDraviRix = assy
+        Dim p2 As New BeltPulley("PulleyTest02")
+        p2.Units = ciUnits.Metric
+        Default1.colGears.Add(p2)
+        assy.colAssyComponents.Add(p2)
+        Dim ap2 As New AssyPosition("apPulleyTest02")
+        ap2.strComponentName = p2.strName
+        ap2.Mate_Type = MateType.Belt_or_Chain
+        ap2.strMate = DefaultGTX.objAPPulley01.strName
+        assy.colAssyPositions.Add(ap2)
+        Try
+            ' A 4 in driver and a 152.4 mm pulley: the typed length (mm) is the length the centre distance gives.
+            p1.dblPitchDiameter = 4 * p1.Inch
+            p2.dblPitchDiameter = 152.4
+            ap2.Vee_Belt_Length = "1000"
+            Assert.Equal(1000.0, Val(ap2.Vee_Belt_Length), 2)
+        Finally
+            assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
+            assy.colAssyComponents.Remove(assy.colAssyComponents.Count)
+            Default1.colGears.Remove(Default1.colGears.Count)
+            p1.dblPitchDiameter = d1
+            Default1.objAssemblyDraviRix = active
+        End Try
+    End Sub
+
 End Class
