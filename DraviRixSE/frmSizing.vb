@@ -450,10 +450,10 @@ Partial Public Class frmSizing
 
         If FileType = DataFileType.Excel Then
             ' Length / 4 is the row count N. It is a whole Double because Length is always a
-            ' multiple of 4, so CStr gives "N" with no decimal. Row 1 is left for headings and
-            ' data starts at row 2.
-            DataRange = "a2:d" & CStr(TextFields.Length / 4) 'TextFields.Length / 4 = Converting to the record count
-            Range = "a1:d" & CStr(TextFields.Length / 4)
+            ' multiple of 4, so CStr gives "N" with no decimal. Row 1 is left for headings, so
+            ' the N data rows run from row 2 to row N + 1.
+            DataRange = "a2:d" & CStr(TextFields.Length / 4 + 1) 'TextFields.Length / 4 = Converting to the record count
+            Range = "a1:d" & CStr(TextFields.Length / 4 + 1)
 
             ' Fewer than five slots means only the heading row exists, so Excel is never started.
             If TextFields.Length < 5 Then

@@ -186,6 +186,8 @@ Public Class SizingTests
             Near(stp, Num(row(2)), 0.0001) : Near(stg, Num(row(3)), 0.0001)
             row = Array.Find(xls, Function(l) l.StartsWith("Contact Stress PSI Actual" & vbTab)).Split(vbTab(0))
             Near(Contact(), Num(row(2)), 0.001) : Near(Contact(), Num(row(3)), 0.001)
+            ' The report's last row is written too.
+            Assert.StartsWith("Allowable Contact Stress, PSI" & vbTab, xls.Last)
             File.Delete(Path.Combine(strDocs, "temp01.txt"))
             File.Delete(Path.Combine(strDocs, "temp01.csv"))
             File.Delete(strXls)
