@@ -102,15 +102,11 @@ Public Class NumericUpDownBoxKC
         End Set
     End Property
 
-    ''' <summary>
-    ''' This is exposed as Int16. The getter rounds the stored Single to a whole number, and the
-    ''' setter can only store whole numbers.
-    ''' </summary>
-    Public Property sngValue() As Int16
+    Public Property sngValue() As Single
         Get
-            Return CShort(m_sngValue)
+            Return m_sngValue
         End Get
-        Set(ByVal value As Int16)
+        Set(ByVal value As Single)
             m_sngValue = value
         End Set
     End Property
@@ -179,7 +175,7 @@ Public Class NumericUpDownBoxKC
             If blnUseSingleValue Then
                 ' Val(string to convert) will pick the right numbers from whatever is combined with text; "abba464.64 water" returns 464.64
                 ' we have to fix those, though, e.g. ",." to "."
-                sngValue = CShort(Val(value))
+                sngValue = CSng(Val(value))
             Else ' use intValue
                 ' Val stops at the first character it cannot read as part of a number and uses a
                 ' period as the decimal sign. So "12abc" gives 12 and an empty string gives 0.
