@@ -289,6 +289,24 @@ Public Class ModelTests
         End Try
     End Sub
 
+    ''' <summary>Adds objC to assy and to the design, belt-mated to apParent.</summary>
+    Private Shared Function BeltMate(ByVal assy As AssemblyGTX, ByVal objC As Object, ByVal apParent As AssyPosition) As AssyPosition
+        Default1.colGears.Add(objC)
+        assy.colAssyComponents.Add(objC)
+        Dim ap As New AssyPosition("ap" & objC.strName)
+        ap.strComponentName = objC.strName
+        ap.Mate_Type = MateType.Belt_or_Chain
+        ap.strMate = apParent.strName
+        assy.colAssyPositions.Add(ap)
+        Return ap
+    End Function
+
+    Private Shared Sub DropLastMate(ByVal assy As AssemblyGTX)
+        assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
+        assy.colAssyComponents.Remove(assy.colAssyComponents.Count)
+        Default1.colGears.Remove(Default1.colGears.Count)
+    End Sub
+
     <Fact>
     Public Sub TimingBeltPitchLengthOfAnOpenDrive()
         Dim assy As AssemblyGTX = DefaultGTX.objGearBeltAssy
@@ -297,13 +315,7 @@ Public Class ModelTests
         Dim active = Default1.objAssemblyDraviRix
         Default1.objAssemblyDraviRix = assy
         Dim p2 As New GearBelt("GearBeltTest02")
-        Default1.colGears.Add(p2)
-        assy.colAssyComponents.Add(p2)
-        Dim ap2 As New AssyPosition("apGearBeltTest02")
-        ap2.strComponentName = p2.strName
-        ap2.Mate_Type = MateType.Belt_or_Chain
-        ap2.strMate = DefaultGTX.objAPGearBelt01.strName
-        assy.colAssyPositions.Add(ap2)
+        Dim ap2 As AssyPosition = BeltMate(assy, p2, DefaultGTX.objAPGearBelt01)
         Try
             p1.Number_of_Teeth = 20
             p2.Number_of_Teeth = 40
@@ -333,9 +345,7 @@ Public Class ModelTests
             Assert.Equal(0.0, ap2.dblXdelta, 4)
             Assert.Equal(5.0, ap2.dblYdelta, 4)
         Finally
-            assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
-            assy.colAssyComponents.Remove(assy.colAssyComponents.Count)
-            Default1.colGears.Remove(Default1.colGears.Count)
+            DropLastMate(assy)
             p1.Number_of_Teeth = z1
             Default1.objAssemblyDraviRix = active
         End Try
@@ -350,13 +360,7 @@ Public Class ModelTests
         Default1.objAssemblyDraviRix = assy
         Dim p2 As New BeltPulley("PulleyTest02")
         p2.Units = ciUnits.Metric
-        Default1.colGears.Add(p2)
-        assy.colAssyComponents.Add(p2)
-        Dim ap2 As New AssyPosition("apPulleyTest02")
-        ap2.strComponentName = p2.strName
-        ap2.Mate_Type = MateType.Belt_or_Chain
-        ap2.strMate = DefaultGTX.objAPPulley01.strName
-        assy.colAssyPositions.Add(ap2)
+        Dim ap2 As AssyPosition = BeltMate(assy, p2, DefaultGTX.objAPPulley01)
         Try
             ' A 4 in driver and a 152.4 mm pulley: the typed length (mm) is the length the centre distance gives.
             p1.dblPitchDiameter = 4 * p1.Inch
@@ -364,9 +368,7 @@ Public Class ModelTests
             ap2.Vee_Belt_Length = "1000"
             Assert.Equal(1000.0, Val(ap2.Vee_Belt_Length), 2)
         Finally
-            assy.colAssyPositions.Remove(assy.colAssyPositions.Count)
-            assy.colAssyComponents.Remove(assy.colAssyComponents.Count)
-            Default1.colGears.Remove(Default1.colGears.Count)
+            DropLastMate(assy)
             p1.dblPitchDiameter = d1
             Default1.objAssemblyDraviRix = active
         End Try
