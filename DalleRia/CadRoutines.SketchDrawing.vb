@@ -57,8 +57,8 @@ Partial Module CadRoutines
         For Each obj In Col
             If TypeOf obj Is LineCI Then
                 ' Rotates the line ends clockwise by RotateRad. For example, (1, 0) with RotateRad
-                ' = pi/2 becomes (0, -1). Only lines are rotated here: circle and arc coordinates
-                ' are used as given, and splines pass RotateRad on to their own routine.
+                ' = pi/2 becomes (0, -1). Circles and arcs are turned the same way below, and
+                ' splines pass RotateRad on to their own routine.
                 Dim dblxs As Double = (obj.xs * Cos(RotateRad)) + (obj.ys * Sin(RotateRad))
                 Dim dblys As Double = (-obj.xs * Sin(RotateRad)) + (obj.ys * Cos(RotateRad))
                 Dim dblxe As Double = (obj.xe * Cos(RotateRad)) + (obj.ye * Sin(RotateRad))
@@ -207,8 +207,11 @@ Partial Module CadRoutines
                     End Select
                 Next
             ElseIf TypeOf obj Is CircleCI Then
+                ' The centre is rotated as the line ends are.
+                Dim dblxc As Double = (obj.Xc * Cos(RotateRad)) + (obj.Yc * Sin(RotateRad))
+                Dim dblyc As Double = (-obj.Xc * Sin(RotateRad)) + (obj.Yc * Cos(RotateRad))
                 intI = intI + 1
-                arrObjects(intI) = CreateCircleCI(objPart, objSketch, obj.Xc, obj.Yc, obj.Zc, obj.Diameter, mUnits, obj.Construction)
+                arrObjects(intI) = CreateCircleCI(objPart, objSketch, dblxc, dblyc, obj.Zc, obj.Diameter, mUnits, obj.Construction)
                 For intCons = 0 To 2
                     mRestraint = obj.Restraint(intCons)
                     Select Case mRestraint
@@ -239,11 +242,18 @@ Partial Module CadRoutines
             ElseIf TypeOf obj Is EllipseCI Then
                 Dim objEllipse As EllipseCI = obj
             ElseIf TypeOf obj Is ArcByCSECI Then
+                ' Centre, start and end are rotated as the line ends are.
+                Dim dblxc As Double = (obj.Xc * Cos(RotateRad)) + (obj.Yc * Sin(RotateRad))
+                Dim dblyc As Double = (-obj.Xc * Sin(RotateRad)) + (obj.Yc * Cos(RotateRad))
+                Dim dblxs As Double = (obj.Xs * Cos(RotateRad)) + (obj.Ys * Sin(RotateRad))
+                Dim dblys As Double = (-obj.Xs * Sin(RotateRad)) + (obj.Ys * Cos(RotateRad))
+                Dim dblxe As Double = (obj.Xe * Cos(RotateRad)) + (obj.Ye * Sin(RotateRad))
+                Dim dblye As Double = (-obj.Xe * Sin(RotateRad)) + (obj.Ye * Cos(RotateRad))
                 intI = intI + 1
                 If intI = 1 Then
-                    arrObjects(intI) = CreateArcCI(objPart, objSketch, obj.Xc, obj.Yc, obj.Zc, obj.Xs, obj.Ys, obj.Zs, Nothing, obj.Xe, obj.Ye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
-                    dblFirstX = obj.Xs
-                    dblFirstY = obj.Ys
+                    arrObjects(intI) = CreateArcCI(objPart, objSketch, dblxc, dblyc, obj.Zc, dblxs, dblys, obj.Zs, Nothing, dblxe, dblye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
+                    dblFirstX = dblxs
+                    dblFirstY = dblys
                     ' A positive Direction keeps the arc's start and end as created. Otherwise
                     ' they are swapped, so objStartPoint and objEndPoint always follow drawing
                     ' order along the contour.
@@ -255,13 +265,12 @@ Partial Module CadRoutines
                         objEndPoint = arrObjects(intI).StartSketchPoint
                     End If
                 Else
-                    ' Arcs are matched to 6 decimals, one fewer than lines. Arc coordinates are
-                    ' compared unrotated.
-                    If Round(dblLastX, 6) = Round(obj.Xs, 6) And Round(dblLastY, 6) = Round(obj.Ys, 6) Then
-                        If Round(dblFirstX, 6) = Round(obj.Xe, 6) And Round(dblFirstY, 6) = Round(obj.Ye, 6) Then
+                    ' Arcs are matched to 6 decimals, one fewer than lines.
+                    If Round(dblLastX, 6) = Round(dblxs, 6) And Round(dblLastY, 6) = Round(dblys, 6) Then
+                        If Round(dblFirstX, 6) = Round(dblxe, 6) And Round(dblFirstY, 6) = Round(dblye, 6) Then
                             ' The arc runs from the previous end back to the chain start, which
                             ' closes the contour.
-                            arrObjects(intI) = CreateArcCI(objPart, objSketch, obj.Xc, obj.Yc, obj.Zc, 0, 0, 0, objEndPoint, 0, 0, 0, objStartPoint, mUnits, obj.Construction, obj.Direction)
+                            arrObjects(intI) = CreateArcCI(objPart, objSketch, dblxc, dblyc, obj.Zc, 0, 0, 0, objEndPoint, 0, 0, 0, objStartPoint, mUnits, obj.Construction, obj.Direction)
                             If obj.Direction > 0 Then
                                 objEndPoint = arrObjects(intI).EndSketchPoint
                             Else
@@ -290,7 +299,7 @@ Partial Module CadRoutines
                                 tmpProf.Delete()
                             End If
                         Else
-                            arrObjects(intI) = CreateArcCI(objPart, objSketch, obj.Xc, obj.Yc, obj.Zc, 0, 0, 0, objEndPoint, obj.Xe, obj.Ye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
+                            arrObjects(intI) = CreateArcCI(objPart, objSketch, dblxc, dblyc, obj.Zc, 0, 0, 0, objEndPoint, dblxe, dblye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
                         End If
                         ' Moves the chain end to the arc end in drawing order, as with the first
                         ' arc.
@@ -300,7 +309,7 @@ Partial Module CadRoutines
                             objEndPoint = arrObjects(intI).startSketchPoint
                         End If
                     Else
-                        arrObjects(intI) = CreateArcCI(objPart, objSketch, obj.Xc, obj.Yc, obj.Zc, obj.Xs, obj.Ys, obj.Zs, Nothing, obj.Xe, obj.Ye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
+                        arrObjects(intI) = CreateArcCI(objPart, objSketch, dblxc, dblyc, obj.Zc, dblxs, dblys, obj.Zs, Nothing, dblxe, dblye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
                         If obj.Direction > 0 Then
                             objEndPoint = arrObjects(intI).EndSketchPoint
                         Else
@@ -308,9 +317,9 @@ Partial Module CadRoutines
                         End If
                     End If
                 End If
-                ' The unrotated arc end becomes the reference for joining the next piece.
-                dblLastX = obj.Xe
-                dblLastY = obj.Ye
+                ' The arc end becomes the reference for joining the next piece.
+                dblLastX = dblxe
+                dblLastY = dblye
                 For intCons = 0 To 2
                     mRestraint = obj.Restraint(intCons)
                     Select Case mRestraint
