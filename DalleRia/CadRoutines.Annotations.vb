@@ -89,7 +89,7 @@ Partial Module CadRoutines
     ''' for Nothing instead of catching. On success it also leaves the document's property sets in
     ''' oPropsets.
     ''' </summary>
-    Public Function GetCustomPropOBJ(ByVal objPartCad As Inventor.PartDocument) As PropertySet
+    Public Function GetCustomPropOBJ(ByVal objPartCad As Object) As PropertySet
         If objPartCad Is Nothing Then Return Nothing
         Try
             If objPartCad.DocumentType = DocumentTypeEnum.kPartDocumentObject Then

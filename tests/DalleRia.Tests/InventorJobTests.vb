@@ -393,6 +393,9 @@ Public Class InventorJobTests
         Assert.Equal("True", Prop(strText, "Crowned"))
         Assert.Equal("False", Prop(strText, "Hub"))
         Assert.DoesNotContain(" Saved=", strText)
+        ' An assembly holds no part's properties: the message, and nothing thrown.
+        CadRoutines.SetCustomInfo(m_objCad.Documents.Add(Inventor.DocumentTypeEnum.kAssemblyDocumentObject), "Teeth", "num", "", 18, "NEW")
+        Assert.Equal("Error saving custom properties, objCustomPropertySet Is Nothing.", String.Join(" | ", m_colMessages))
     End Sub
 
     <Fact>
