@@ -436,7 +436,7 @@ Partial Public Class frmCadEditModels
                 mySpline.FitMethod = SplineFitMethodEnum.kSmoothSplineFit
 
                 ' first we will delete any ground constraints
-                For ls = 1 To mySpline.Constraints.Count
+                For ls = mySpline.Constraints.Count To 1 Step -1
                     con = mySpline.Constraints.Item(ls)
                     If con.Type = ObjectTypeEnum.kGroundConstraintObject Then
                         con.Delete()

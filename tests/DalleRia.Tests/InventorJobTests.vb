@@ -195,9 +195,19 @@ Public Class InventorJobTests
         Try
             ' The editor reads the tooth flank back as one spline.
             Default1.objOptions.Tooth_Creation = Options.enmToothCreation.Legacy_Full_Involute
-            Dim strText As String = UpdatedPart(g, DefaultGTX.objAPSpurGear1, Sub() g.Face_Width = "1.5", Sub() g.Face_Width = strFace)
-            ' The rebuilt tooth sketch is recomputed again.
-            Assert.False(CType(m_objCad.ActiveDocument, Inventor.PartDocument).ComponentDefinition.Sketches.Item("SketchTooth" & g.strName).DeferUpdates)
+            Dim Tooth = Function() CType(m_objCad.ActiveDocument, Inventor.PartDocument).ComponentDefinition.Sketches.Item("SketchTooth" & g.strName)
+            ' In Inventor the flank was fixed, then made tangent to the tip arc, and one of its points dragged: the tooth is rebuilt.
+            Dim strText As String = UpdatedPart(g, DefaultGTX.objAPSpurGear1,
+                Sub()
+                    g.Face_Width = "1.5"
+                    Dim sk As Inventor.Sketch = Tooth()
+                    sk.GeometricConstraints.AddGround(sk.SketchSplines(1))
+                    sk.GeometricConstraints.AddTangent(sk.SketchSplines(1), sk.SketchArcs(1))
+                    sk.SketchSplines(1).FitPoints(CShort(sk.SketchSplines(1).FitPointCount / 4)).MoveTo(m_objCad.TransientGeometry.CreatePoint2d(0, 0))
+                End Sub, Sub() g.Face_Width = strFace)
+            ' The rebuilt tooth sketch is recomputed again, its flank no longer fixed.
+            Assert.False(Tooth().DeferUpdates)
+            Assert.Equal("kTangentSketchConstraintObject", String.Join(" ", Tooth().SketchSplines(1).Constraints.Cast(Of Inventor.GeometricConstraint).Select(Function(c) c.Type.ToString)))
             ' Faces 0.75 in either side of the origin, outside radius 1 in; in cm.
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side1"), 6)
             Assert.Equal(0.75 * 2.54, Dimension(strText, "Side2"), 6)
