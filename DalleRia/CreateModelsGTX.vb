@@ -17,10 +17,11 @@ Module CreateModelsGTX
     ''' Copies the carrier plate template for the planet count into the CAD folder, opens it in
     ''' Inventor and drives the PlanetRadius, BlankDiameter and AngleK dimensions of Sketch1.
     ''' Returns the PartDocument, Nothing when the template file is missing, or a message String
-    ''' when Sketch1 cannot be found; CreateAll tests only for Nothing. myPath and mUnits are
-    ''' overwritten inside, and strSimpleName returns the file name without folder or extension.
+    ''' when Sketch1 cannot be found; CreateAll tests only for Nothing. myPath returns the plate's
+    ''' folder, mUnits is overwritten inside, and strSimpleName returns the file name without folder
+    ''' or extension.
     ''' </summary>
-    Public Function ModifyCarrierPlate(ByVal objCad As Object, ByVal objCadAssy As Object, ByVal myPath As String, _
+    Public Function ModifyCarrierPlate(ByVal objCad As Object, ByVal objCadAssy As Object, ByRef myPath As String, _
     ByVal objC As Spur, ByVal objPC As PlanetCarrier, ByVal myAP As AssyPosition, ByVal mUnits As Double, _
     ByRef strSimpleName As String) As Object
         Dim intCtr As Integer
@@ -599,6 +600,7 @@ Module CreateModelsGTX
         myPCP = Nothing
         Dim strPCPName As String
         strPCPName = ""
+        Dim strPCPPath As String = strMyPath
         Dim myAPPC As AssyPosition
 
         'Modify the carrier plate if it is a planet carrier
@@ -618,7 +620,7 @@ Module CreateModelsGTX
 
                 ' strPCPName comes back ByRef and names the plate file and its instance in the
                 ' mates below.
-                myPCP = ModifyCarrierPlate(objApp, objCadAssy, strMyPath, objC, objPC, objMateToOrigin, 0.0254, strPCPName)
+                myPCP = ModifyCarrierPlate(objApp, objCadAssy, strPCPPath, objC, objPC, objMateToOrigin, 0.0254, strPCPName)
                 If myPCP Is Nothing Then
                     DefaultGTX.objDraviRix.blnCreatingModel = False
                     Exit Sub
@@ -656,10 +658,9 @@ Module CreateModelsGTX
             objPC = Nothing
             If obj Is Nothing = False Then objPC = obj.objComponent
             If objPC Is Nothing = False Then
-                ' The carrier plate is inserted before the gears. ModifyCarrierPlate writes it to
-                ' its own folder choice with an ".ipt" extension, so that folder and extension
-                ' must agree with strMyPath and strPartExtension here.
-                myPCP = AddCarrierPlate(objApp, objCadAssy, obj, objPC, 0, dblFactor, strMyPath & strPCPName & strPartExtension)
+                ' The carrier plate is inserted before the gears, from the folder ModifyCarrierPlate
+                ' wrote it to. It writes an ".ipt" extension, so strPartExtension must agree.
+                myPCP = AddCarrierPlate(objApp, objCadAssy, obj, objPC, 0, dblFactor, strPCPPath & strPCPName & strPartExtension)
             End If
         End If
 
