@@ -160,16 +160,19 @@ Partial Public Class frmDalnoNex
         End If
 
         ' The middle button always rotates. The step is the drag divided by Mouse_Drag_Speed and
-        ' rounded to whole numbers after the baseline resets. With speed 10, a 4-pixel step adds
-        ' 0.4 and rounds back.
+        ' rounded to whole numbers. With the middle button alone (no left button, pan off) the
+        ' baseline of an axis moves only when its angle changes, so a slow drag adds up until it
+        ' turns the view. Otherwise it moves each time, and the pan below adds zero.
         If (tlsRotateTheViewCheckState = CheckState.Checked And blnLMouseDown = True) Or blnMMouseDown = True Then
             'Rotate the Viewing Axis?
+            Dim sngNSWas As Single = sngNS(intRead), sngEWWas As Single = sngEW(intRead)
             sngNS(intRead) = sngNS(intRead) + (sngMouseDownY - e.Y) / objOptions.Mouse_Drag_Speed
             sngEW(intRead) = sngEW(intRead) - (sngMouseDownX - e.X) / objOptions.Mouse_Drag_Speed
             sngNS(intRead) = Math.Round(sngNS(intRead), 0) 'Whole integers for now to make life simple
             sngEW(intRead) = Math.Round(sngEW(intRead), 0)
-            sngMouseDownX = e.X
-            sngMouseDownY = e.Y
+            Dim blnKeepBaseline As Boolean = Not blnLMouseDown And tlsPanCheckState <> CheckState.Checked
+            If sngEW(intRead) <> sngEWWas Or Not blnKeepBaseline Then sngMouseDownX = e.X
+            If sngNS(intRead) <> sngNSWas Or Not blnKeepBaseline Then sngMouseDownY = e.Y
             ' No redraw while blnWaitForRefresh is set.
             If Not (picScreen Is Nothing) Then If blnWaitForRefresh = False Then picScreen.Refresh() 'Force an entire drawing refresh
         End If

@@ -278,6 +278,24 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ASlowMiddleButtonDragTurnsTheView()
+        Dim f As frmDalnoNex = DefaultGTX.objDraviRix
+        Dim intTab As Integer = DefaultGTX.tabDalnoNexSelectedIndex
+        Dim sngEW As Single = f.sngEW(intTab)
+        Try
+            ' One pixel a step, 2 pixels a degree (the default drag speed): 4 pixels turn the view 2 degrees.
+            Raise(f.picScreen, "OnMouseDown", New MouseEventArgs(MouseButtons.Middle, 1, 100, 100, 0))
+            For x As Integer = 101 To 104
+                Raise(f.picScreen, "OnMouseMove", New MouseEventArgs(MouseButtons.Middle, 0, x, 100, 0))
+            Next
+            Raise(f.picScreen, "OnMouseUp", New MouseEventArgs(MouseButtons.Middle, 1, 104, 100, 0))
+            Assert.Equal(sngEW + 2, f.sngEW(intTab))
+        Finally
+            f.sngEW(intTab) = sngEW
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OptionsTabTemplateButtonShowsTheTemplateAndAClickPicksAnother()
         Dim btn As ButtonTxtKC = Main.btnOptionsCadPartTemplate
         Dim strOld As String = Default1.objOptions.strTemplateFilePart, strFile As String = Path.Combine(Path.GetTempPath(), "DalleRiaPart.ipt")
