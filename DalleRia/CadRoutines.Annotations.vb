@@ -398,10 +398,10 @@ Partial Module CadRoutines
 
             ' Place it on the drawing.
             sheet.CustomTables.AddExcelTable(StrFileName, objPoint, False, "A2", 1)
+            MsgBox("The annotation was embedded into the part as an Excel spread sheet", MsgBoxStyle.Information)
         Catch ex As Exception
-
+            MessageBox.Show("The annotation table could not be placed on the sheet. " & ex.Message, "DalleRia", MessageBoxButtons.OK)
         End Try
-        MsgBox("The annotation was embedded into the part as an Excel spread sheet", MsgBoxStyle.Information)
         ' The temporary workbook is deleted after placement, so each call starts from a fresh
         ' file.
         Kill(StrFileName)
