@@ -955,7 +955,7 @@ Module CreateModelsGTX
                             AddCadShaftMate(objCadAssy, 1, 1, 0.0, myAP.dblZ * dblFactor, myGDP2.strName, intCtr.ToString, myGDP1.strName, intCtr.ToString)
                         Next
                     Case Spur.GearType.Ring_Gear_Fixed
-                        AddCadGearFixedMates(objCadAssy, myGDS.strname, myGDS.strName & "-1@" & strAssyName)
+                        AddCadGearFixedMates(objCadAssy, myGDR.strName, myGDR.strName & "-1@" & strAssyName)
                         Dim my4 As AssyPosition
                         my4 = myAP.objParentAssyPosition
                         If my4 Is Nothing Then Continue For

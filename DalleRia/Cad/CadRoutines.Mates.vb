@@ -16,12 +16,12 @@ Partial Module CadRoutines
 
     ''' <summary>
     ''' Inventor occurrence name ("Gear:2") of a part and its trailer as the assembly code writes
-    ''' them: "-2@Assy", "2", ":2", or a name already holding the instance ("Gear-2@Assy"). No
-    ''' instance means instance 1.
+    ''' them: "-2@Assy", "2", ":2", or a name already holding the instance ("Gear-2@Assy"), as the
+    ''' part or as the whole trailer. No instance means instance 1.
     ''' </summary>
     Private Function OccurrenceNameCI(ByVal strPart As String, ByVal strTrailer As String) As String
         If strTrailer <> "" AndAlso strTrailer.All(AddressOf Char.IsDigit) Then Return strPart & ":" & strTrailer
-        Dim strName As String = strPart & strTrailer
+        Dim strName As String = If(strTrailer.StartsWith(strPart), strTrailer, strPart & strTrailer)
         Dim intAt As Integer = strName.IndexOf("@"c)
         If intAt >= 0 Then strName = strName.Substring(0, intAt)
         If strName.Contains(":") Then Return strName
