@@ -973,7 +973,7 @@ Module CreateModelsGTX
                                          myGDR.strName, strN6 & strAssyName, objP7.strName, strN6 & strAssyName, blnInternal:=True)
 
                     Case Spur.GearType.Ring_Gear_Follower
-                        AddCadMateToOrigin(objCadAssy, myGDS, myGDS.strName, myGDS.strName & "-1@" & strAssyName, _
+                        AddCadMateToOrigin(objCadAssy, myGDS, myGDR.strName, myGDR.strName & "-1@" & strAssyName, _
                     myAP.dblZ * dblFactor)
                         Dim my4 As AssyPosition
                         my4 = myAP.objParentAssyPosition
@@ -992,7 +992,7 @@ Module CreateModelsGTX
                                          myGDR.strName, strN6 & strAssyName, objP7.strName, strN6 & strAssyName, blnInternal:=True)
 
                     Case Spur.GearType.Ring_Gear_Driver
-                        AddCadMateToOrigin(objCadAssy, myGDS, myGDS.strName, myGDS.strName & "-1@" & strAssyName, _
+                        AddCadMateToOrigin(objCadAssy, myGDS, myGDR.strName, myGDR.strName & "-1@" & strAssyName, _
                     myAPPC.dblZ * dblFactor)
                         Dim my4 As AssyPosition
                         my4 = myAP.objParentAssyPosition
