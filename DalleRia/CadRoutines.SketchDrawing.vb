@@ -208,8 +208,8 @@ Partial Module CadRoutines
                 Next
             ElseIf TypeOf obj Is CircleCI Then
                 ' The centre is rotated as the line ends are.
-                Dim dblxc As Double = (obj.Xc * Cos(RotateRad)) + (obj.Yc * Sin(RotateRad))
-                Dim dblyc As Double = (-obj.Xc * Sin(RotateRad)) + (obj.Yc * Cos(RotateRad))
+                Dim dblxc As Double = obj.Xc, dblyc As Double = obj.Yc
+                RotatePointDBL(dblxc, dblyc, 0, 0, RotateRad * 180 / PI)
                 intI = intI + 1
                 arrObjects(intI) = CreateCircleCI(objPart, objSketch, dblxc, dblyc, obj.Zc, obj.Diameter, mUnits, obj.Construction)
                 For intCons = 0 To 2
@@ -243,12 +243,10 @@ Partial Module CadRoutines
                 Dim objEllipse As EllipseCI = obj
             ElseIf TypeOf obj Is ArcByCSECI Then
                 ' Centre, start and end are rotated as the line ends are.
-                Dim dblxc As Double = (obj.Xc * Cos(RotateRad)) + (obj.Yc * Sin(RotateRad))
-                Dim dblyc As Double = (-obj.Xc * Sin(RotateRad)) + (obj.Yc * Cos(RotateRad))
-                Dim dblxs As Double = (obj.Xs * Cos(RotateRad)) + (obj.Ys * Sin(RotateRad))
-                Dim dblys As Double = (-obj.Xs * Sin(RotateRad)) + (obj.Ys * Cos(RotateRad))
-                Dim dblxe As Double = (obj.Xe * Cos(RotateRad)) + (obj.Ye * Sin(RotateRad))
-                Dim dblye As Double = (-obj.Xe * Sin(RotateRad)) + (obj.Ye * Cos(RotateRad))
+                Dim dblxc As Double = obj.Xc, dblyc As Double = obj.Yc, dblxs As Double = obj.Xs, dblys As Double = obj.Ys, dblxe As Double = obj.Xe, dblye As Double = obj.Ye
+                RotatePointDBL(dblxc, dblyc, 0, 0, RotateRad * 180 / PI)
+                RotatePointDBL(dblxs, dblys, 0, 0, RotateRad * 180 / PI)
+                RotatePointDBL(dblxe, dblye, 0, 0, RotateRad * 180 / PI)
                 intI = intI + 1
                 If intI = 1 Then
                     arrObjects(intI) = CreateArcCI(objPart, objSketch, dblxc, dblyc, obj.Zc, dblxs, dblys, obj.Zs, Nothing, dblxe, dblye, obj.Ze, Nothing, mUnits, obj.Construction, obj.Direction)
