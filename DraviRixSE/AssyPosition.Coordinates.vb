@@ -48,8 +48,12 @@ Partial Public Class AssyPosition
                                 ' direction. Example: at 90°, 2 teeth and pitch 3.1416 move X
                                 ' by -6.283; the circular pitch is already in part units.
                                 Return Me.dblCenterDistanceActual * Cos((Me.sngMateAngle) * (PI / 180)) + Me.objParentAssyPosition.dblX - Me.intRackTeethOffset * objMe.dblCirclePitch * Sin((Me.sngMateAngle) * (PI / 180))
+                            ElseIf objParent.External_Internal_Rack = Spur.ExternalInternalRack.Rack And
+                                   objMe.External_Internal_Rack = Spur.ExternalInternalRack.External Then  'spur on rack spur is outside rack
+                                ' An external spur uses its own mate angle and tooth offset, as in dblY.
+                                Return Me.dblCenterDistanceActual * Cos((Me.sngMateAngle) * (PI / 180)) + Me.objParentAssyPosition.dblX + Me.intRackTeethOffset * objMe.dblCirclePitch * Sin((Me.sngMateAngle) * (PI / 180))
                             ElseIf objParent.External_Internal_Rack = Spur.ExternalInternalRack.Rack Then  'spur on rack
-                                ' A spur on a rack is placed using the rack's mate angle
+                                ' Any other spur on a rack is placed using the rack's mate angle
                                 ' turned by 180°, not its own angle.
                                 Return Me.dblCenterDistanceActual * Cos((Me.objParentAssyPosition.sngMateAngle + 180) * (PI / 180)) + Me.objParentAssyPosition.dblX
                             ElseIf objParent.External_Internal_Rack = Spur.ExternalInternalRack.Face Then  'Bevel on Spur

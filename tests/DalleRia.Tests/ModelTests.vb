@@ -60,6 +60,11 @@ Public Class ModelTests
             g1.Addendum_Modification_Coefficient = "0"
             g1.External_Internal_Rack = Spur.ExternalInternalRack.Rack
             Assert.Equal(28.0, ap2.dblCenterDistanceActual, 6)
+            ' The 28 on the rack at 90°, slid one tooth: 28 mm up and π · 2 mm along the rack.
+            ap2.Rack_Teeth_Offset = 1
+            ap2.sngMateAngle = 90
+            Assert.Equal(2 * PI, ap2.dblXdelta, 6)
+            Assert.Equal(28.0, ap2.dblYdelta, 6)
             ' The 28 made the rack instead, slid one tooth: it moves one circular pitch, π · 2 mm,
             ' across the mate direction.
             g1.External_Internal_Rack = k1
