@@ -340,10 +340,8 @@ Partial Public Class SplineInternal
     <System.ComponentModel.Browsable(False)> _
     Public ReadOnly Property dblMeasurementOverPinsGoCompositePlug() As Double
         Get
-            ' This call is identical to the NotGo composite one. The two differ only through
-            ' dblGageToothThickness, so both show the value for the gage currently selected in
-            ' Spline_Gages_INT.
-            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, dblGageToothThickness, dblNormalPitch, dblPressureAngle, 0, CDbl(dblCirclePitch), False, False, 0)
+            ' The go gage tooth is the minimum effective space width, whichever gage is selected.
+            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, dblMinEffectiveSpaceWidth, dblNormalPitch, dblPressureAngle, 0, CDbl(dblCirclePitch), False, False, 0)
         End Get
     End Property
 
@@ -366,7 +364,7 @@ Partial Public Class SplineInternal
     <System.ComponentModel.Browsable(False)> _
     Public ReadOnly Property dblMeasurementOverPinsNotGoCompositePlug() As Double
         Get
-            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, dblGageToothThickness, dblNormalPitch, dblPressureAngle, 0, CDbl(dblCirclePitch), False, False, 0)
+            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, dblMaxEffectiveSpaceWidth, dblNormalPitch, dblPressureAngle, 0, CDbl(dblCirclePitch), False, False, 0)
         End Get
     End Property
 
@@ -391,7 +389,7 @@ Partial Public Class SplineInternal
     <System.ComponentModel.Browsable(False)> _
     Public ReadOnly Property dblMeasurementOverPinsNotGoSectorPlug() As Double
         Get
-            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, CDbl(dblGageToothThickness), dblNormalPitch, dblPressureAngle, 0, dblCirclePitch, False, False, 0)
+            Return Tolerance.GetOverPinMeasurement(dblPressureAngle, intNumberOfTeeth, dblPitchDiameter, dblPinDiameterGoNoGo, dblMaxActualSpaceWidth, dblNormalPitch, dblPressureAngle, 0, dblCirclePitch, False, False, 0)
         End Get
     End Property
 

@@ -255,6 +255,13 @@ Public Class ModelTests
         Dim siS As New SplineInternal("SplineINTSAE") With {.Standard = SplineInherit.InternationalStandard.SAE}
         siS.Number_of_teeth = 6
         Assert.Equal(0.25 - 0.002, siS.dblMinActualSpaceWidth, 9)
+
+        ' The go and not-go composite plug measurements keep their own limits whichever gage is chosen.
+        Dim siG As New SplineInternal("SplineINTGage") With {.Spline_Gages_INT = SplineInternal.CADCreatingGoNoGo.Go_Composite_Plug_Gage}
+        Dim dblGo As Double = siG.dblMeasurementOverPinsGoCompositePlug
+        siG.Spline_Gages_INT = SplineInternal.CADCreatingGoNoGo.NotGo_Composite_Plug_Gage
+        Assert.Equal(dblGo, siG.dblMeasurementOverPinsGoCompositePlug, 9)
+        Assert.NotEqual(dblGo, siG.dblMeasurementOverPinsNotGoCompositePlug)
     End Sub
 
     <Fact>
