@@ -574,8 +574,8 @@ Module CreateModelsGTX
             Exit Sub
         End If
 
-        ' GetObject with an empty path attaches to an Inventor session that is already running and
-        ' does not start one. If none is running, the error is swallowed and objApp stays Nothing.
+        ' GetCAD attaches to a running Inventor session or starts one, and says so when it can't.
+        ' objApp then stays Nothing: the carrier plate is skipped and StartNewAssembly reports it.
         ' The loop attaches only when at least one non-carrier component exists.
         For Each objC In objAssemblyDraviRix.colAssyComponents
             If Not TypeOf objC Is PlanetCarrier Then
@@ -609,7 +609,7 @@ Module CreateModelsGTX
         If colGears.Count > 1 Then
             objC = colGears.Item(2)
 
-            If TypeOf objC Is Spur AndAlso objAssemblyDraviRix.PlanetMode <> Options.PlanetMode.None Then
+            If TypeOf objC Is Spur AndAlso objAssemblyDraviRix.PlanetMode <> Options.PlanetMode.None AndAlso objApp IsNot Nothing Then
                 Dim objPC As PlanetCarrier
                 objPC = objAssemblyDraviRix.apPlanet_Carrier.objComponent
                 If objAssemblyDraviRix.PlanetMode = Options.PlanetMode.Figure_30 Then
